@@ -1,0 +1,69 @@
+Imports System.ComponentModel
+Imports System.Configuration
+Imports System.Configuration.Install
+
+''' <summary>
+''' RunInstaller(True) lets installation tools such as InstallUtil find this class. It registers the
+''' service "Integrador" to run as LocalSystem and start automatically.
+''' </summary>
+<RunInstaller(True)> Public Class ProjectInstaller
+    Inherits System.Configuration.Install.Installer
+
+    'Installer overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso Not components Is Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Component Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Component Designer
+    'It can be modified using the Component Designer.
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.ServiceProcessInstaller1 = New System.ServiceProcess.ServiceProcessInstaller()
+        Me.ServiceInstaller1 = New System.ServiceProcess.ServiceInstaller()
+        '
+        'ServiceProcessInstaller1
+        '
+        Me.ServiceProcessInstaller1.Account = System.ServiceProcess.ServiceAccount.LocalSystem
+        Me.ServiceProcessInstaller1.Password = Nothing
+        Me.ServiceProcessInstaller1.Username = Nothing
+        '
+        'ServiceInstaller1
+        '
+        Me.ServiceInstaller1.Description = "LORVENO Integrador de Entidades Sage 100c (22S)"
+        Me.ServiceInstaller1.DisplayName = "LORVENO Integrador Sage 100c (22S)"
+        Me.ServiceInstaller1.ServiceName = "Integrador"
+        Me.ServiceInstaller1.StartType = System.ServiceProcess.ServiceStartMode.Automatic
+        '
+        'ProjectInstaller
+        '
+        Me.Installers.AddRange(New System.Configuration.Install.Installer() {Me.ServiceProcessInstaller1, Me.ServiceInstaller1})
+
+    End Sub
+
+    Private WithEvents ServiceInstaller1 As System.ServiceProcess.ServiceInstaller
+    Private WithEvents ServiceProcessInstaller1 As System.ServiceProcess.ServiceProcessInstaller
+
+    ''' <summary>
+    ''' InitializeComponent must run here so that Installers holds both installers before
+    ''' installation begins.
+    ''' </summary>
+    Public Sub New()
+        MyBase.New()
+
+        'This call is required by the Component Designer.
+        InitializeComponent()
+
+    End Sub
+
+End Class
