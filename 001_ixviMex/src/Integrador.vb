@@ -97,7 +97,7 @@ Public Class Integrador
 #End Region
 #Region "Variaveis"
     Private mTimer As Timer
-    Private mdtpPick5 As syraTix.IDataProvider
+    Private mdtpPick5 As velvovoGcoConnector2022S.IDataProvider
     Private mImporter As New syraTix.Importer
     Private mParamImp As New ParametrosImpressao
     Private mEmExecucao As Boolean = False
@@ -121,7 +121,7 @@ Public Class Integrador
             Dim strIni As String = String.Empty
             Dim strPasta = System.IO.Path.GetDirectoryName( _
 System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)
-            strPasta = strPasta.Replace("file:\", "")
+            strPasta = strPasta.Replace("file:\", "").Replace("file:", "")
             strIni = strPasta + "\ixviMex.INI"
 
             EventLog1.WriteEntry("Iniciar 2/8. Ficheiro Ini :" + strIni, EventLogEntryType.Information)

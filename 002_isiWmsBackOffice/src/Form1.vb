@@ -10,8 +10,8 @@ Imports System.IO
 Imports System.Reflection
 Imports Syncfusion.Windows.Forms
 Imports Syncfusion.Drawing
-Imports isiKernel2022S.Result
-Imports isiKernel2022S
+Imports velvovoKernel2022S.Result
+Imports velvovoKernel2022S
 
 Public Class Form1
 
@@ -241,7 +241,7 @@ Public Class Form1
         mConn = New DbXRTLConnector(ipServer, dbSource, dbUser, dbPass)
         mConn.SysCreateTables()
 
-        Me.Text = Me.Text & "  [ " & HelpDb.DbServer & " - " & HelpDb.DbDataBase & " ]"
+        Me.Text = Split(Me.Text, "  [ ")(0) & "  [ " & HelpDb.DbServer & " - " & HelpDb.DbDataBase & " ]"
 
     End Sub
 
@@ -262,7 +262,7 @@ Public Class Form1
 
     Private Sub OnApplicationStarted()
         Dim path As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)
-        path = path.Replace("file:\", "")
+        path = path.Replace("file:\", "").Replace("file:", "")
         mConfigPathAndName = path & "\" & mConfigName
 
         ' Define syncfusion ConferenceView Language
@@ -341,6 +341,45 @@ Public Class Form1
             pnlCommands.Controls.Add(btMn)
         Next
 
+    End Sub
+
+    ''' <summary>
+    ''' A main command clears the body (its id has no screen) and lists its sub-commands in
+    ''' pnlSubCommands as copies of btBase; each one opens its screen through SubComandoButtonAdv_Click.
+    ''' </summary>
+    Private Sub ComandoButtonAdv1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Dim MyCmd As ButtonAdv = CType(sender, ButtonAdv)
+        Dim btSub As ButtonAdv
+        Dim comando As Comando = New Comandos(mLic).ListaComandos.Find(Function(c) c.Id = MyCmd.Tag.ToString)
+
+        For Each c As Control In Me.pnlCommands.Controls
+            c.BackColor = Color.FromArgb(103, 103, 103)
+        Next
+        MyCmd.BackColor = Color.FromArgb(77, 77, 77)
+        OnComandoSelected(MyCmd.Tag.ToString)
+
+        For i As Integer = Me.pnlSubCommands.Controls.Count - 1 To 0 Step -1
+            If Me.pnlSubCommands.Controls(i) IsNot Me.btBase Then
+                Me.pnlSubCommands.Controls(i).Dispose()
+            End If
+        Next
+        For Each subCmd As Comando In comando.SubComandos
+            btSub = New ButtonAdv
+            btSub.BackColor = Me.btBase.BackColor
+            btSub.BeforeTouchSize = Me.btBase.BeforeTouchSize
+            btSub.FlatAppearance.BorderSize = Me.btBase.FlatAppearance.BorderSize
+            btSub.FlatStyle = Me.btBase.FlatStyle
+            btSub.Font = Me.btBase.Font
+            btSub.TextAlign = Me.btBase.TextAlign
+            btSub.Size = Me.btBase.Size
+            btSub.Location = New System.Drawing.Point(0, (Me.pnlSubCommands.Controls.Count - 1) * Me.btBase.Height)
+            btSub.Name = subCmd.Name
+            btSub.Tag = subCmd.Id
+            btSub.Text = subCmd.Caption
+            AddHandler btSub.Click, AddressOf SubComandoButtonAdv_Click
+            Me.pnlSubCommands.Controls.Add(btSub)
+        Next
+        Me.pnlSubCommands.Visible = True
     End Sub
 
     Private Sub SubComandoButtonAdv_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)

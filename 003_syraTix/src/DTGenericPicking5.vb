@@ -813,7 +813,7 @@ Public Class DTGenericPicking5
             If Not IsNothing(ex.InnerException) Then
                 velvovoDoc.Res.Mensagem = velvovoDoc.Res.Mensagem & vbNewLine & ex.InnerException.Message
             End If
-            mSysLog.WriteEntry(mExtraParam01 & " DocumentoPosProcessar Erro " & velvovoDoc.Res.Mensagem, Logger.LogEntryType.Information, True)
+            mSysLog.WriteEntry(mExtraParam01 & " DocumentoPosProcessar Erro " & velvovoDoc.Res.Mensagem, Logger.LogEntryType.Error, True)
         End Try
         mSysLog.WriteEntry(mExtraParam01 & " DocumentoPosProcessar FIM ", Logger.LogEntryType.Information, mWriteDebug)
 
@@ -1264,7 +1264,7 @@ Public Class DTGenericPicking5
                         If cmLin.LinhaRelacionada <> 0 Then
                             ' se é relacionada, preciso de descobrir a nova linha relacionada
                             ' a partir do artigo da linha pai.
-                            Dim cpArt As String = velvovoDoc.Lines(cmLin.LinhaRelacionada).Artigo
+                            Dim cpArt As String = velvovoDoc.Lines(cmLin.LinhaRelacionada - 1).Artigo
                             ' A split child is relinked to the split line of the same article only
                             ' when that line was split earlier in this loop; otherwise it keeps
                             ' the parent number it had.

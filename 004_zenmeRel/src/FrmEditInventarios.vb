@@ -647,9 +647,9 @@ Public Class FrmEditInventarios
                     Me.Hide()
                 End If
             Else
-                ' An existing preparation only has its description changed; the empty third
-                ' argument is passed as it stands.
-                InvHelpDb.InventarioPrepHdrUpdate(mInvId, txtDescricao.Text, String.Empty)
+                ' An existing preparation only has its description changed; its close date is
+                ' passed back as stored, so a closed preparation stays closed.
+                InvHelpDb.InventarioPrepHdrUpdate(mInvId, txtDescricao.Text, If(IsDBNull(mDtActual.Rows(0)!DataFecho), String.Empty, CDate(mDtActual.Rows(0)!DataFecho).ToString("yyyy-MM-dd HH:mm:ss")))
                 Me.Hide()
             End If
 

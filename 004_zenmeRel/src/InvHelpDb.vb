@@ -1,6 +1,6 @@
 Imports System.Data.SqlClient
 
-Public Class InvHelpDb
+Partial Public Class InvHelpDb
     Public Shared Property ConnectionString As String
 
 #Region "Common Functions"
@@ -46,6 +46,48 @@ Public Class InvHelpDb
         Return oReturn
     End Function
 
+    ''' <summary>
+    ''' True when the table already has the column: an empty query still brings back every column.
+    ''' </summary>
+    Private Shared Function ColumnExists(ByVal tablename As String, ByVal columnname As String) As Boolean
+        Dim oDs As New DataTable
+
+        Using oCn As New SqlConnection(ConnectionString)
+            oCn.Open()
+            Using oDa As New SqlDataAdapter("SELECT * FROM [" & tablename & "] WHERE 1=0", oCn)
+                oDa.Fill(oDs)
+            End Using
+            oCn.Close()
+        End Using
+
+        Return oDs.Columns.Contains(columnname)
+    End Function
+    ''' <summary>
+    ''' Upgrade step: adds the column (definition in coldef) when the table lacks it; errors are
+    ''' swallowed like the Create subs do.
+    ''' </summary>
+    Private Shared Sub ColumnAdd(ByVal tablename As String, ByVal columnname As String, ByVal coldef As String)
+        Dim oSqlStr As String
+
+        oSqlStr = String.Empty
+        Try
+            If ColumnExists(tablename, columnname) Then
+                Exit Sub
+            End If
+            oSqlStr += "ALTER TABLE [dbo].[" & tablename & "] ADD [" & columnname & "] " & coldef & " " & vbCrLf
+
+            Using oCn As New SqlConnection(ConnectionString)
+                Using oCmd As New SqlCommand(oSqlStr)
+                    oCmd.Connection = oCn
+                    oCn.Open()
+                    oCmd.ExecuteNonQuery()
+                    oCn.Close()
+                End Using
+            End Using
+        Catch ex As Exception
+        End Try
+    End Sub
+
 #End Region
 
 #Region "InvPrepHdr"
@@ -54,7 +96,7 @@ Public Class InvHelpDb
         Dim oReturn As Boolean
 
         oReturn = False
-        oReturn = TableExists("velvovoPicking5_InventarioPrepHdr")
+        oReturn = TableExists("isiPicking5_InventarioPrepHdr")
         Return oReturn
     End Function
     Public Shared Sub InventarioPrepHdrCreate()
@@ -62,7 +104,7 @@ Public Class InvHelpDb
 
         oSqlStr = String.Empty
         Try
-            oSqlStr += "CREATE TABLE [dbo].[velvovoPicking5_InventarioPrepHdr]( " & vbCrLf
+            oSqlStr += "CREATE TABLE [dbo].[isiPicking5_InventarioPrepHdr]( " & vbCrLf
             oSqlStr += "	[Id] [int] IDENTITY(1,1) Not NULL, " & vbCrLf
             oSqlStr += "	[DataCriacao] [datetime] Not NULL, " & vbCrLf
             oSqlStr += "	[DataFecho] [datetime] NULL, " & vbCrLf
@@ -70,7 +112,7 @@ Public Class InvHelpDb
             oSqlStr += "	[Armazem] [nvarchar](6) Not NULL, " & vbCrLf
             oSqlStr += "	[Tipo] [int] Not NULL, " & vbCrLf
             oSqlStr += "	[Gama] nvarchar(MAX) Not NULL, " & vbCrLf
-            oSqlStr += " CONSTRAINT [PK_velvovoPicking5_InventarioPrepHdr] PRIMARY KEY CLUSTERED  " & vbCrLf
+            oSqlStr += " CONSTRAINT [PK_isiPicking5_InventarioPrepHdr] PRIMARY KEY CLUSTERED  " & vbCrLf
             oSqlStr += "( " & vbCrLf
             oSqlStr += "	[Id] ASC " & vbCrLf
             oSqlStr += ")WITH (PAD_INDEX = OFF, STATISTICS_NORECOMPUTE = OFF, IGNORE_DUP_KEY = OFF, ALLOW_ROW_LOCKS = ON, ALLOW_PAGE_LOCKS = ON) ON [PRIMARY] " & vbCrLf
@@ -94,7 +136,7 @@ Public Class InvHelpDb
 
         oSqlStr = String.Empty
         oSqlStr += "SELECT   Id, Descricao, Tipo, Armazem, DataCriacao, DataFecho, Gama " & vbCrLf
-        oSqlStr += "FROM   [velvovoPicking5_InventarioPrepHdr]  " & vbCrLf
+        oSqlStr += "FROM   [isiPicking5_InventarioPrepHdr]  " & vbCrLf
         oSqlStr += IIf(Where = "", "", ("WHERE " & Where)) & vbCrLf
         oSqlStr += IIf(Order = "", "", ("ORDER BY " & Order)) & vbCrLf
 
@@ -118,7 +160,7 @@ Public Class InvHelpDb
 
         oSqlStr = String.Empty
         oSqlStr += "SELECT   Id, Descricao AS Descrição, Armazem, DataCriacao AS Criação, DataFecho AS Fecho " & vbCrLf
-        oSqlStr += "FROM   [velvovoPicking5_InventarioPrepHdr]  " & vbCrLf
+        oSqlStr += "FROM   [isiPicking5_InventarioPrepHdr]  " & vbCrLf
         oSqlStr += IIf(Where = "", "", ("WHERE " & Where)) & vbCrLf
         oSqlStr += IIf(Order = "", "", ("ORDER BY " & Order)) & vbCrLf
 
@@ -141,7 +183,7 @@ Public Class InvHelpDb
 
         oSqlStr = String.Empty
         Try
-            oSqlStr += "INSERT INTO [dbo].[velvovoPicking5_InventarioPrepHdr]  " & vbCrLf
+            oSqlStr += "INSERT INTO [dbo].[isiPicking5_InventarioPrepHdr]  " & vbCrLf
             oSqlStr += "      ([DataCriacao]  " & vbCrLf
             oSqlStr += "      ,[DataFecho]  " & vbCrLf
             oSqlStr += "      ,[Descricao]  " & vbCrLf
@@ -178,7 +220,7 @@ Public Class InvHelpDb
 
         oSqlStr = String.Empty
         Try
-            oSqlStr += "UPDATE [velvovoPicking5_InventarioPrepHdr]  " & vbCrLf
+            oSqlStr += "UPDATE [isiPicking5_InventarioPrepHdr]  " & vbCrLf
             oSqlStr += "   SET [Descricao] = @descricao " & vbCrLf
             oSqlStr += "      ,[DataFecho]   = " & IIf(dtFecho = "", "NULL", "    CONVERT(DATETIME, @dtFecho, 102)  ") & " " & vbCrLf
             oSqlStr += " WHERE Id =" & Id & " " & vbCrLf
@@ -202,7 +244,7 @@ Public Class InvHelpDb
 
         oSqlStr = String.Empty
         Try
-            oSqlStr += "UPDATE [velvovoPicking5_InventarioPrepHdr]  " & vbCrLf
+            oSqlStr += "UPDATE [isiPicking5_InventarioPrepHdr]  " & vbCrLf
             oSqlStr += "   SET [DataFecho] = SYSDATETIME()  " & vbCrLf
             oSqlStr += " WHERE Id =" & Id & " " & vbCrLf
 
@@ -228,7 +270,7 @@ Public Class InvHelpDb
         Dim oReturn As Boolean
 
         oReturn = False
-        oReturn = TableExists("velvovoPicking5_InventarioPrepLns")
+        oReturn = TableExists("isiPicking5_InventarioPrepLns")
         Return oReturn
     End Function
     Public Shared Sub InventarioPrepLnsCreate()
@@ -236,7 +278,7 @@ Public Class InvHelpDb
 
         oSqlStr = String.Empty
         Try
-            oSqlStr += "CREATE TABLE [dbo].[velvovoPicking5_InventarioPrepLns]( " & vbCrLf
+            oSqlStr += "CREATE TABLE [dbo].[isiPicking5_InventarioPrepLns]( " & vbCrLf
             oSqlStr += "    [Id]                [Int] IDENTITY(1, 1) Not NULL, " & vbCrLf
             oSqlStr += "	   [Header_Id]         [Int] Not NULL, " & vbCrLf
             oSqlStr += "    [Artigo]            [nvarchar](15) NULL, " & vbCrLf
@@ -260,7 +302,7 @@ Public Class InvHelpDb
             oSqlStr += "    [IdNxtSobTpDoc]     [nvarchar](3) NULL, " & vbCrLf
             oSqlStr += "    [IdNxtSobNumDoc]    [Int] NULL, " & vbCrLf
             oSqlStr += "    [IdNxtSobSerie]     [Int] NULL, " & vbCrLf
-            oSqlStr += " Constraint [PK_velvovoPicking5_InventarioPrepLns] PRIMARY KEY CLUSTERED  " & vbCrLf
+            oSqlStr += " Constraint [PK_isiPicking5_InventarioPrepLns] PRIMARY KEY CLUSTERED  " & vbCrLf
             oSqlStr += "( " & vbCrLf
             oSqlStr += "	[Id] Asc " & vbCrLf
             oSqlStr += ")WITH (PAD_INDEX = OFF, STATISTICS_NORECOMPUTE = OFF, IGNORE_DUP_KEY = OFF, ALLOW_ROW_LOCKS = ON, ALLOW_PAGE_LOCKS = ON) ON [PRIMARY] " & vbCrLf
@@ -284,7 +326,7 @@ Public Class InvHelpDb
 
         oSqlStr = String.Empty
         oSqlStr += "SELECT   *, COALESCE(ArmExistencia,0)-COALESCE(Contagem,0) AS Diferenca " & vbCrLf
-        oSqlStr += "FROM   [velvovoPicking5_InventarioPrepLns]  " & vbCrLf
+        oSqlStr += "FROM   [isiPicking5_InventarioPrepLns]  " & vbCrLf
         oSqlStr += IIf(Where = "", "", ("WHERE " & Where)) & vbCrLf
         oSqlStr += IIf(Order = "", "", ("ORDER BY " & Order)) & vbCrLf
 
@@ -346,14 +388,14 @@ Public Class InvHelpDb
             oSqlStr += "DECLARE  @QUANTOS INTEGER  " & vbCrLf
             oSqlStr += "SELECT   @QUANTOS = COUNT(0)  " & vbCrLf
             oSqlStr += "FROM     #Temp AS T1  " & vbCrLf
-            oSqlStr += "		        INNER JOIN velvovoPicking5_InventarioPrepLns t2   " & vbCrLf
+            oSqlStr += "		        INNER JOIN isiPicking5_InventarioPrepLns t2   " & vbCrLf
             oSqlStr += "			        On t2.ARTIGO = t1.ARTIGO And T2.ARMAZEM = T1.ARMAZEM  " & vbCrLf
-            oSqlStr += "		        LEFT JOIN [velvovoPicking5_InventarioPrepHdr] As H  " & vbCrLf
+            oSqlStr += "		        LEFT JOIN [isiPicking5_InventarioPrepHdr] As H  " & vbCrLf
             oSqlStr += "			        On t2.Header_Id=H.Id  " & vbCrLf
             oSqlStr += "WHERE    H.DataFecho Is NULL  " & vbCrLf
             oSqlStr += "If (@QUANTOS=0)  " & vbCrLf
             oSqlStr += "	    BEGIN  " & vbCrLf
-            oSqlStr += "		    INSERT INTO [velvovoPicking5_InventarioPrepLns] (ARTIGO, ARMAZEM, LOTE, NUMSERIE,PrCustoMedio,ArmExistencia,Header_Id,ArmDataExist)  " & vbCrLf
+            oSqlStr += "		    INSERT INTO [isiPicking5_InventarioPrepLns] (ARTIGO, ARMAZEM, LOTE, NUMSERIE,PrCustoMedio,ArmExistencia,Header_Id,ArmDataExist)  " & vbCrLf
             oSqlStr += "		    SELECT   ARTIGO  " & vbCrLf
             oSqlStr += "				    ,ARMAZEM  " & vbCrLf
             oSqlStr += "				    ,CODELOTE  " & vbCrLf
@@ -372,9 +414,9 @@ Public Class InvHelpDb
             oSqlStr += "	    BEGIN  " & vbCrLf
             oSqlStr += "         SELECT   T1.ARTIGO, ART.NOME  " & vbCrLf
             oSqlStr += "         FROM     #Temp AS T1  " & vbCrLf
-            oSqlStr += "		                INNER JOIN velvovoPicking5_InventarioPrepLns t2   " & vbCrLf
+            oSqlStr += "		                INNER JOIN isiPicking5_InventarioPrepLns t2   " & vbCrLf
             oSqlStr += "			                On t2.ARTIGO = t1.ARTIGO And T2.ARMAZEM = T1.ARMAZEM  " & vbCrLf
-            oSqlStr += "		                LEFT JOIN [velvovoPicking5_InventarioPrepHdr] As H  " & vbCrLf
+            oSqlStr += "		                LEFT JOIN [isiPicking5_InventarioPrepHdr] As H  " & vbCrLf
             oSqlStr += "			                On t2.Header_Id=H.Id  " & vbCrLf
             oSqlStr += "                     Left OUTER JOIN [ARTIGOS] AS ART  " & vbCrLf
             oSqlStr += "                         On ART.CODIGO=T1.ARTIGO  " & vbCrLf
@@ -412,14 +454,14 @@ Public Class InvHelpDb
             oSqlStr += "DECLARE @CONTADOR INT      " & vbCrLf
             oSqlStr += ";" & vbCrLf
             oSqlStr += "SELECT	@CONTADOR = COUNT(0)  " & vbCrLf
-            oSqlStr += "FROM	    [velvovoPicking5_InventarioPrepLns]  " & vbCrLf
+            oSqlStr += "FROM	    [isiPicking5_InventarioPrepLns]  " & vbCrLf
             oSqlStr += "WHERE	[Header_Id]=" & hdr & " AND [Artigo]=@art AND COALESCE(Lote,'')=@lot AND COALESCE(NumSerie,'')=@nser  " & vbCrLf
             oSqlStr += ";" & vbCrLf
             oSqlStr += "SELECT @CONTADOR = COALESCE(@CONTADOR,0)  " & vbCrLf
             oSqlStr += ";" & vbCrLf
             oSqlStr += "IF(@CONTADOR=0)   " & vbCrLf
             oSqlStr += "	BEGIN  " & vbCrLf
-            oSqlStr += "INSERT INTO [dbo].[velvovoPicking5_InventarioPrepLns]  " & vbCrLf
+            oSqlStr += "INSERT INTO [dbo].[isiPicking5_InventarioPrepLns]  " & vbCrLf
             oSqlStr += "           ([Header_Id]  " & vbCrLf
             oSqlStr += "           ,[Artigo]  " & vbCrLf
             oSqlStr += "           ,[Lote]  " & vbCrLf
@@ -469,7 +511,7 @@ Public Class InvHelpDb
             oSqlStr += "	END  " & vbCrLf
             oSqlStr += "ELSE  " & vbCrLf
             oSqlStr += "	BEGIN  " & vbCrLf
-            oSqlStr += "		UPDATE	[velvovoPicking5_InventarioPrepLns]  " & vbCrLf
+            oSqlStr += "		UPDATE	[isiPicking5_InventarioPrepLns]  " & vbCrLf
             oSqlStr += "		SET		[Contagem] = COALESCE([Contagem],0) + " & conta.ToString.Replace(",", ".") & " , [DataContagem] = @contadt  " & vbCrLf
             oSqlStr += "		WHERE	[Header_Id]=" & hdr & " AND [Artigo]=@art AND COALESCE(Lote,'')=@lot AND COALESCE(NumSerie,'')=@nser  " & vbCrLf
             oSqlStr += "	END  " & vbCrLf
@@ -495,24 +537,28 @@ Public Class InvHelpDb
         End Try
     End Sub
     Public Shared Sub InventarioPrepLnsAlteraGeracao(linhaPrepId As Integer,
-                                                 IdNxtInvTpDoc As String, IdNxtInvSerie As Integer, IdNxtInvNumDoc As Integer,
-                                                 IdNxtQueTpDoc As String, IdNxtQueNumDoc As Integer, IdNxtQueSerie As Integer,
-                                                 IdNxtSobTpDoc As String, IdNxtSobNumDoc As Integer, IdNxtSobSerie As Integer)
+                                                 IdNxtInvTpDoc As String, IdNxtInvSerie As String, IdNxtInvNumDoc As Integer,
+                                                 IdNxtQueTpDoc As String, IdNxtQueNumDoc As Integer, IdNxtQueSerie As String,
+                                                 IdNxtSobTpDoc As String, IdNxtSobNumDoc As Integer, IdNxtSobSerie As String,
+                                                 QuantContagemDoc As Double, FlagGeracao As Integer, CriadoPorInvnt As String)
         Dim oSqlStr As String
 
         oSqlStr = String.Empty
         Try
-            oSqlStr += "UPDATE [velvovoPicking5_InventarioPrepLns] " & vbCrLf
+            oSqlStr += "UPDATE [isiPicking5_InventarioPrepLns] " & vbCrLf
             oSqlStr += "   SET [DataGeracao] = SYSDATETIME() " & vbCrLf
             oSqlStr += "      ,[IdNxtInvTpDoc] = " & IIf(IdNxtInvTpDoc = "", "NULL", "@IdNxtInvTpDoc") & "  " & vbCrLf
-            oSqlStr += "      ,[IdNxtInvSerie] = " & IIf(IdNxtInvSerie = -1, "NULL", IdNxtInvSerie) & "  " & vbCrLf
+            oSqlStr += "      ,[IdNxtInvSerie] = " & IIf(IdNxtInvSerie = "", "NULL", "@IdNxtInvSerie") & "  " & vbCrLf
             oSqlStr += "      ,[IdNxtInvNumDoc] = " & IIf(IdNxtInvNumDoc = -1, "NULL", IdNxtInvNumDoc) & "  " & vbCrLf
             oSqlStr += "      ,[IdNxtQueTpDoc] = " & IIf(IdNxtQueTpDoc = "", "NULL", "@IdNxtQueTpDoc") & "  " & vbCrLf
             oSqlStr += "      ,[IdNxtQueNumDoc] = " & IIf(IdNxtQueNumDoc = -1, "NULL", IdNxtQueNumDoc) & "  " & vbCrLf
-            oSqlStr += "      ,[IdNxtQueSerie] = " & IIf(IdNxtQueSerie = -1, "NULL", IdNxtQueSerie) & "  " & vbCrLf
+            oSqlStr += "      ,[IdNxtQueSerie] = " & IIf(IdNxtQueSerie = "", "NULL", "@IdNxtQueSerie") & "  " & vbCrLf
             oSqlStr += "      ,[IdNxtSobTpDoc] = " & IIf(IdNxtSobTpDoc = "", "NULL", "@IdNxtSobTpDoc") & "  " & vbCrLf
             oSqlStr += "      ,[IdNxtSobNumDoc] = " & IIf(IdNxtSobNumDoc = -1, "NULL", IdNxtSobNumDoc) & " " & vbCrLf
-            oSqlStr += "      ,[IdNxtSobSerie] = " & IIf(IdNxtSobSerie = -1, "NULL", IdNxtSobSerie) & "  " & vbCrLf
+            oSqlStr += "      ,[IdNxtSobSerie] = " & IIf(IdNxtSobSerie = "", "NULL", "@IdNxtSobSerie") & "  " & vbCrLf
+            oSqlStr += "      ,[QuantContagemDoc] = @QuantContagemDoc  " & vbCrLf
+            oSqlStr += "      ,[FlagGeracao] = @FlagGeracao  " & vbCrLf
+            oSqlStr += "      ,[CriadoPorInvnt] = @CriadoPorInvnt  " & vbCrLf
             oSqlStr += " WHERE Id=" & linhaPrepId & " " & vbCrLf
 
             Using oCn As New SqlConnection(ConnectionString)
@@ -521,6 +567,12 @@ Public Class InvHelpDb
                     oCmd.Parameters.AddWithValue("@IdNxtInvTpDoc", If(IdNxtInvTpDoc, String.Empty))
                     oCmd.Parameters.AddWithValue("@IdNxtQueTpDoc", If(IdNxtQueTpDoc, String.Empty))
                     oCmd.Parameters.AddWithValue("@IdNxtSobTpDoc", If(IdNxtSobTpDoc, String.Empty))
+                    oCmd.Parameters.AddWithValue("@IdNxtInvSerie", If(IdNxtInvSerie, String.Empty))
+                    oCmd.Parameters.AddWithValue("@IdNxtQueSerie", If(IdNxtQueSerie, String.Empty))
+                    oCmd.Parameters.AddWithValue("@IdNxtSobSerie", If(IdNxtSobSerie, String.Empty))
+                    oCmd.Parameters.AddWithValue("@QuantContagemDoc", QuantContagemDoc)
+                    oCmd.Parameters.AddWithValue("@FlagGeracao", FlagGeracao)
+                    oCmd.Parameters.AddWithValue("@CriadoPorInvnt", If(CriadoPorInvnt, String.Empty))
                     oCn.Open()
                     oCmd.ExecuteNonQuery()
                     oCn.Close()
@@ -535,7 +587,7 @@ Public Class InvHelpDb
 
         oSqlStr = String.Empty
         Try
-            oSqlStr += "UPDATE   [velvovoPicking5_InventarioPrepLns]  " & vbCrLf
+            oSqlStr += "UPDATE   [isiPicking5_InventarioPrepLns]  " & vbCrLf
             oSqlStr += "   SET   [PrCustoMedio] = CONVERT(FLOAT, @PrCustoMedio)  " & vbCrLf
             oSqlStr += " WHERE	(Header_Id = " & Header_Id & ")   " & vbCrLf
             oSqlStr += "		    AND (Artigo = @Artigo)   " & vbCrLf
@@ -563,6 +615,48 @@ Public Class InvHelpDb
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Version 002 of the lines: the ERP stock at generation, written by InventarioPrepLnsAlteraGeracao.
+    ''' </summary>
+    Public Shared Sub InventarioPrepLnsSetToVersao_002()
+        ColumnAdd("isiPicking5_InventarioPrepLns", "QuantContagemDoc", "[money] NULL")
+    End Sub
+    ''' <summary>
+    ''' Version 004 of the lines: generation flag and who created the line, written by InventarioPrepLnsAlteraGeracao.
+    ''' </summary>
+    Public Shared Sub InventarioPrepLnsSetToVersao_004()
+        ColumnAdd("isiPicking5_InventarioPrepLns", "FlagGeracao", "[int] NULL")
+        ColumnAdd("isiPicking5_InventarioPrepLns", "CriadoPorInvnt", "[nvarchar](50) NULL")
+    End Sub
+    ''' <summary>
+    ''' True when no line of the preparation is still waiting for generation (DataGeracao NULL).
+    ''' </summary>
+    Public Shared Function InventarioPrepLnsTodosGerados(ByVal headerId As Integer) As Boolean
+        Dim oSqlStr As String
+        Dim oPorGerar As Integer = 0
+
+        oSqlStr = String.Empty
+        oSqlStr += "SELECT   COUNT(0) " & vbCrLf
+        oSqlStr += "FROM   [isiPicking5_InventarioPrepLns]  " & vbCrLf
+        oSqlStr += "WHERE  [Header_Id]=@HeaderId AND [DataGeracao] IS NULL " & vbCrLf
+
+        Try
+            Using oCn As New SqlConnection(ConnectionString)
+                Using oCmd As New SqlCommand(oSqlStr)
+                    oCmd.Connection = oCn
+                    oCmd.Parameters.AddWithValue("@HeaderId", headerId)
+                    oCn.Open()
+                    oPorGerar = oCmd.ExecuteScalar
+                    oCn.Close()
+                End Using
+            End Using
+        Catch ex As Exception
+            Throw ex
+        End Try
+
+        Return (oPorGerar = 0)
+    End Function
+
 #End Region
 
 #Region "InvPar"
@@ -571,7 +665,7 @@ Public Class InvHelpDb
         Dim oReturn As Boolean
 
         oReturn = False
-        oReturn = TableExists("velvovoPicking5_InventarioParam")
+        oReturn = TableExists("isiPicking5_InventarioParam")
         Return oReturn
     End Function
     Public Shared Sub InventarioParamCreate()
@@ -579,7 +673,7 @@ Public Class InvHelpDb
 
         oSqlStr = String.Empty
         Try
-            oSqlStr += "CREATE TABLE [dbo].[velvovoPicking5_InventarioParam]( " & vbCrLf
+            oSqlStr += "CREATE TABLE [dbo].[isiPicking5_InventarioParam]( " & vbCrLf
             oSqlStr += "    [Id]                     [Int] IDENTITY(1, 1) Not NULL, " & vbCrLf
             oSqlStr += "    [InventarioIniTpDoc]     [nvarchar](3) NULL, " & vbCrLf
             oSqlStr += "    [InventarioIniSerie]     [smallint] NULL,    " & vbCrLf
@@ -595,7 +689,7 @@ Public Class InvHelpDb
             oSqlStr += "    [QuebraSector]           [nvarchar](3) NULL, " & vbCrLf
             oSqlStr += "    [MaxLinInventario]       [smallint] NULL,    " & vbCrLf
             oSqlStr += "    [ValorizacaoAcerto]      [smallint] NULL,    " & vbCrLf
-            oSqlStr += " Constraint [PK_velvovoPicking5_InventarioParam] PRIMARY KEY CLUSTERED  " & vbCrLf
+            oSqlStr += " Constraint [PK_isiPicking5_InventarioParam] PRIMARY KEY CLUSTERED  " & vbCrLf
             oSqlStr += "( " & vbCrLf
             oSqlStr += "	[Id] Asc " & vbCrLf
             oSqlStr += ")WITH (PAD_INDEX = OFF, STATISTICS_NORECOMPUTE = OFF, IGNORE_DUP_KEY = OFF, ALLOW_ROW_LOCKS = ON, ALLOW_PAGE_LOCKS = ON) ON [PRIMARY] " & vbCrLf
@@ -619,7 +713,7 @@ Public Class InvHelpDb
 
         oSqlStr = String.Empty
         oSqlStr += "SELECT   * " & vbCrLf
-        oSqlStr += "FROM   [velvovoPicking5_InventarioParam]  " & vbCrLf
+        oSqlStr += "FROM   [isiPicking5_InventarioParam]  " & vbCrLf
         oSqlStr += IIf(Where = "", "", ("WHERE " & Where)) & vbCrLf
         oSqlStr += IIf(Order = "", "", ("ORDER BY " & Order)) & vbCrLf
 
@@ -639,7 +733,7 @@ Public Class InvHelpDb
     End Function
     Public Shared Sub InventarioParamSave(IIniTpDoc As String, IIniSerie As Integer, IIniSector As String, ITpDoc As String, ISerie As Integer, ISector As String,
                                           STpDoc As String, SSerie As Integer, SSector As String, QTpDoc As String, QSerie As Integer, QSector As String,
-                                          MxLn As Integer, IVal As Integer)
+                                          MxLn As Integer, IVal As Integer, GeraSim As Integer, GeraDif As Integer)
         Dim oRow As DataRow
         Dim oSqlStr As String
 
@@ -649,7 +743,7 @@ Public Class InvHelpDb
             Dim oDs As DataTable = InventarioParamGenericQuery("", "")
             If oDs.Rows.Count > 0 Then
                 oRow = oDs.Rows(0)
-                oSqlStr += "UPDATE [velvovoPicking5_InventarioParam]  " & vbCrLf
+                oSqlStr += "UPDATE [isiPicking5_InventarioParam]  " & vbCrLf
                 oSqlStr += "  SET [InventarioIniTpDoc] = @IIniTpDoc  " & vbCrLf
                 oSqlStr += "     ,[InventarioIniSerie] = " & IIniSerie & "  " & vbCrLf
                 oSqlStr += "     ,[InventarioIniSector] = @IIniSector  " & vbCrLf
@@ -664,9 +758,11 @@ Public Class InvHelpDb
                 oSqlStr += "     ,[QuebraSector] = @QSector   " & vbCrLf
                 oSqlStr += "     ,[MaxLinInventario] =" & MxLn & " " & vbCrLf
                 oSqlStr += "     ,[ValorizacaoAcerto] =" & IVal & " " & vbCrLf
+                oSqlStr += "     ,[GeraSimetricos] = @GeraSimetricos " & vbCrLf
+                oSqlStr += "     ,[GeraPelaDiferenca] = @GeraPelaDiferenca " & vbCrLf
                 oSqlStr += "WHERE Id=" & oRow("Id").ToString & " " & vbCrLf
             Else
-                oSqlStr += " INSERT INTO [velvovoPicking5_InventarioParam]  " & vbCrLf
+                oSqlStr += " INSERT INTO [isiPicking5_InventarioParam]  " & vbCrLf
                 oSqlStr += "      ([InventarioIniTpDoc] " & vbCrLf
                 oSqlStr += "      ,[InventarioIniSerie] " & vbCrLf
                 oSqlStr += "      ,[InventarioIniSector] " & vbCrLf
@@ -680,7 +776,9 @@ Public Class InvHelpDb
                 oSqlStr += "      ,[QuebraSerie] " & vbCrLf
                 oSqlStr += "      ,[QuebraSector] " & vbCrLf
                 oSqlStr += "      ,[MaxLinInventario] " & vbCrLf
-                oSqlStr += "      ,[ValorizacaoAcerto]) " & vbCrLf
+                oSqlStr += "      ,[ValorizacaoAcerto] " & vbCrLf
+                oSqlStr += "      ,[GeraSimetricos] " & vbCrLf
+                oSqlStr += "      ,[GeraPelaDiferenca]) " & vbCrLf
                 oSqlStr += "VALUES " & vbCrLf
                 oSqlStr += "      (@IIniTpDoc " & vbCrLf
                 oSqlStr += "      ," & IIniSerie & " " & vbCrLf
@@ -695,7 +793,9 @@ Public Class InvHelpDb
                 oSqlStr += "      ," & QSerie & " " & vbCrLf
                 oSqlStr += "      ,@QSector " & vbCrLf
                 oSqlStr += "      ," & MxLn & " " & vbCrLf
-                oSqlStr += "      ," & IVal & ") " & vbCrLf
+                oSqlStr += "      ," & IVal & " " & vbCrLf
+                oSqlStr += "      ,@GeraSimetricos " & vbCrLf
+                oSqlStr += "      ,@GeraPelaDiferenca) " & vbCrLf
             End If
 
             Using oCn As New SqlConnection(ConnectionString)
@@ -709,6 +809,8 @@ Public Class InvHelpDb
                     oCmd.Parameters.AddWithValue("@SSector", If(SSector, String.Empty))
                     oCmd.Parameters.AddWithValue("@QTpDoc", If(QTpDoc, String.Empty))
                     oCmd.Parameters.AddWithValue("@QSector", If(QSector, String.Empty))
+                    oCmd.Parameters.AddWithValue("@GeraSimetricos", GeraSim)
+                    oCmd.Parameters.AddWithValue("@GeraPelaDiferenca", GeraDif)
                     oCn.Open()
                     oCmd.ExecuteNonQuery()
                     oCn.Close()
@@ -716,6 +818,43 @@ Public Class InvHelpDb
             End Using
         Catch ex As Exception
             Throw ex
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Version 002 of the parameters: GeraSimetricos (1 = movements for every article counted).
+    ''' </summary>
+    Public Shared Sub InventarioParamSetToVersao_002()
+        ColumnAdd("isiPicking5_InventarioParam", "GeraSimetricos", "[smallint] NOT NULL DEFAULT (1)")
+    End Sub
+    ''' <summary>
+    ''' Version 003 of the parameters: GeraPelaDiferenca (1 = adjustment by difference, 0 = zero and set).
+    ''' </summary>
+    Public Shared Sub InventarioParamSetToVersao_003()
+        ColumnAdd("isiPicking5_InventarioParam", "GeraPelaDiferenca", "[smallint] NOT NULL DEFAULT (0)")
+    End Sub
+    ''' <summary>
+    ''' Version 004 of the parameters: rows left with no value in the two options (a table made by an
+    ''' older script) get the defaults, since the generation reads them as numbers.
+    ''' </summary>
+    Public Shared Sub InventarioParamSetToVersao_004()
+        Dim oSqlStr As String
+
+        oSqlStr = String.Empty
+        Try
+            oSqlStr += "UPDATE [isiPicking5_InventarioParam] SET [GeraSimetricos] = 1 WHERE [GeraSimetricos] IS NULL " & vbCrLf
+            oSqlStr += "; " & vbCrLf
+            oSqlStr += "UPDATE [isiPicking5_InventarioParam] SET [GeraPelaDiferenca] = 0 WHERE [GeraPelaDiferenca] IS NULL " & vbCrLf
+
+            Using oCn As New SqlConnection(ConnectionString)
+                Using oCmd As New SqlCommand(oSqlStr)
+                    oCmd.Connection = oCn
+                    oCn.Open()
+                    oCmd.ExecuteNonQuery()
+                    oCn.Close()
+                End Using
+            End Using
+        Catch ex As Exception
         End Try
     End Sub
 
@@ -729,9 +868,9 @@ Public Class InvHelpDb
 
         oSqlStr = String.Empty
         Try
-            oSqlStr += "DELETE FROM [velvovoPicking5_InventarioPrepHdr] WHERE Id=" & headerid & " " & vbCrLf
+            oSqlStr += "DELETE FROM [isiPicking5_InventarioPrepHdr] WHERE Id=" & headerid & " " & vbCrLf
             oSqlStr += "; " & vbCrLf
-            oSqlStr += "DELETE FROM [velvovoPicking5_InventarioPrepLns] WHERE Header_Id=" & headerid & " " & vbCrLf
+            oSqlStr += "DELETE FROM [isiPicking5_InventarioPrepLns] WHERE Header_Id=" & headerid & " " & vbCrLf
 
 
             Using oCn As New SqlConnection(ConnectionString)
@@ -760,7 +899,7 @@ Public Class InvHelpDb
 
         oSqlStr = String.Empty
         oSqlStr += "SELECT   * " & vbCrLf
-        oSqlStr += "FROM   [velvovoPicking5_DocCab]  " & vbCrLf
+        oSqlStr += "FROM   [isiPicking5_DocCab]  " & vbCrLf
         oSqlStr += IIf(Where = "", "", ("WHERE " & Where)) & vbCrLf
         oSqlStr += IIf(Order = "", "", ("ORDER BY " & Order)) & vbCrLf
 
@@ -820,10 +959,10 @@ Public Class InvHelpDb
         oSqlStr += "	        ,LN.[Qtd_Nec]  " & vbCrLf
         oSqlStr += "         ,COALESCE(Qtd_Nec,0)-COALESCE(Qtd_Pic,0) AS Diferenca   " & vbCrLf
         oSqlStr += "         ,AZ.EXISTENC AS ExActual   " & vbCrLf
-        oSqlStr += "FROM     [velvovoPicking5_DocLin] As LN   " & vbCrLf
-        oSqlStr += "             LEFT OUTER JOIN [velvovoPicking5_DocCab] AS CB  " & vbCrLf
+        oSqlStr += "FROM     [isiPicking5_DocLin] As LN   " & vbCrLf
+        oSqlStr += "             LEFT OUTER JOIN [isiPicking5_DocCab] AS CB  " & vbCrLf
         oSqlStr += "                 ON CB.Pic_Id= LN.Pic_Id  " & vbCrLf
-        oSqlStr += "			    LEFT OUTER JOIN [velvovoPicking5_DocLotesSerie] AS LS  " & vbCrLf
+        oSqlStr += "			    LEFT OUTER JOIN [isiPicking5_DocLotesSerie] AS LS  " & vbCrLf
         oSqlStr += "                 ON LS.Pic_Id=LN.Pic_Id AND LS.Linha_Id=LN.Linha_Id  " & vbCrLf
         oSqlStr += "			    LEFT OUTER JOIN [ARTIGOS] AS AR  " & vbCrLf
         oSqlStr += "                 ON AR.CODIGO = LN.Artigo  " & vbCrLf
@@ -859,14 +998,14 @@ Public Class InvHelpDb
         oSqlStr += "      ,[Gama]  " & vbCrLf
         oSqlStr += "      ,1 AS ENABLE  " & vbCrLf
         oSqlStr += "      ,'' AS RELACAO  " & vbCrLf
-        oSqlStr += "FROM [velvovoPicking5_InventarioPrepHdr]  " & vbCrLf
+        oSqlStr += "FROM [isiPicking5_InventarioPrepHdr]  " & vbCrLf
         oSqlStr += "WHERE DataFecho Is NULL  " & vbCrLf
         oSqlStr += "UNION  " & vbCrLf
         oSqlStr += "SELECT Preparacao_Id	AS Id  " & vbCrLf
         oSqlStr += "      ,[DataHora]		AS DataCriacao  " & vbCrLf
         oSqlStr += "	  ,NULL				AS DataFecho  " & vbCrLf
         oSqlStr += "	  ,[Observacoes]			AS Descricao  " & vbCrLf
-        oSqlStr += "	  ,(SELECT TOP (1) [Armazem]  FROM [velvovoPicking5_DocLin]  WHERE ([Pic_Id]=velvovoPicking5_DocCab.Pic_Id)) AS Armazem  " & vbCrLf
+        oSqlStr += "	  ,(SELECT TOP (1) [Armazem]  FROM [isiPicking5_DocLin]  WHERE ([Pic_Id]=isiPicking5_DocCab.Pic_Id)) AS Armazem  " & vbCrLf
         oSqlStr += "	  ,CASE  " & vbCrLf
         oSqlStr += "			WHEN TpMov='A' THEN 1  " & vbCrLf
         oSqlStr += "			WHEN TpMov='I' THEN 0  " & vbCrLf
@@ -875,7 +1014,7 @@ Public Class InvHelpDb
         oSqlStr += "	  ,''				AS GAMA  " & vbCrLf
         oSqlStr += "      ,Importar   AS ENABLE  " & vbCrLf
         oSqlStr += "      ,Pic_Id AS RELACAO  " & vbCrLf
-        oSqlStr += " FROM [velvovoPicking5_DocCab]  " & vbCrLf
+        oSqlStr += " FROM [isiPicking5_DocCab]  " & vbCrLf
         oSqlStr += " WHERE	(TpMov in ('A','I') AND Preparacao_Id=-1) AND  ( (Estado=0) OR (Estado=-1 AND Importar=0) )  " & vbCrLf
         oSqlStr += " ORDER BY DataCriacao DESC  " & vbCrLf
 
@@ -899,7 +1038,7 @@ Public Class InvHelpDb
 
         oSqlStr = String.Empty
         Try
-            oSqlStr += "UPDATE [velvovoPicking5_DocCab] SET [Estado] = 1, [Preparacao_Id] =" & InventarioId & " WHERE [Pic_Id] =@ContagemId " & vbCrLf
+            oSqlStr += "UPDATE [isiPicking5_DocCab] SET [Estado] = 1, [Preparacao_Id] =" & InventarioId & " WHERE [Pic_Id] =@ContagemId " & vbCrLf
 
             Using oCn As New SqlConnection(ConnectionString)
                 Using oCmd As New SqlCommand(oSqlStr)
@@ -919,7 +1058,7 @@ Public Class InvHelpDb
 
         oSqlStr = String.Empty
         Try
-            oSqlStr += "UPDATE [velvovoPicking5_DocLin] SET [Qtd_Pic] = CONVERT(FLOAT, @Contagem)  WHERE Linha_Id=" & Linha_Id & "" & vbCrLf
+            oSqlStr += "UPDATE [isiPicking5_DocLin] SET [Qtd_Pic] = CONVERT(FLOAT, @Contagem)  WHERE Linha_Id=" & Linha_Id & "" & vbCrLf
 
             Using oCn As New SqlConnection(ConnectionString)
                 Using oCmd As New SqlCommand(oSqlStr)
@@ -998,6 +1137,300 @@ Public Class InvHelpDb
 
 #End Region
 
+#Region "InvContManuais"
+
+    Public Shared Function InventarioContManuaisExists() As Boolean
+        Dim oReturn As Boolean
+
+        oReturn = False
+        oReturn = TableExists("isiPicking5_InventarioContManuais")
+        Return oReturn
+    End Function
+    ''' <summary>
+    ''' Manual counts, one row per counted line; the count header (IdContagem, Origem, Armazem, DataHora,
+    ''' Estado, Descricao) is repeated on each of its lines.
+    ''' </summary>
+    Public Shared Sub InventarioContManuaisCreate()
+        Dim oSqlStr As String
+
+        oSqlStr = String.Empty
+        Try
+            oSqlStr += "CREATE TABLE [dbo].[isiPicking5_InventarioContManuais]( " & vbCrLf
+            oSqlStr += "    [Id]                [Int] IDENTITY(1, 1) Not NULL, " & vbCrLf
+            oSqlStr += "    [IdContagem]        [Int] Not NULL, " & vbCrLf
+            oSqlStr += "    [Origem]            [nvarchar](20) NULL, " & vbCrLf
+            oSqlStr += "    [Armazem]           [nvarchar](6) NULL, " & vbCrLf
+            oSqlStr += "    [DataHora]          [DateTime] NULL, " & vbCrLf
+            oSqlStr += "    [Estado]            [Int] NULL, " & vbCrLf
+            oSqlStr += "    [Descricao]         [nvarchar](100) NULL, " & vbCrLf
+            oSqlStr += "    [Artigo]            [nvarchar](15) NULL, " & vbCrLf
+            oSqlStr += "    [Lote]              [nvarchar](16) NULL, " & vbCrLf
+            oSqlStr += "    [Contagem]          [money] NULL, " & vbCrLf
+            oSqlStr += "    [Unidade]           [nvarchar](5) NULL, " & vbCrLf
+            oSqlStr += "    [DataHoraLinha]     [DateTime] NULL, " & vbCrLf
+            oSqlStr += "    [Existencia]        [money] NULL, " & vbCrLf
+            oSqlStr += "    [EmExpedicao]       [money] NULL, " & vbCrLf
+            oSqlStr += "    [ContagemFinal]     [money] NULL, " & vbCrLf
+            oSqlStr += " Constraint [PK_isiPicking5_InventarioContManuais] PRIMARY KEY CLUSTERED  " & vbCrLf
+            oSqlStr += "( " & vbCrLf
+            oSqlStr += "	[Id] Asc " & vbCrLf
+            oSqlStr += ")WITH (PAD_INDEX = OFF, STATISTICS_NORECOMPUTE = OFF, IGNORE_DUP_KEY = OFF, ALLOW_ROW_LOCKS = ON, ALLOW_PAGE_LOCKS = ON) ON [PRIMARY] " & vbCrLf
+            oSqlStr += ") ON [PRIMARY] " & vbCrLf
+
+            Using oCn As New SqlConnection(ConnectionString)
+                Using oCmd As New SqlCommand(oSqlStr)
+                    oCmd.Connection = oCn
+                    oCn.Open()
+                    oCmd.ExecuteNonQuery()
+                    oCn.Close()
+                End Using
+            End Using
+        Catch ex As Exception
+        End Try
+
+    End Sub
+    ''' <summary>
+    ''' One row whose LastIdContagem is the highest manual count id (NULL while there is none).
+    ''' </summary>
+    Public Shared Function InventarioContManuaisLastIdGet() As DataTable
+        Dim oDs As New DataTable
+        Dim oSqlStr As String
+
+        oSqlStr = String.Empty
+        oSqlStr += "SELECT   MAX([IdContagem]) AS LastIdContagem " & vbCrLf
+        oSqlStr += "FROM   [isiPicking5_InventarioContManuais]  " & vbCrLf
+
+        Try
+            Using oCn As New SqlConnection(ConnectionString)
+                oCn.Open()
+                Using oDa As New SqlDataAdapter(oSqlStr, oCn)
+                    oDa.Fill(oDs)
+                End Using
+                oCn.Close()
+            End Using
+        Catch ex As Exception
+            Throw ex
+        End Try
+
+        Return oDs
+    End Function
+    Public Shared Sub InventarioContManuaisAddLine(IdContagem As Integer, Origem As String, Armazem As String, DataHora As Date, Estado As Integer, Descricao As String,
+                                                   Artigo As String, Lote As String, Contagem As Double, Unidade As String, DataHoraLinha As Date,
+                                                   Existencia As Double, EmExpedicao As Double, ContagemFinal As Double, ByRef NewId As Long)
+        Dim oSqlStr As String
+
+        oSqlStr = String.Empty
+        Try
+            oSqlStr += "INSERT INTO [dbo].[isiPicking5_InventarioContManuais]  " & vbCrLf
+            oSqlStr += "      ([IdContagem], [Origem], [Armazem], [DataHora], [Estado], [Descricao], [Artigo], [Lote]  " & vbCrLf
+            oSqlStr += "      ,[Contagem], [Unidade], [DataHoraLinha], [Existencia], [EmExpedicao], [ContagemFinal])  " & vbCrLf
+            oSqlStr += "VALUES  " & vbCrLf
+            oSqlStr += "      (@IdContagem, @Origem, @Armazem, @DataHora, @Estado, @Descricao, @Artigo, @Lote  " & vbCrLf
+            oSqlStr += "      ,@Contagem, @Unidade, @DataHoraLinha, @Existencia, @EmExpedicao, @ContagemFinal)  " & vbCrLf
+            oSqlStr += "; SELECT SCOPE_IDENTITY()"
+
+            Using oCn As New SqlConnection(ConnectionString)
+                Using oCmd As New SqlCommand(oSqlStr)
+                    oCmd.Connection = oCn
+                    oCmd.Parameters.AddWithValue("@IdContagem", IdContagem)
+                    oCmd.Parameters.AddWithValue("@Origem", If(Origem, String.Empty))
+                    oCmd.Parameters.AddWithValue("@Armazem", If(Armazem, String.Empty))
+                    oCmd.Parameters.AddWithValue("@DataHora", DataHora)
+                    oCmd.Parameters.AddWithValue("@Estado", Estado)
+                    oCmd.Parameters.AddWithValue("@Descricao", If(Descricao, String.Empty))
+                    oCmd.Parameters.AddWithValue("@Artigo", If(Artigo, String.Empty))
+                    oCmd.Parameters.AddWithValue("@Lote", If(Lote, String.Empty))
+                    oCmd.Parameters.AddWithValue("@Contagem", Contagem)
+                    oCmd.Parameters.AddWithValue("@Unidade", If(Unidade, String.Empty))
+                    oCmd.Parameters.AddWithValue("@DataHoraLinha", DataHoraLinha)
+                    oCmd.Parameters.AddWithValue("@Existencia", Existencia)
+                    oCmd.Parameters.AddWithValue("@EmExpedicao", EmExpedicao)
+                    oCmd.Parameters.AddWithValue("@ContagemFinal", ContagemFinal)
+                    oCn.Open()
+                    NewId = oCmd.ExecuteScalar
+                    oCn.Close()
+                End Using
+            End Using
+        Catch ex As Exception
+            Throw ex
+        End Try
+    End Sub
+    Public Shared Function InventarioContManuaisIntegracaoExists() As Boolean
+        Dim oReturn As Boolean
+
+        oReturn = False
+        oReturn = TableExists("isiPicking5_InventarioContManuaisIntegracao")
+        Return oReturn
+    End Function
+    ''' <summary>
+    ''' Which manual count (IdContagem) went into which preparation, and when.
+    ''' </summary>
+    Public Shared Sub InventarioContManuaisIntegracaoCreate()
+        Dim oSqlStr As String
+
+        oSqlStr = String.Empty
+        Try
+            oSqlStr += "CREATE TABLE [dbo].[isiPicking5_InventarioContManuaisIntegracao]( " & vbCrLf
+            oSqlStr += "    [Id]                [Int] IDENTITY(1, 1) Not NULL, " & vbCrLf
+            oSqlStr += "    [IdContagem]        [Int] Not NULL, " & vbCrLf
+            oSqlStr += "    [Preparacao_Id]     [Int] NULL, " & vbCrLf
+            oSqlStr += "    [DataIntegracao]    [DateTime] NULL, " & vbCrLf
+            oSqlStr += " Constraint [PK_isiPicking5_InventarioContManuaisIntegracao] PRIMARY KEY CLUSTERED  " & vbCrLf
+            oSqlStr += "( " & vbCrLf
+            oSqlStr += "	[Id] Asc " & vbCrLf
+            oSqlStr += ")WITH (PAD_INDEX = OFF, STATISTICS_NORECOMPUTE = OFF, IGNORE_DUP_KEY = OFF, ALLOW_ROW_LOCKS = ON, ALLOW_PAGE_LOCKS = ON) ON [PRIMARY] " & vbCrLf
+            oSqlStr += ") ON [PRIMARY] " & vbCrLf
+
+            Using oCn As New SqlConnection(ConnectionString)
+                Using oCmd As New SqlCommand(oSqlStr)
+                    oCmd.Connection = oCn
+                    oCn.Open()
+                    oCmd.ExecuteNonQuery()
+                    oCn.Close()
+                End Using
+            End Using
+        Catch ex As Exception
+        End Try
+
+    End Sub
+
+#End Region
+
+#Region "InvContObservacoes"
+
+    Public Shared Function InventarioContObservacoesExists() As Boolean
+        Dim oReturn As Boolean
+
+        oReturn = False
+        oReturn = TableExists("isiPicking5_InventarioContObservacoes")
+        Return oReturn
+    End Function
+    ''' <summary>
+    ''' Notes on count lines: Origem says which kind of count the line belongs to, LinhaId its line.
+    ''' </summary>
+    Public Shared Sub InventarioContObservacoesCreate()
+        Dim oSqlStr As String
+
+        oSqlStr = String.Empty
+        Try
+            oSqlStr += "CREATE TABLE [dbo].[isiPicking5_InventarioContObservacoes]( " & vbCrLf
+            oSqlStr += "    [Id]                [Int] IDENTITY(1, 1) Not NULL, " & vbCrLf
+            oSqlStr += "    [Origem]            [nvarchar](20) NULL, " & vbCrLf
+            oSqlStr += "    [LinhaId]           [bigint] NULL, " & vbCrLf
+            oSqlStr += "    [Observacoes]       [nvarchar](MAX) NULL, " & vbCrLf
+            oSqlStr += " Constraint [PK_isiPicking5_InventarioContObservacoes] PRIMARY KEY CLUSTERED  " & vbCrLf
+            oSqlStr += "( " & vbCrLf
+            oSqlStr += "	[Id] Asc " & vbCrLf
+            oSqlStr += ")WITH (PAD_INDEX = OFF, STATISTICS_NORECOMPUTE = OFF, IGNORE_DUP_KEY = OFF, ALLOW_ROW_LOCKS = ON, ALLOW_PAGE_LOCKS = ON) ON [PRIMARY] " & vbCrLf
+            oSqlStr += ") ON [PRIMARY] " & vbCrLf
+
+            Using oCn As New SqlConnection(ConnectionString)
+                Using oCmd As New SqlCommand(oSqlStr)
+                    oCmd.Connection = oCn
+                    oCn.Open()
+                    oCmd.ExecuteNonQuery()
+                    oCn.Close()
+                End Using
+            End Using
+        Catch ex As Exception
+        End Try
+
+    End Sub
+    ''' <summary>
+    ''' Notes on count lines (Id, Origem, LinhaId, Observacoes).
+    ''' </summary>
+    Public Shared Function InventarioContObservacoesGenericQuery(ByVal Where As String, ByVal Order As String) As DataTable
+        Dim oDs As New DataTable
+        Dim oSqlStr As String
+
+        oSqlStr = String.Empty
+        oSqlStr += "SELECT    * " & vbCrLf
+        oSqlStr += "FROM   [isiPicking5_InventarioContObservacoes]  " & vbCrLf
+        oSqlStr += IIf(Where = "", "", ("WHERE " & Where)) & vbCrLf
+        oSqlStr += IIf(Order = "", "", ("ORDER BY " & Order)) & vbCrLf
+
+        Try
+            Using oCn As New SqlConnection(ConnectionString)
+                oCn.Open()
+                Using oDa As New SqlDataAdapter(oSqlStr, oCn)
+                    oDa.Fill(oDs)
+                End Using
+                oCn.Close()
+            End Using
+        Catch ex As Exception
+            Throw ex
+        End Try
+
+        Return oDs
+    End Function
+    Public Shared Sub InventarioContObservacoesInsert(Origem As String, LinhaId As Long, Observacoes As String, ByRef NewId As Long)
+        Dim oSqlStr As String
+
+        oSqlStr = String.Empty
+        Try
+            oSqlStr += "INSERT INTO [dbo].[isiPicking5_InventarioContObservacoes] ([Origem], [LinhaId], [Observacoes])  " & vbCrLf
+            oSqlStr += "VALUES (@Origem, @LinhaId, @Observacoes)  " & vbCrLf
+            oSqlStr += "; SELECT SCOPE_IDENTITY()"
+
+            Using oCn As New SqlConnection(ConnectionString)
+                Using oCmd As New SqlCommand(oSqlStr)
+                    oCmd.Connection = oCn
+                    oCmd.Parameters.AddWithValue("@Origem", If(Origem, String.Empty))
+                    oCmd.Parameters.AddWithValue("@LinhaId", LinhaId)
+                    oCmd.Parameters.AddWithValue("@Observacoes", If(Observacoes, String.Empty))
+                    oCn.Open()
+                    NewId = oCmd.ExecuteScalar
+                    oCn.Close()
+                End Using
+            End Using
+        Catch ex As Exception
+            Throw ex
+        End Try
+    End Sub
+    Public Shared Sub InventarioContObservacoesUpdate(Id As Integer, Observacoes As String)
+        Dim oSqlStr As String
+
+        oSqlStr = String.Empty
+        Try
+            oSqlStr += "UPDATE [isiPicking5_InventarioContObservacoes] SET [Observacoes] = @Observacoes WHERE [Id] = @Id " & vbCrLf
+
+            Using oCn As New SqlConnection(ConnectionString)
+                Using oCmd As New SqlCommand(oSqlStr)
+                    oCmd.Connection = oCn
+                    oCmd.Parameters.AddWithValue("@Observacoes", If(Observacoes, String.Empty))
+                    oCmd.Parameters.AddWithValue("@Id", Id)
+                    oCn.Open()
+                    oCmd.ExecuteNonQuery()
+                    oCn.Close()
+                End Using
+            End Using
+        Catch ex As Exception
+            Throw ex
+        End Try
+    End Sub
+    Public Shared Sub InventarioContObservacoesDelete(Id As Integer)
+        Dim oSqlStr As String
+
+        oSqlStr = String.Empty
+        Try
+            oSqlStr += "DELETE FROM [isiPicking5_InventarioContObservacoes] WHERE [Id] = @Id " & vbCrLf
+
+            Using oCn As New SqlConnection(ConnectionString)
+                Using oCmd As New SqlCommand(oSqlStr)
+                    oCmd.Connection = oCn
+                    oCmd.Parameters.AddWithValue("@Id", Id)
+                    oCn.Open()
+                    oCmd.ExecuteNonQuery()
+                    oCn.Close()
+                End Using
+            End Using
+        Catch ex As Exception
+            Throw ex
+        End Try
+    End Sub
+
+#End Region
+
 #Region "Light"
 
     Public Shared Function ArtigosGenericQuery(ByVal Where As String, ByVal Order As String) As DataTable
@@ -1038,6 +1471,94 @@ Public Class InvHelpDb
             Using oCn As New SqlConnection(ConnectionString)
                 oCn.Open()
                 Using oDa As New SqlDataAdapter(oSqlStr, oCn)
+                    oDa.Fill(oDs)
+                End Using
+                oCn.Close()
+            End Using
+        Catch ex As Exception
+            Throw ex
+        End Try
+
+        Return oDs
+    End Function
+
+    ''' <summary>
+    ''' Serial numbers in stock, one row per number and warehouse (ARTIGO, ARMAZEM, NUMSER).
+    ''' </summary>
+    Public Shared Function ArtigosNumSeriesExistGenericQuery(ByVal Where As String, ByVal Order As String) As DataTable
+        Dim oDs As New DataTable
+        Dim oSqlStr As String
+
+        oSqlStr = String.Empty
+        oSqlStr += "SELECT    * " & vbCrLf
+        oSqlStr += "FROM   [NSEREXIS]  " & vbCrLf
+        oSqlStr += IIf(Where = "", "", ("WHERE " & Where)) & vbCrLf
+        oSqlStr += IIf(Order = "", "", ("ORDER BY " & Order)) & vbCrLf
+
+        Try
+            Using oCn As New SqlConnection(ConnectionString)
+                oCn.Open()
+                Using oDa As New SqlDataAdapter(oSqlStr, oCn)
+                    oDa.Fill(oDs)
+                End Using
+                oCn.Close()
+            End Using
+        Catch ex As Exception
+            Throw ex
+        End Try
+
+        Return oDs
+    End Function
+    ''' <summary>
+    ''' Lots per warehouse (ARTIGO, ARMAZEM, CODLOTE, VOSSLOTE); stock = QTDINICI - QTDSID.
+    ''' </summary>
+    Public Shared Function ArtigosLotesExistGenericQuery(ByVal Where As String, ByVal Order As String) As DataTable
+        Dim oDs As New DataTable
+        Dim oSqlStr As String
+
+        oSqlStr = String.Empty
+        oSqlStr += "SELECT    * " & vbCrLf
+        oSqlStr += "FROM   [ARTLOT]  " & vbCrLf
+        oSqlStr += IIf(Where = "", "", ("WHERE " & Where)) & vbCrLf
+        oSqlStr += IIf(Order = "", "", ("ORDER BY " & Order)) & vbCrLf
+
+        Try
+            Using oCn As New SqlConnection(ConnectionString)
+                oCn.Open()
+                Using oDa As New SqlDataAdapter(oSqlStr, oCn)
+                    oDa.Fill(oDs)
+                End Using
+                oCn.Close()
+            End Using
+        Catch ex As Exception
+            Throw ex
+        End Try
+
+        Return oDs
+    End Function
+    ''' <summary>
+    ''' One row whose EmExpedicao is the quantity of the article already picked in the warehouse for
+    ''' shipping: picked lines of picking documents still open (Estado 0) that are not counts (TpMov A/I).
+    ''' NULL when there is none.
+    ''' </summary>
+    Public Shared Function GestArmExistenciaEmExpedicao(ByVal Artigo As String, ByVal Armazem As String) As DataTable
+        Dim oDs As New DataTable
+        Dim oSqlStr As String
+
+        oSqlStr = String.Empty
+        oSqlStr += "SELECT   SUM(COALESCE(LN.[Qtd_Pic],0)) AS EmExpedicao " & vbCrLf
+        oSqlStr += "FROM     [isiPicking5_DocLin] AS LN  " & vbCrLf
+        oSqlStr += "             INNER JOIN [isiPicking5_DocCab] AS CB  " & vbCrLf
+        oSqlStr += "                 ON CB.Pic_Id = LN.Pic_Id  " & vbCrLf
+        oSqlStr += "WHERE    CB.[Estado] = 0 AND COALESCE(CB.[TpMov],'') NOT IN ('A','I')  " & vbCrLf
+        oSqlStr += "         AND LN.[Artigo] = @Artigo AND LN.[Armazem] = @Armazem " & vbCrLf
+
+        Try
+            Using oCn As New SqlConnection(ConnectionString)
+                oCn.Open()
+                Using oDa As New SqlDataAdapter(oSqlStr, oCn)
+                    oDa.SelectCommand.Parameters.AddWithValue("@Artigo", If(Artigo, String.Empty))
+                    oDa.SelectCommand.Parameters.AddWithValue("@Armazem", If(Armazem, String.Empty))
                     oDa.Fill(oDs)
                 End Using
                 oCn.Close()

@@ -47,11 +47,10 @@ Public Class Inventarios
         'verifica se existe a tabela de parametrosde inventarios
         If Not InvHelpDb.InventarioParamExists Then
             InvHelpDb.InventarioParamCreate()
-        Else
-            InvHelpDb.InventarioParamSetToVersao_002()
-            InvHelpDb.InventarioParamSetToVersao_003()
-            InvHelpDb.InventarioParamSetToVersao_004()
         End If
+        InvHelpDb.InventarioParamSetToVersao_002()
+        InvHelpDb.InventarioParamSetToVersao_003()
+        InvHelpDb.InventarioParamSetToVersao_004()
 
         'verifica se existe a table de preparacao de inventario cabecalho
         If Not InvHelpDb.InventarioPrepHdrExists Then
@@ -61,10 +60,9 @@ Public Class Inventarios
         'verifica se existe a table de preparacao de inventario linhas
         If Not InvHelpDb.InventarioPrepLnsExists Then
             InvHelpDb.InventarioPrepLnsCreate()
-        Else
-            InvHelpDb.InventarioPrepLnsSetToVersao_002()
-            InvHelpDb.InventarioPrepLnsSetToVersao_004()
         End If
+        InvHelpDb.InventarioPrepLnsSetToVersao_002()
+        InvHelpDb.InventarioPrepLnsSetToVersao_004()
 
         'verifica se existe a tabela de contegans manuais
         If Not InvHelpDb.InventarioContManuaisExists Then
@@ -133,7 +131,7 @@ Public Class Inventarios
         Dim ValorExist As Double = 0.0
         Dim ExistDataAcert As Double = 0.0
 
-        Dim sDataActual As String = Now.ToString("yyyy-MM-dd hh:mm:ss")
+        Dim sDataActual As String = Now.ToString("yyyy-MM-dd HH:mm:ss")
 
         ' The first exception ends the loop. Rows written before it are not undone here, and the
         ' caller gets Fail with the message.
@@ -229,7 +227,7 @@ Public Class Inventarios
         Dim ValorExist As Double = 0.0
         Dim ExistDataAcert As Double = 0.0
 
-        Dim sDataActual As String = Now.ToString("yyyy-MM-dd hh:mm:ss")
+        Dim sDataActual As String = Now.ToString("yyyy-MM-dd HH:mm:ss")
 
         Try
             'Header_Id	
@@ -307,7 +305,7 @@ Public Class Inventarios
         Dim CodArmazem As String = String.Empty
         Dim Existencia As Double = 0.0
 
-        Dim sDataActual As String = Now.ToString("yyyy-MM-dd hh:mm:ss")
+        Dim sDataActual As String = Now.ToString("yyyy-MM-dd HH:mm:ss")
         ' One timestamp is used for the whole header, while each line gets its own in
         ' MaxdataModifTmp.
         Dim MaxdataModif As Date = Now
@@ -410,7 +408,7 @@ Public Class Inventarios
             If Not IsNothing(frmpg) Then frmpg.SetValue("7", 20, "")
             oResultTmp = ApiInicializar()
             If oResultTmp.Tipo <> Result.EnumResultType.Success Then
-                frmpg.SetMessage("7", oResultTmp.Mensagem, FrmViewProgress.ProgressMessageType.Erro)
+                If Not IsNothing(frmpg) Then frmpg.SetMessage("7", oResultTmp.Mensagem, FrmViewProgress.ProgressMessageType.Erro)
                 Return oResultTmp
             End If
             If Not IsNothing(frmpg) Then frmpg.SetValue("7", 100, "OK")
@@ -433,6 +431,7 @@ Public Class Inventarios
 
                     'insere o documento
                     oResultTmp = mDocCom.InsertFromVelvovoDoc(doc, Nothing)
+                    If oResultTmp.Tipo = Result.EnumResultType.Success Then DocsCriadosInsert(dtDocsCriados, "ACFI", doc)
 
                 Case 1 '1 - Parametrizado
 
@@ -623,7 +622,7 @@ Public Class Inventarios
 
                     'obtem quantidades (ARTGOSLOTES=entrada-saida)
                 ElseIf linha.NossoLote <> "" And linha.NumeroSerie = "" Then
-                    Dim ds2 = InvHelpDb.ArtigosLotesExistGenericQuery("ARMAZEM='" & SqlStr(linha.Armazem) & "' AND ARTIGO='" & SqlStr(linha.Artigo) & "' AND CODLOTE='" & SqlStr(linha.NossoLote) & "' AND VOSSLOTE='" & SqlStr(linha.VossoLote) & "'", "")
+                    Dim ds2 = InvHelpDb.ArtigosLotesExistGenericQuery("ARMAZEM='" & SqlStr(linha.Armazem) & "' AND ARTIGO='" & SqlStr(linha.Artigo) & "' AND CODLOTE='" & SqlStr(linha.NossoLote) & "'" & IIf(linha.VossoLote = "", "", " AND VOSSLOTE='" & SqlStr(linha.VossoLote) & "'"), "")
                     If ds2.Rows.Count > 0 Then
                         Dim dr = ds2.Rows(0)
                         Dim QtdIni As Double = 0
@@ -858,7 +857,7 @@ Public Class Inventarios
                                 resultMsgErro.Mensagem = resultInsert.Mensagem
                             End If
                             If Not IsNothing(frmpg) Then
-                                frmpg.SetMessage("7", resultInsert.Mensagem, FrmViewProgress.ProgressMessageType.Erro)
+                                frmpg.SetMessage("8", resultInsert.Mensagem, FrmViewProgress.ProgressMessageType.Erro)
                                 'faz o set mensagem e fica a espera da resposta 
                                 If frmpg.GetStatus() = FrmViewProgress.ProgressResultStatus.Continua Then
                                     resultMsgErro.Mensagem = "Continua"
@@ -892,7 +891,7 @@ Public Class Inventarios
                         resultMsgErro.Mensagem = resultInsert.Mensagem
                     End If
                     If Not IsNothing(frmpg) Then
-                        frmpg.SetMessage("7", resultInsert.Mensagem, FrmViewProgress.ProgressMessageType.Erro)
+                        frmpg.SetMessage("8", resultInsert.Mensagem, FrmViewProgress.ProgressMessageType.Erro)
                         'faz o set mensagem e fica a espera da resposta 
                         If frmpg.GetStatus() = FrmViewProgress.ProgressResultStatus.Continua Then
                             resultMsgErro.Mensagem = "Continua"
@@ -914,7 +913,7 @@ Public Class Inventarios
             resultMsgErro.Mensagem = msg
 
             If Not IsNothing(frmpg) Then
-                frmpg.SetMessage("7", resultInsert.Mensagem, FrmViewProgress.ProgressMessageType.Erro)
+                frmpg.SetMessage("8", msg, FrmViewProgress.ProgressMessageType.Erro)
                 'faz o set mensagem e fica a espera da resposta 
                 If frmpg.GetStatus() = FrmViewProgress.ProgressResultStatus.Continua Then
                     resultMsgErro.Mensagem = "Continua"
@@ -1017,7 +1016,7 @@ Public Class Inventarios
                                 resultMsgErro.Mensagem = resultInsert.Mensagem
                             End If
                             If Not IsNothing(frmpg) Then
-                                frmpg.SetMessage("7", resultInsert.Mensagem, FrmViewProgress.ProgressMessageType.Erro)
+                                frmpg.SetMessage("9", resultInsert.Mensagem, FrmViewProgress.ProgressMessageType.Erro)
                                 'faz o set mensagem e fica a espera da resposta 
                                 If frmpg.GetStatus() = FrmViewProgress.ProgressResultStatus.Continua Then
                                     resultMsgErro.Mensagem = "Continua"
@@ -1049,7 +1048,7 @@ Public Class Inventarios
                         resultMsgErro.Mensagem = resultInsert.Mensagem
                     End If
                     If Not IsNothing(frmpg) Then
-                        frmpg.SetMessage("7", resultInsert.Mensagem, FrmViewProgress.ProgressMessageType.Erro)
+                        frmpg.SetMessage("9", resultInsert.Mensagem, FrmViewProgress.ProgressMessageType.Erro)
                         'faz o set mensagem e fica a espera da resposta 
                         If frmpg.GetStatus() = FrmViewProgress.ProgressResultStatus.Continua Then
                             resultMsgErro.Mensagem = "Continua"
@@ -1070,7 +1069,7 @@ Public Class Inventarios
             resultMsgErro.Tipo = Result.EnumResultType.Fail
             resultMsgErro.Mensagem = msg
             If Not IsNothing(frmpg) Then
-                frmpg.SetMessage("7", resultInsert.Mensagem, FrmViewProgress.ProgressMessageType.Erro)
+                frmpg.SetMessage("9", msg, FrmViewProgress.ProgressMessageType.Erro)
                 'faz o set mensagem e fica a espera da resposta 
                 If frmpg.GetStatus() = FrmViewProgress.ProgressResultStatus.Continua Then
                     resultMsgErro.Mensagem = "Continua"
@@ -1196,12 +1195,12 @@ Public Class Inventarios
                                 resultMsgErro.Mensagem = resultInsert.Mensagem
                             End If
                             If Not IsNothing(frmpg) Then
-                                frmpg.SetMessage("7", resultInsert.Mensagem, FrmViewProgress.ProgressMessageType.Erro)
+                                frmpg.SetMessage("10", resultInsert.Mensagem, FrmViewProgress.ProgressMessageType.Erro)
                                 'faz o set mensagem e fica a espera da resposta 
                                 If frmpg.GetStatus() = FrmViewProgress.ProgressResultStatus.Continua Then
                                     resultMsgErro.Mensagem = "Continua"
                                 Else
-                                    resultMsgErro.Mensagem = "Continua"
+                                    resultMsgErro.Mensagem = ""
                                     Exit For
                                 End If
                             End If
@@ -1228,7 +1227,7 @@ Public Class Inventarios
                         resultMsgErro.Mensagem = resultInsert.Mensagem
                     End If
                     If Not IsNothing(frmpg) Then
-                        frmpg.SetMessage("7", resultInsert.Mensagem, FrmViewProgress.ProgressMessageType.Erro)
+                        frmpg.SetMessage("10", resultInsert.Mensagem, FrmViewProgress.ProgressMessageType.Erro)
                         'faz o set mensagem e fica a espera da resposta 
                         If frmpg.GetStatus() = FrmViewProgress.ProgressResultStatus.Continua Then
                             resultMsgErro.Mensagem = "Continua"
@@ -1250,7 +1249,7 @@ Public Class Inventarios
             resultMsgErro.Mensagem = msg
 
             If Not IsNothing(frmpg) Then
-                frmpg.SetMessage("7", resultInsert.Mensagem, FrmViewProgress.ProgressMessageType.Erro)
+                frmpg.SetMessage("10", msg, FrmViewProgress.ProgressMessageType.Erro)
                 'faz o set mensagem e fica a espera da resposta 
                 If frmpg.GetStatus() = FrmViewProgress.ProgressResultStatus.Continua Then
                     resultMsgErro.Mensagem = "Continua"
@@ -1370,12 +1369,12 @@ Public Class Inventarios
                                 resultMsgErro.Mensagem = resultInsert.Mensagem
                             End If
                             If Not IsNothing(frmpg) Then
-                                frmpg.SetMessage("7", resultInsert.Mensagem, FrmViewProgress.ProgressMessageType.Erro)
+                                frmpg.SetMessage("8", resultInsert.Mensagem, FrmViewProgress.ProgressMessageType.Erro)
                                 'faz o set mensagem e fica a espera da resposta 
                                 If frmpg.GetStatus() = FrmViewProgress.ProgressResultStatus.Continua Then
                                     resultMsgErro.Mensagem = "Continua"
                                 Else
-                                    resultMsgErro.Mensagem = "Continua"
+                                    resultMsgErro.Mensagem = ""
                                     Exit For
                                 End If
                             End If
@@ -1402,7 +1401,7 @@ Public Class Inventarios
                         resultMsgErro.Mensagem = resultInsert.Mensagem
                     End If
                     If Not IsNothing(frmpg) Then
-                        frmpg.SetMessage("7", resultInsert.Mensagem, FrmViewProgress.ProgressMessageType.Erro)
+                        frmpg.SetMessage("8", resultInsert.Mensagem, FrmViewProgress.ProgressMessageType.Erro)
                         'faz o set mensagem e fica a espera da resposta 
                         If frmpg.GetStatus() = FrmViewProgress.ProgressResultStatus.Continua Then
                             resultMsgErro.Mensagem = "Continua"
@@ -1423,7 +1422,7 @@ Public Class Inventarios
             resultMsgErro.Tipo = Result.EnumResultType.Fail
             resultMsgErro.Mensagem = msg
             If Not IsNothing(frmpg) Then
-                frmpg.SetMessage("7", resultInsert.Mensagem, FrmViewProgress.ProgressMessageType.Erro)
+                frmpg.SetMessage("8", msg, FrmViewProgress.ProgressMessageType.Erro)
                 'faz o set mensagem e fica a espera da resposta 
                 If frmpg.GetStatus() = FrmViewProgress.ProgressResultStatus.Continua Then
                     resultMsgErro.Mensagem = "Continua"
@@ -1530,7 +1529,7 @@ Public Class Inventarios
                                 resultMsgErro.Mensagem = resultInsert.Mensagem
                             End If
                             If Not IsNothing(frmpg) Then
-                                frmpg.SetMessage("7", resultInsert.Mensagem, FrmViewProgress.ProgressMessageType.Erro)
+                                frmpg.SetMessage("9", resultInsert.Mensagem, FrmViewProgress.ProgressMessageType.Erro)
                                 'faz o set mensagem e fica a espera da resposta 
                                 If frmpg.GetStatus() = FrmViewProgress.ProgressResultStatus.Continua Then
                                     resultMsgErro.Mensagem = "Continua"
@@ -1563,7 +1562,7 @@ Public Class Inventarios
                         resultMsgErro.Mensagem = resultInsert.Mensagem
                     End If
                     If Not IsNothing(frmpg) Then
-                        frmpg.SetMessage("7", resultInsert.Mensagem, FrmViewProgress.ProgressMessageType.Erro)
+                        frmpg.SetMessage("9", resultInsert.Mensagem, FrmViewProgress.ProgressMessageType.Erro)
                         'faz o set mensagem e fica a espera da resposta 
                         If frmpg.GetStatus() = FrmViewProgress.ProgressResultStatus.Continua Then
                             resultMsgErro.Mensagem = "Continua"
@@ -1584,7 +1583,7 @@ Public Class Inventarios
             resultMsgErro.Tipo = Result.EnumResultType.Fail
             resultMsgErro.Mensagem = msg
             If Not IsNothing(frmpg) Then
-                frmpg.SetMessage("7", resultInsert.Mensagem, FrmViewProgress.ProgressMessageType.Erro)
+                frmpg.SetMessage("9", msg, FrmViewProgress.ProgressMessageType.Erro)
                 'faz o set mensagem e fica a espera da resposta 
                 If frmpg.GetStatus() = FrmViewProgress.ProgressResultStatus.Continua Then
                     resultMsgErro.Mensagem = "Continua"
@@ -1642,7 +1641,7 @@ Public Class Inventarios
     ''' </summary>
     Private Sub DocsCriadosDelete(ByVal dtDocsCriados As DataTable, ByVal frmpg As FrmViewProgress)
         Dim cntr As Integer = 0
-        frmpg.SetMessage("12", "A geração do Inventário terminou com erros.", FrmViewProgress.ProgressMessageType.Erro)
+        If Not IsNothing(frmpg) Then frmpg.SetMessage("100", "A geração do Inventário terminou com erros.", FrmViewProgress.ProgressMessageType.Erro)
         For Each dr As DataRow In dtDocsCriados.Rows
             cntr += 1
             If Not IsNothing(frmpg) Then frmpg.SetValue("12", 100 * cntr / dtDocsCriados.Rows.Count, "")
@@ -1653,7 +1652,7 @@ Public Class Inventarios
                 mDocCom.Delete(dr.Item("TpDoc").ToString, CLng(dr.Item("Numero").ToString), dr.Item("Serie").ToString, CInt(dr.Item("Ano").ToString))
             End If
         Next
-        frmpg.SetValue("12", 100, "Foram removidos " & dtDocsCriados.Rows.Count.ToString & " documentos")
+        If Not IsNothing(frmpg) Then frmpg.SetValue("12", 100, "Foram removidos " & dtDocsCriados.Rows.Count.ToString & " documentos")
     End Sub
 
     ''' <summary>

@@ -115,6 +115,7 @@ Public Class MasterDB
         oTabelas.Add("isiPicking5_UtilizadoresArmazens")
         oTabelas.Add("isiPicking5_UtilizadoresOperacoes")
         oTabelas.Add("isiPicking5_UserOperOpcoes")
+        oTabelas.Add("isiPicking5_UtilizadoresArmazensVirtuais")
 
         iMaximo = oTabelas.Count
 
@@ -144,7 +145,7 @@ Public Class MasterDB
         Dim bRet As Boolean
         Dim sComando As String = String.Empty
 
-        If Dir(sFile) > "" Then
+        If sFile > "" AndAlso Dir(sFile) > "" Then
             Try
                 Dim ad As Geral.AcessoDados = New Geral.AcessoDados With {.ConectionString = sConnectionString}
                 Using oSr As StreamReader = File.OpenText(sFile)

@@ -68,6 +68,8 @@ Public Class cl_Utilizadores
 
         sSql = "DELETE FROM isiPicking5_UtilizadoresOperacoes WHERE (CodUtil = N'" + SqlTexto(sCodigo) + "')"
         bRes = AcessoDados.ExecutaSql(sSql)
+        sSql = Replace(SqlDocNext_Delete, "@P1@", SqlTexto(sCodigo))
+        bRes = AcessoDados.ExecutaSql(sSql)
 
         AcessoDados = Nothing
 

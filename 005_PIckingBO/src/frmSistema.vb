@@ -1,4 +1,4 @@
-Imports isiKernel2022S
+Imports velvovoKernel2022S
 
 Public Class frmSistema
 
@@ -74,7 +74,7 @@ Public Class frmSistema
         Tb_Endereco.Text = oDB.Parametro_Get(2)
         Tb_Porta.Text = oDB.Parametro_Get(3)
         Tb_Password.Text = oDB.Parametro_Get(4)
-        cb_Encriptado.Checked = RotinasBase.TransformaEmInteiro(oDB.Parametro_Get(5)) <> 0
+        cb_Encriptado.Checked = RotinasBase.TransformaEmBoolean(oDB.Parametro_Get(5))
 
         cb_Prioridade.Items.Clear()
         cb_Prioridade.Items.Add("Unidades")

@@ -1,6 +1,3 @@
-Imports System.Data.SqlClient
-Imports System.Reflection
-
 ''' <summary>Shared database helper of the suite: the connection settings and the queries every part uses.
 ''' Its members are split across the HelpDb.*.vb files by the part that calls them.</summary>
 Partial Public Class HelpDb

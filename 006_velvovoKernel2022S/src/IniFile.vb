@@ -1,6 +1,3 @@
-Imports System.IO
-Imports System.Text
-
 ''' <summary>INI file in UTF-8, read anew on every call: "[Section]" lines and "Key=Value" lines.</summary>
 Public Class IniFile
 

@@ -1,0 +1,10 @@
+CREATE TABLE [dbo].[isiPicking5_Config](
+	[Id] [int] NOT NULL,
+	[Titulo] [nvarchar](100) NULL,
+	[Configuracao] [nvarchar](1000) NULL,
+ CONSTRAINT [PK_isiPicking5_Config] PRIMARY KEY CLUSTERED 
+(
+	[Id] ASC
+)WITH (PAD_INDEX = OFF, STATISTICS_NORECOMPUTE = OFF, IGNORE_DUP_KEY = OFF, ALLOW_ROW_LOCKS = ON, ALLOW_PAGE_LOCKS = ON) ON [PRIMARY]
+) ON [PRIMARY]
+GO

@@ -1,0 +1,10 @@
+CREATE TABLE [dbo].[isiPicking5_Etiquetas](
+	[Etiq_Cod] [int] NOT NULL,
+	[Etiq_Nome] [nvarchar](50) NULL,
+	[Imp_Cod] [int] NULL,
+ CONSTRAINT [PK_isiPicking5_Etiquetas] PRIMARY KEY CLUSTERED 
+(
+	[Etiq_Cod] ASC
+)WITH (PAD_INDEX = OFF, STATISTICS_NORECOMPUTE = OFF, IGNORE_DUP_KEY = OFF, ALLOW_ROW_LOCKS = ON, ALLOW_PAGE_LOCKS = ON) ON [PRIMARY]
+) ON [PRIMARY]
+GO

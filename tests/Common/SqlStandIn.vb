@@ -1,0 +1,100 @@
+' Test helper for the SQL Server stand-in (stubs/SqlServer): starts it once per test run, in-process, on a free
+' port with a temporary data folder, and makes fresh catalogs (optionally with the ERP tables and the picking tables).
+Public Module SqlStandIn
+    Private ReadOnly startLock As New Object()
+    Private port As Integer
+    Private counter As Integer
+    Private sourceFile As String
+
+    ''' <summary>"127.0.0.1,port" of the running stand-in (started on first use).</summary>
+    Public ReadOnly Property Server As String
+        Get
+            SyncLock startLock
+                If port = 0 Then
+                    Dim dir = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "sqlstandin_" & Guid.NewGuid().ToString("N").Substring(0, 8))
+                    port = SqlServer.Program.Start(0, dir)
+                End If
+            End SyncLock
+            Return "127.0.0.1," & port
+        End Get
+    End Property
+
+    Public Function ConnectionString(catalog As String) As String
+        Dim b As New System.Data.SqlClient.SqlConnectionStringBuilder()
+        b.DataSource = Server
+        b.InitialCatalog = catalog
+        b.UserID = "sa"
+        b.Password = "sa"
+        Return b.ConnectionString
+    End Function
+
+    ''' <summary>Creates a fresh catalog; withErp loads stubs/Sage100c/empresa.sql and 005_PIckingBO/src/Scripts/TB*.sql.</summary>
+    Public Function NewCatalog(Optional withErp As Boolean = True, <System.Runtime.CompilerServices.CallerFilePath> Optional callerFile As String = "") As String
+        If sourceFile Is Nothing Then sourceFile = callerFile
+        Dim name As String
+        SyncLock startLock
+            counter += 1
+            name = "T" & counter & "_" & Guid.NewGuid().ToString("N").Substring(0, 6)
+        End SyncLock
+        RunBatch("master", "CREATE DATABASE [" & name & "]")
+        If withErp Then
+            Dim root = RepoRoot()
+            Dim files As New List(Of String)
+            If root IsNot Nothing Then
+                files.Add(System.IO.Path.Combine(root, "stubs", "Sage100c", "empresa.sql"))
+                Dim scripts = System.IO.Path.Combine(root, "005_PIckingBO", "src", "Scripts")
+                If System.IO.Directory.Exists(scripts) Then
+                    Dim tb = System.IO.Directory.GetFiles(scripts, "TB*.sql")
+                    Array.Sort(tb, StringComparer.OrdinalIgnoreCase)
+                    files.AddRange(tb)
+                End If
+            End If
+            For Each f In files
+                If System.IO.File.Exists(f) Then RunScript(name, System.IO.File.ReadAllText(f))
+            Next
+        End If
+        Return name
+    End Function
+
+    ''' <summary>Points velvovoKernel2022S.HelpDb at the catalog.</summary>
+    Public Sub UseHelpDb(catalog As String)
+        velvovoKernel2022S.HelpDb.DbServer = Server
+        velvovoKernel2022S.HelpDb.DbDataBase = catalog
+        velvovoKernel2022S.HelpDb.DbUserId = "sa"
+        velvovoKernel2022S.HelpDb.DbPassword = "sa"
+    End Sub
+
+    ''' <summary>Runs a script split on lines that are exactly GO.</summary>
+    Public Sub RunScript(catalog As String, script As String)
+        Dim batch As New System.Text.StringBuilder()
+        For Each line In (script.Replace(vbCr, "") & vbLf & "GO").Split(ChrW(10))
+            If line.Trim().Equals("GO", StringComparison.OrdinalIgnoreCase) Then
+                If batch.ToString().Trim() <> "" Then RunBatch(catalog, batch.ToString())
+                batch.Clear()
+            Else
+                batch.AppendLine(line)
+            End If
+        Next
+    End Sub
+
+    Private Sub RunBatch(catalog As String, sql As String)
+        Using cn As New System.Data.SqlClient.SqlConnection(ConnectionString(catalog))
+            cn.Open()
+            Using cmd As New System.Data.SqlClient.SqlCommand(sql, cn)
+                cmd.ExecuteNonQuery()
+            End Using
+        End Using
+    End Sub
+
+    ' The repository root: walk up from the test assembly's folder; else from this source file's folder.
+    Private Function RepoRoot() As String
+        For Each start In {System.IO.Path.GetDirectoryName(GetType(SqlStandIn).Assembly.Location), System.IO.Path.GetDirectoryName(sourceFile)}
+            Dim d = start
+            While Not String.IsNullOrEmpty(d)
+                If System.IO.Directory.Exists(System.IO.Path.Combine(d, "stubs")) AndAlso System.IO.Directory.Exists(System.IO.Path.Combine(d, "005_PIckingBO")) Then Return d
+                d = System.IO.Path.GetDirectoryName(d)
+            End While
+        Next
+        Return Nothing
+    End Function
+End Module

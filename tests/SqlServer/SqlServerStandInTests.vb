@@ -1,0 +1,197 @@
+' Tests of the SQL Server stand-in through the real System.Data.SqlClient: each T-SQL form the project sends.
+Public Class SqlServerStandInTests
+
+    Private Shared Function Open(catalog As String) As System.Data.SqlClient.SqlConnection
+        Dim cn As New System.Data.SqlClient.SqlConnection(SqlStandIn.ConnectionString(catalog))
+        cn.Open()
+        Return cn
+    End Function
+
+    Private Shared Function Query(cn As System.Data.SqlClient.SqlConnection, sql As String, ParamArray pars() As System.Data.SqlClient.SqlParameter) As DataTable
+        Dim dt As New DataTable()
+        Using cmd As New System.Data.SqlClient.SqlCommand(sql, cn)
+            cmd.Parameters.AddRange(pars)
+            Using da As New System.Data.SqlClient.SqlDataAdapter(cmd)
+                da.Fill(dt)
+            End Using
+        End Using
+        Return dt
+    End Function
+
+    Private Shared Function Exec(cn As System.Data.SqlClient.SqlConnection, sql As String, ParamArray pars() As System.Data.SqlClient.SqlParameter) As Integer
+        Using cmd As New System.Data.SqlClient.SqlCommand(sql, cn)
+            cmd.Parameters.AddRange(pars)
+            Return cmd.ExecuteNonQuery()
+        End Using
+    End Function
+
+    <Xunit.Fact>
+    Public Sub CreateInsertSelectUpdateWithParameters()
+        Using cn = Open(SqlStandIn.NewCatalog(False))
+            Exec(cn, "CREATE TABLE [dbo].[Artigo]([Id] [int] IDENTITY(1,1) NOT NULL, [Codigo] [nvarchar](15) NOT NULL, [Preco] [money] NULL, [Qtd] [float] NULL, [Data] [datetime] NULL, [Ativo] [bit] NULL, " &
+                 "CONSTRAINT [PK_Artigo] PRIMARY KEY CLUSTERED ([Id] ASC) WITH (PAD_INDEX = OFF, STATISTICS_NORECOMPUTE = OFF, IGNORE_DUP_KEY = OFF, ALLOW_ROW_LOCKS = ON, ALLOW_PAGE_LOCKS = ON) ON [PRIMARY]) ON [PRIMARY]")
+            Dim n = Exec(cn, "INSERT INTO [dbo].[Artigo] ([Codigo],[Preco],[Qtd],[Data],[Ativo]) VALUES (@c, @p, @q, @d, @a)",
+                         New System.Data.SqlClient.SqlParameter("@c", "A1"), New System.Data.SqlClient.SqlParameter("@p", 12.34D),
+                         New System.Data.SqlClient.SqlParameter("@q", 2.5), New System.Data.SqlClient.SqlParameter("@d", New DateTime(2024, 12, 25, 10, 30, 0)),
+                         New System.Data.SqlClient.SqlParameter("@a", True))
+            Xunit.Assert.Equal(1, n)
+            Exec(cn, "INSERT INTO Artigo (Codigo) VALUES (N'B2')")
+            Xunit.Assert.Equal(1, Exec(cn, "UPDATE Artigo SET Qtd = 7 WHERE Codigo = @c", New System.Data.SqlClient.SqlParameter("@c", "b2")))
+            Dim dt = Query(cn, "SELECT Id, Codigo, Preco, Qtd, Data, Ativo FROM Artigo ORDER BY Id")
+            Xunit.Assert.Equal(2, dt.Rows.Count)
+            Xunit.Assert.Equal(GetType(Integer), dt.Columns("Id").DataType)
+            Xunit.Assert.Equal(1, dt.Rows(0)("Id"))
+            Xunit.Assert.Equal("A1", dt.Rows(0)("Codigo"))
+            Xunit.Assert.Equal(12.34D, CDec(dt.Rows(0)("Preco")))
+            Xunit.Assert.Equal(2.5, dt.Rows(0)("Qtd"))
+            Xunit.Assert.Equal(New DateTime(2024, 12, 25, 10, 30, 0), dt.Rows(0)("Data"))
+            Xunit.Assert.Equal(True, dt.Rows(0)("Ativo"))
+            Xunit.Assert.True(IsDBNull(dt.Rows(1)("Preco")))
+            Xunit.Assert.Equal(7.0, dt.Rows(1)("Qtd"))
+        End Using
+    End Sub
+
+    Private Shared Function P(name As String, value As Object) As System.Data.SqlClient.SqlParameter
+        Return New System.Data.SqlClient.SqlParameter(name, value)
+    End Function
+
+    Private Shared Sub MakeTables(cn As System.Data.SqlClient.SqlConnection)
+        Exec(cn, "CREATE TABLE [dbo].[TPDOC]([CODIGO] [nvarchar](5) NOT NULL, [DESCR] [nvarchar](50) NULL, [AREAG] [int] NULL, [ENTIDADE] [int] NULL, CONSTRAINT [PK_TPDOC] PRIMARY KEY CLUSTERED ([CODIGO] ASC)) ON [PRIMARY]")
+        Exec(cn, "CREATE TABLE NOMSERIE (SERIE numeric(18, 0) NOT NULL, DESCR nvarchar(50) NULL, TIPODOC nvarchar(5) NULL, ENTVIGOR datetime NULL)")
+        Exec(cn, "INSERT INTO TPDOC (CODIGO, DESCR, AREAG, ENTIDADE) VALUES ('FT', 'Fatura', 1, 2), ('GR', 'Guia', 4, 1), ('NC', NULL, 5, 4)")
+        Exec(cn, "INSERT INTO NOMSERIE (SERIE, DESCR, TIPODOC, ENTVIGOR) VALUES (1, N'Série 1', N'FT', CONVERT(DATETIME, '2024-12-25 00:00:00', 102)), (2, 'Outra', 'ft', '2023-01-02')")
+    End Sub
+
+    <Xunit.Fact>
+    Public Sub ExpressionsOfTheProject()
+        Using cn = Open(SqlStandIn.NewCatalog(False))
+            MakeTables(cn)
+            ' TOP, N'', ORDER BY .. DESC, CONVERT(DATETIME, .., 102), case-insensitive text
+            Dim dt = Query(cn, "SELECT TOP 1 * FROM NOMSERIE WHERE (ENTVIGOR <= CONVERT(DATETIME, '2025-01-01 00:00:00', 102)) AND TIPODOC = N'FT' ORDER BY ENTVIGOR DESC")
+            Xunit.Assert.Equal(1, dt.Rows.Count)
+            Xunit.Assert.Equal(New DateTime(2024, 12, 25), dt.Rows(0)("ENTVIGOR"))
+            Xunit.Assert.Equal(1D, dt.Rows(0)("SERIE"))
+            ' CONVERT(NVARCHAR(3), numeric) + string concatenation; NULL propagates through +
+            dt = Query(cn, "SELECT SERIE AS [Código], CONVERT(NVARCHAR(3),SERIE) + ' - ' + DESCR AS [Nome] FROM [NOMSERIE] ORDER BY [Código]")
+            Xunit.Assert.Equal("1 - Série 1", dt.Rows(0)("Nome"))
+            dt = Query(cn, "SELECT CODIGO AS [Código], CODIGO + ' - ' + DESCR AS [Nome], CAST(AREAG AS nvarchar(3)) + '/' + CAST(ENTIDADE AS nvarchar(3)) AS K, AREAG + ENTIDADE AS S FROM [TPDOC] WHERE (AREAG <= 4) AND (ENTIDADE in (1,2)) ORDER BY [Código]")
+            Xunit.Assert.Equal(2, dt.Rows.Count)
+            Xunit.Assert.Equal("FT - Fatura", dt.Rows(0)("Nome"))
+            Xunit.Assert.Equal("1/2", dt.Rows(0)("K"))
+            Xunit.Assert.Equal(3, dt.Rows(0)("S"))
+            dt = Query(cn, "SELECT CODIGO + ' - ' + DESCR AS N, ISNULL(DESCR, 'x') AS I, COALESCE(DESCR, CODIGO) AS C, LEFT(CODIGO,1) AS L, RIGHT(CODIGO, 1) AS R, LEN(CODIGO) AS LN, " &
+                            "CASE WHEN AREAG > 4 THEN 'alto' ELSE 'baixo' END AS Nivel, (SELECT COUNT(*) FROM NOMSERIE WHERE TIPODOC = TPDOC.CODIGO) AS Series FROM TPDOC WHERE CODIGO = 'nc'")
+            Xunit.Assert.True(IsDBNull(dt.Rows(0)("N")))
+            Xunit.Assert.Equal("x", dt.Rows(0)("I"))
+            Xunit.Assert.Equal("NC", dt.Rows(0)("C"))
+            Xunit.Assert.Equal("N", dt.Rows(0)("L"))
+            Xunit.Assert.Equal("C", dt.Rows(0)("R"))
+            Xunit.Assert.Equal(2, dt.Rows(0)("LN"))
+            Xunit.Assert.Equal("alto", dt.Rows(0)("Nivel"))
+            Xunit.Assert.Equal(0, dt.Rows(0)("Series"))
+            ' GETDATE / SYSDATETIME come back as DateTime near now
+            Dim now = CDate(New System.Data.SqlClient.SqlCommand("SELECT GETDATE()", cn).ExecuteScalar())
+            Xunit.Assert.True(Math.Abs((now - DateTime.Now).TotalMinutes) < 2)
+            Exec(cn, "UPDATE NOMSERIE SET ENTVIGOR = SYSDATETIME() WHERE SERIE = 2")
+            Xunit.Assert.Equal(1, Query(cn, "SELECT SERIE FROM NOMSERIE WHERE ENTVIGOR > CONVERT(DATETIME, @d, 102)", P("@d", "2024-12-26 00:00:00")).Rows.Count)
+        End Using
+    End Sub
+
+    <Xunit.Fact>
+    Public Sub IdentityTruncateAndSchema()
+        Dim cat = SqlStandIn.NewCatalog(False)
+        Using cn = Open(cat)
+            Exec(cn, "CREATE TABLE [dbo].[isiPicking5_Log]([Id] [int] IDENTITY(1,1) NOT NULL, [Tipo] [int] NULL, [DataHora] [datetime] NULL, [Mensagem] [nvarchar](max) NULL) ON [PRIMARY] TEXTIMAGE_ON [PRIMARY]")
+            Dim id1 = CInt(New System.Data.SqlClient.SqlCommand("INSERT INTO [dbo].[isiPicking5_Log] ([Tipo],[DataHora],[Mensagem]) VALUES (1, GETDATE(), N'um') ; SELECT SCOPE_IDENTITY()", cn).ExecuteScalar())
+            Dim id2 = CInt(New System.Data.SqlClient.SqlCommand("INSERT INTO isiPicking5_Log (Tipo, Mensagem) VALUES (2, 'dois') SELECT SCOPE_IDENTITY()", cn).ExecuteScalar())
+            Xunit.Assert.Equal(1, id1)
+            Xunit.Assert.Equal(2, id2)
+            Exec(cn, "truncate table isiPicking5_Log ")
+            Xunit.Assert.Equal(1, CInt(New System.Data.SqlClient.SqlCommand("INSERT INTO isiPicking5_Log (Tipo) VALUES (3); SELECT SCOPE_IDENTITY()", cn).ExecuteScalar()))
+            ' INFORMATION_SCHEMA.TABLES (mixed-case names) and GetSchema("Tables") with restrictions
+            Xunit.Assert.Equal(1, CInt(New System.Data.SqlClient.SqlCommand("Select count(Table_Name) FROM INFORMATION_SCHEMA.TABLES where (Table_Type='BASE TABLE') and (Table_Name='ISIPICKING5_LOG') ", cn).ExecuteScalar()))
+            Xunit.Assert.Equal(0, CInt(New System.Data.SqlClient.SqlCommand("SELECT COUNT(*) FROM INFORMATION_SCHEMA.TABLES WHERE TABLE_NAME = N'Nada'", cn).ExecuteScalar()))
+            Xunit.Assert.Equal(1, cn.GetSchema("Tables", {Nothing, Nothing, "isiPicking5_Log", Nothing}).Rows.Count)
+            Xunit.Assert.Equal(0, cn.GetSchema("Tables", {Nothing, Nothing, "Nada", Nothing}).Rows.Count)
+            ' ALTER TABLE ADD with DEFAULT, guarded by COL_LENGTH; IF NOT EXISTS with OBJECT_ID
+            Exec(cn, "IF COL_LENGTH('dbo.isiPicking5_Log', 'Terminal') IS NULL ALTER TABLE [dbo].[isiPicking5_Log] ADD [Terminal] [int] NOT NULL CONSTRAINT [DF_Log_Terminal] DEFAULT ((0))")
+            Exec(cn, "IF COL_LENGTH('dbo.isiPicking5_Log', 'Terminal') IS NULL ALTER TABLE [dbo].[isiPicking5_Log] ADD [Terminal] [int] NULL")
+            Exec(cn, "IF OBJECT_ID('dbo.isiPicking5_Log') IS NOT NULL INSERT INTO isiPicking5_Log (Tipo) VALUES (4)")
+            Dim dt = Query(cn, "SELECT Terminal, Tipo FROM isiPicking5_Log ORDER BY Id")
+            Xunit.Assert.Equal(2, dt.Rows.Count)
+            Xunit.Assert.Equal(0, dt.Rows(1)("Terminal"))
+        End Using
+    End Sub
+
+    <Xunit.Fact>
+    Public Sub TransactionsErrorsAndLogin()
+        Dim cat = SqlStandIn.NewCatalog(False)
+        Using cn = Open(cat)
+            Exec(cn, "CREATE TABLE T (Id int NOT NULL PRIMARY KEY, Nome nvarchar(20) NULL)")
+            Using tr = cn.BeginTransaction("DeleteInventário")
+                Dim cmd As New System.Data.SqlClient.SqlCommand("INSERT INTO T (Id, Nome) VALUES (1, 'a')", cn, tr)
+                cmd.ExecuteNonQuery()
+                tr.Rollback()
+            End Using
+            Using tr = cn.BeginTransaction()
+                Dim cmd As New System.Data.SqlClient.SqlCommand("INSERT INTO T (Id, Nome) VALUES (2, 'b')", cn, tr)
+                cmd.ExecuteNonQuery()
+                tr.Commit()
+            End Using
+            Xunit.Assert.Equal(2, CInt(New System.Data.SqlClient.SqlCommand("SELECT SUM(Id) FROM T", cn).ExecuteScalar()))
+            Dim ex = Xunit.Assert.Throws(Of System.Data.SqlClient.SqlException)(Sub() Exec(cn, "SELECT * FROM Nada"))
+            Xunit.Assert.Equal("Invalid object name 'Nada'.", ex.Message)
+            Xunit.Assert.Equal(208, ex.Number)
+            ex = Xunit.Assert.Throws(Of System.Data.SqlClient.SqlException)(Sub() Exec(cn, "INSERT INTO T (Id) VALUES (2)"))
+            Xunit.Assert.Equal(2627, ex.Number)
+            ' the connection stays usable after an error
+            Xunit.Assert.Equal(1, Query(cn, "SELECT * FROM T").Rows.Count)
+        End Using
+        Dim login = Xunit.Assert.Throws(Of System.Data.SqlClient.SqlException)(Sub() Open("NaoExiste"))
+        Xunit.Assert.Equal("Cannot open database ""NaoExiste"" requested by the login. The login failed.", login.Message)
+        Xunit.Assert.Equal(4060, login.Number)
+    End Sub
+
+    <Xunit.Fact>
+    Public Sub TempTableBatchWithVariablesAndIf()
+        Using cn = Open(SqlStandIn.NewCatalog(False))
+            Exec(cn, "CREATE TABLE ARTARM (ARTIGO nvarchar(15), ARMAZEM nvarchar(6), EXISTENC float, VLREXIST money)")
+            Exec(cn, "CREATE TABLE Lns (Id int IDENTITY(1,1) NOT NULL, ARTIGO nvarchar(15), ARMAZEM nvarchar(6), PrCustoMedio money, ArmExistencia money, ArmDataExist datetime)")
+            Exec(cn, "INSERT INTO ARTARM VALUES ('A1', 'M1', 4, 10), ('a2', 'M1', 0, 0)")
+            Dim sql = "CREATE TABLE #Temp (ARTIGO NVARCHAR(15), ARMAZEM NVARCHAR(6), PRCCTMED MONEY, EXISTENC Decimal(18,4)) ; SET NOCOUNT ON ; " & vbCrLf &
+                "INSERT INTO #Temp SELECT ARM.ARTIGO, ARM.ARMAZEM, CASE WHEN ARM.EXISTENC <> 0 THEN convert(MONEY, ARM.VLREXIST / ARM.EXISTENC) ELSE convert(MONEY,0) END, ARM.EXISTENC FROM [ARTARM] As ARM WHERE ARM.ARMAZEM='m1' ; " & vbCrLf &
+                "DECLARE @QUANTOS INTEGER SELECT @QUANTOS = COUNT(0) FROM #Temp AS T1 INNER JOIN Lns t2 On t2.ARTIGO = t1.ARTIGO And T2.ARMAZEM = T1.ARMAZEM " & vbCrLf &
+                "If (@QUANTOS=0) BEGIN INSERT INTO [Lns] (ARTIGO, ARMAZEM, PrCustoMedio, ArmExistencia, ArmDataExist) SELECT ARTIGO, ARMAZEM, PRCCTMED, EXISTENC, CONVERT(DATETIME, @dt, 102) FROM #Temp DELETE FROM #Temp SELECT T1.ARTIGO FROM #Temp AS T1 END " & vbCrLf &
+                "ELSE BEGIN SELECT T1.ARTIGO FROM #Temp AS T1 INNER JOIN Lns t2 On t2.ARTIGO = t1.ARTIGO END ; If (OBJECT_ID('tempdb..#Temp') IS NOT NULL) BEGIN DROP TABLE #Temp END"
+            Dim dt = Query(cn, sql, P("@dt", "2024-12-31 00:00:00"))
+            Xunit.Assert.Equal(0, dt.Rows.Count)
+            Dim lns = Query(cn, "SELECT * FROM Lns ORDER BY ARTIGO")
+            Xunit.Assert.Equal(2, lns.Rows.Count)
+            Xunit.Assert.Equal(2.5D, CDec(lns.Rows(0)("PrCustoMedio")))
+            Xunit.Assert.Equal(New DateTime(2024, 12, 31), lns.Rows(1)("ArmDataExist"))
+            dt = Query(cn, sql, P("@dt", "2024-12-31 00:00:00"))
+            Xunit.Assert.Equal(2, dt.Rows.Count)
+            Xunit.Assert.Equal(2, Query(cn, "SELECT * FROM Lns").Rows.Count)
+            ' DECLARE / IF / ELSE with COALESCE and a variable
+            Exec(cn, "DECLARE @C INT ; SELECT @C = COUNT(0) FROM Lns WHERE ARTIGO = @a ; SELECT @C = COALESCE(@C,0) ; IF(@C=0) BEGIN INSERT INTO Lns (ARTIGO) VALUES (@a) END ELSE BEGIN UPDATE Lns SET ArmExistencia = COALESCE(ArmExistencia,0) + 1.5 WHERE ARTIGO = @a END", P("@a", "A1"))
+            Xunit.Assert.Equal(5.5D, CDec(Query(cn, "SELECT ArmExistencia FROM Lns WHERE ARTIGO = 'A1'").Rows(0)(0)))
+        End Using
+    End Sub
+
+    <Xunit.Fact>
+    Public Sub AdapterWritesBackThroughCommandBuilder()
+        Using cn = Open(SqlStandIn.NewCatalog(False))
+            Exec(cn, "CREATE TABLE [dbo].[U]([CodUtil] [nvarchar](15) NOT NULL, [Codigo] [nvarchar](6) NOT NULL, [Valor] [int] NULL, CONSTRAINT [PK_U] PRIMARY KEY CLUSTERED ([CodUtil] ASC, [Codigo] ASC)) ON [PRIMARY]")
+            Exec(cn, "INSERT INTO U VALUES (N'ana', N'M1', 0)")
+            Using da As New System.Data.SqlClient.SqlDataAdapter("SELECT CodUtil, Codigo, Valor FROM U WHERE (CodUtil = N'ana')", cn)
+                Dim cb As New System.Data.SqlClient.SqlCommandBuilder(da)
+                Dim dt As New DataTable()
+                da.Fill(dt)
+                dt.Rows(0)("Valor") = 1
+                dt.Rows.Add("ana", "M2", 5)
+                Xunit.Assert.Equal(2, da.Update(dt))
+            End Using
+            Xunit.Assert.Equal(6, CInt(New System.Data.SqlClient.SqlCommand("SELECT SUM(Valor) FROM U", cn).ExecuteScalar()))
+        End Using
+    End Sub
+End Class
