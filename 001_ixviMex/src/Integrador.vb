@@ -324,13 +324,13 @@ System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)
         Try
             If mBatchEnabled = "S" Then
                 If mEmExecucao = True Then
-                    EventLog1.WriteEntry("Serviço em execução (ainda) às " + oSignalTime.ToLongDateString, EventLogEntryType.Information)
+                    EventLog1.WriteEntry("Serviço em execução (ainda) às " + oSignalTime.ToString, EventLogEntryType.Information)
                     Exit Sub
                 Else
                     mEmExecucao = True
                 End If
 
-                EventLog1.WriteEntry("Serviço em execução inicio às " + oSignalTime.ToLongDateString, EventLogEntryType.Information)
+                EventLog1.WriteEntry("Serviço em execução inicio às " + oSignalTime.ToString, EventLogEntryType.Information)
 
                 'verificar se existem documentos por inserir
                 Dim dt As DataTable = HelpDb.Pick5DocCabGenericGet("Estado = 0 AND Importar = 1 AND LEFT(Pic_Id,3)='WEB' AND (IntegrResultCod=0 OR IntegrResultCod IS NULL)", "DataHora")
@@ -358,13 +358,13 @@ System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)
 
                 mEmExecucao = False
 
-                EventLog1.WriteEntry("Serviço em execução fim às " + oSignalTime.ToString, EventLogEntryType.Information)
+                EventLog1.WriteEntry("Serviço em execução fim às " + Now.ToString, EventLogEntryType.Information)
 
             End If
         Catch ex As Exception
             ' The flag is cleared here too; otherwise one exception would block every later tick.
             mEmExecucao = False
-            msg = "Surgiram problemas ao executar comando do utilizador. Comando=" + Command.ToString() + vbCrLf
+            msg = "Surgiram problemas ao executar comando do utilizador. Comando=" + CInt(SimpleServiceCustomCommands.DocumentoInsert).ToString() + vbCrLf
             msg += ex.Message
             If Not IsNothing(ex.InnerException) Then msg += ex.InnerException.Message
             EventLog1.WriteEntry(msg, EventLogEntryType.Error)

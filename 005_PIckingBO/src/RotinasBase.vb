@@ -41,7 +41,7 @@ Module RotinasBase
 
             ' Builds a SQL Server Convert with style 102. Parts are not zero-padded, so month 3
             ' prints as 3, and milliseconds are dropped.
-            sTemp = "Convert(DateTime, " & "'" & CStr(Year(CDate(oIn))) & "-" & CStr(Month(CDate(oIn))) & "-" & CStr(Day(CDate(oIn))) & " " & CStr(Hour(CDate(oIn))) & ":" & CStr(Minute(CDate(oIn))) & ":" & CStr(Second(CDate(oIn))) & "', 102)"
+            sTemp = "Convert(DateTime, " & "'" & CStr(Year(CDate(oIn))) & "-" & CStr(Month(CDate(oIn))) & "-" & CStr(DateAndTime.Day(CDate(oIn))) & " " & CStr(Hour(CDate(oIn))) & ":" & CStr(Minute(CDate(oIn))) & ":" & CStr(Second(CDate(oIn))) & "', 102)"
 
         End If
 

@@ -333,15 +333,15 @@ Public Class frmUtilizadores
         If bPodeCarregarComboTpdoc Then
 
             With Me.Cb_DesTpDoc
-                .DataSource = oUtilizador.DocNext_TpDoc_get(Me.cb_Operacoes.SelectedValue.ToString)
                 .DisplayMember = "Nome"
                 .ValueMember = "Cod"
+                .DataSource = oUtilizador.DocNext_TpDoc_get(Me.cb_Operacoes.SelectedValue.ToString)
             End With
 
             With Me.Cb_OrTpdoc
-                .DataSource = oUtilizador.DocNext_TpDoc_get(Me.cb_Operacoes.SelectedValue.ToString)
                 .DisplayMember = "Nome"
                 .ValueMember = "Cod"
+                .DataSource = oUtilizador.DocNext_TpDoc_get(Me.cb_Operacoes.SelectedValue.ToString)
             End With
         End If
 

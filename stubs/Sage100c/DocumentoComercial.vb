@@ -184,13 +184,17 @@ Public Class DocumentoComercial
             ok = True
             h.NossoNoDocumento = numero
             h.Ano = ano
-            Registar(String.Format("InsertFromVelvovoDoc {0}-{1}-{2}-{3} com {4} linhas", h.TipoDocumento, h.Serie, numero, ano, numLinha), Logger.LogEntryType.Information)
         Catch ex As Exception
             res = New Result(Result.EnumResultType.Error, ex.Message)
-            Registar("InsertFromVelvovoDoc Erro " & ex.Message, Logger.LogEntryType.Error)
         Finally
             Fechar(ok)
         End Try
+        ' Logged once the transaction is closed, since the log may write to the same database.
+        If ok Then
+            Registar(String.Format("InsertFromVelvovoDoc {0}-{1}-{2}-{3} com {4} linhas", h.TipoDocumento, h.Serie, h.NossoNoDocumento, h.Ano, doc.Lines.Count), Logger.LogEntryType.Information)
+        Else
+            Registar("InsertFromVelvovoDoc Erro " & res.Mensagem, Logger.LogEntryType.Error)
+        End If
         doc.Res.Tipo = res.Tipo
         doc.Res.Mensagem = res.Mensagem
         Return res
@@ -234,13 +238,12 @@ Public Class DocumentoComercial
             Exec("DELETE FROM [DOCGCLIN] WHERE [TPDOCUM] = @t AND [SERIE] = @s AND [NNUMDOC] = @n AND [ANO] = @a", "@t", tipoDocumento, "@s", s, "@n", numero, "@a", ano)
             Exec("DELETE FROM [DOCGCCAB] WHERE [TPDOC] = @t AND [SERIE] = @s AND [NNUMDOC] = @n AND [ANO] = @a", "@t", tipoDocumento, "@s", s, "@n", numero, "@a", ano)
             ok = True
-            Registar(String.Format("Delete {0}-{1}-{2}-{3}", tipoDocumento, serie, numero, ano), Logger.LogEntryType.Information)
         Catch ex As Exception
             res = New Result(Result.EnumResultType.Error, ex.Message)
-            Registar("Delete Erro " & ex.Message, Logger.LogEntryType.Error)
         Finally
             Fechar(ok)
         End Try
+        Registar(If(ok, String.Format("Delete {0}-{1}-{2}-{3}", tipoDocumento, serie, numero, ano), "Delete Erro " & res.Mensagem), If(ok, Logger.LogEntryType.Information, Logger.LogEntryType.Error))
         Return res
     End Function
 

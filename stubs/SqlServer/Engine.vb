@@ -42,9 +42,22 @@ Public Module Engine
     Public Sub CreateCatalog(name As String)
         SyncLock catalogLock
             If CatalogExists(name) Then Throw New SqlError(1801, "Database '" & name & "' already exists. Choose a different database name.")
-            Using c As New SqliteConnection("Data Source=" & CatalogPath(name) & ";Version=3;")
+            Using c As New SqliteConnection("Data Source=" & CatalogPath(name) & ";Version=3;Journal Mode=WAL;")
                 c.Open()
                 Using cmd As New SqliteCommand("PRAGMA journal_mode=WAL", c)
+                    cmd.ExecuteNonQuery()
+                End Using
+            End Using
+        End SyncLock
+    End Sub
+
+    ''' <summary>Copies a catalog (its tables and rows) to a new catalog.</summary>
+    Public Sub CloneCatalog(source As String, target As String)
+        SyncLock catalogLock
+            If CatalogExists(target) Then Throw New SqlError(1801, "Database '" & target & "' already exists. Choose a different database name.")
+            Using c As New SqliteConnection("Data Source=" & CatalogPath(source) & ";Version=3;Journal Mode=WAL;")
+                c.Open()
+                Using cmd As New SqliteCommand("VACUUM INTO '" & CatalogPath(target).Replace("'", "''") & "'", c)
                     cmd.ExecuteNonQuery()
                 End Using
             End Using
@@ -206,7 +219,7 @@ Public Class EngineSession
             Throw New SqlError(4060, "Cannot open database """ & cat & """ requested by the login. The login failed.", 11)
         End If
         Catalog = cat
-        conn = New SqliteConnection("Data Source=" & CatalogPath(cat) & ";Version=3;")
+        conn = New SqliteConnection("Data Source=" & CatalogPath(cat) & ";Version=3;Journal Mode=WAL;")
         conn.Open()
         Exec("PRAGMA busy_timeout=20000")
         Exec("PRAGMA journal_mode=WAL")

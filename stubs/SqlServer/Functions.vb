@@ -377,3 +377,23 @@ Public Class FnIsNumeric
         Return If(Not IsNull(args(0)) AndAlso TryNumber(args(0), d), 1L, 0L)
     End Function
 End Class
+
+' Text columns: case-insensitive, accent-sensitive, trailing spaces ignored (SQL Server's default collation).
+<SqliteFunction(Name:="TSQLCI", FuncType:=FunctionType.Collation)>
+Public Class CollateCi
+    Inherits SqliteFunction
+    Public Overrides Function Compare(param1 As String, param2 As String) As Integer
+        Return String.Compare(If(param1, "").TrimEnd(" "c), If(param2, "").TrimEnd(" "c), CultureInfo.InvariantCulture, CompareOptions.IgnoreCase)
+    End Function
+End Class
+
+' Date columns: texts compare as the dates they hold ('2024-12-25' equals '2024-12-25 00:00:00.000').
+<SqliteFunction(Name:="TSQLDATE", FuncType:=FunctionType.Collation)>
+Public Class CollateDate
+    Inherits SqliteFunction
+    Public Overrides Function Compare(param1 As String, param2 As String) As Integer
+        Dim a, b As DateTime
+        If Engine.TryParseDate(param1, a) AndAlso Engine.TryParseDate(param2, b) Then Return a.CompareTo(b)
+        Return String.CompareOrdinal(param1, param2)
+    End Function
+End Class

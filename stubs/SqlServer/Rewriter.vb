@@ -458,6 +458,7 @@ Public Class Rewriter
             Return t
         End If
         If t.IsWord("CURRENT_TIMESTAMP") Then Return W(NowExpr)
+        If (t.Kind = TokKind.Word OrElse t.Kind = TokKind.QName) AndAlso t.Text.IndexOf("_CI_", StringComparison.OrdinalIgnoreCase) > 0 Then Return W("TSQLCI")
         Return t
     End Function
 
@@ -555,6 +556,9 @@ Public Class Rewriter
 
     Private Shared ReadOnly CharTypes As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase) From {
         "char", "varchar", "nchar", "nvarchar", "text", "ntext", "sysname", "xml", "uniqueidentifier"}
+
+    Private Shared ReadOnly DateTypes As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase) From {
+        "datetime", "smalldatetime", "date", "datetime2"}
 
     ''' <summary>CREATE TABLE name ( ... ) [ON [PRIMARY]] -> SQLite CREATE TABLE.</summary>
     Public Function CreateTable(all As List(Of Token)) As String
@@ -672,7 +676,8 @@ Public Class Rewriter
             sb.Append(" INTEGER PRIMARY KEY AUTOINCREMENT")
         Else
             If typeSql <> "" Then sb.Append(" " & typeSql)
-            If CharTypes.Contains(baseType) Then sb.Append(" COLLATE NOCASE")
+            If CharTypes.Contains(baseType) Then sb.Append(" COLLATE TSQLCI")
+            If DateTypes.Contains(baseType) Then sb.Append(" COLLATE TSQLDATE")
             If isPk AndAlso Not forAlter Then sb.Append(" PRIMARY KEY")
             If isUnique AndAlso Not forAlter Then sb.Append(" UNIQUE")
         End If

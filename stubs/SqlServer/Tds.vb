@@ -498,6 +498,7 @@ Public Class TdsSession
 
     Private Sub Send(w As TdsWriter, Optional type As Integer = 4)
         Dim data = w.Buf.ToArray()
+        If Program.Verbose Then Program.Log("  <- " & BitConverter.ToString(data, 0, Math.Min(data.Length, 400)))
         Dim max As Integer = packetSize - 8
         Dim offset As Integer = 0
         Dim id As Integer = 1
@@ -550,6 +551,8 @@ Public Class TdsSession
             engine = New EngineSession(db)
         Catch ex As SqlError
             w.ErrorToken(ex.Number, ex.Severity, ex.Message)
+            Dim user As String = Encoding.Unicode.GetString(msg, BitConverter.ToUInt16(msg, 40), BitConverter.ToUInt16(msg, 42) * 2)
+            w.ErrorToken(18456, 14, "Login failed for user '" & user & "'.")
             w.Done(&HFD, &H2, 0, 0)
             Send(w)
             Return False
@@ -622,8 +625,6 @@ Public Class TdsSession
         Execute(sql, pars, True)
     End Sub
 
-    Public Shared ErrorFlag As Boolean = Environment.GetEnvironmentVariable("SQLSTANDIN_ERRFLAG") = "1"
-
     Private Sub WriteError(w As TdsWriter, ex As Exception)
         Dim se = TryCast(ex, SqlError)
         If se IsNot Nothing Then
@@ -658,7 +659,7 @@ Public Class TdsSession
             End If
         Next
         If failure IsNot Nothing Then WriteError(w, failure)
-        Dim st As Integer = If(failure IsNot Nothing AndAlso ErrorFlag, &H2, 0)
+        Dim st As Integer = If(failure IsNot Nothing, &H2, 0)
         If isRpc Then
             w.U8(&H79) : w.U32(0)
             w.Done(&HFE, st, 0, 0)

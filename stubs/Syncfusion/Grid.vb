@@ -78,8 +78,6 @@ Namespace Global.Syncfusion.Windows.Forms.Grid
         Private mDataSource As Object
         Private mDisplayMember As String = ""
         Private mValueMember As String = ""
-        Private mInterior As Syncfusion.Drawing.BrushInfo
-        Private mTextColor As Color = Color.Empty
         Private mProgressBar As New GridProgressBarInfo()
         Private mText As String = ""
 
@@ -166,35 +164,6 @@ Namespace Global.Syncfusion.Windows.Forms.Grid
             End Get
             Set(value As String)
                 mValueMember = value
-                Notify()
-            End Set
-        End Property
-
-        Public Property Interior As Syncfusion.Drawing.BrushInfo
-            Get
-                Return mInterior
-            End Get
-            Set(value As Syncfusion.Drawing.BrushInfo)
-                mInterior = value
-                Notify()
-            End Set
-        End Property
-
-        Public Property BackColor As Color
-            Get
-                Return If(mInterior Is Nothing, Color.Empty, mInterior.BackColor)
-            End Get
-            Set(value As Color)
-                Interior = New Syncfusion.Drawing.BrushInfo(value)
-            End Set
-        End Property
-
-        Public Property TextColor As Color
-            Get
-                Return mTextColor
-            End Get
-            Set(value As Color)
-                mTextColor = value
                 Notify()
             End Set
         End Property
@@ -316,19 +285,6 @@ Namespace Global.Syncfusion.Windows.Forms.Grid
         Public Shared Function CenterPoint(r As Rectangle) As Point
             Return New Point(r.X + r.Width \ 2, r.Y + r.Height \ 2)
         End Function
-    End Class
-
-End Namespace
-
-Namespace Global.Syncfusion.Drawing
-
-    ''' <summary>The fill of a cell (a plain colour here).</summary>
-    Public Class BrushInfo
-        Public Sub New(backColor As Color)
-            Me.BackColor = backColor
-        End Sub
-
-        Public ReadOnly Property BackColor As Color
     End Class
 
 End Namespace

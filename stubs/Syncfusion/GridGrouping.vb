@@ -327,15 +327,6 @@ Namespace Global.Syncfusion.Windows.Forms.Grid.Grouping
             End Get
         End Property
 
-        ''' <summary>The record of the current row, or Nothing.</summary>
-        Public ReadOnly Property CurrentRecord As Syncfusion.Grouping.Record
-            Get
-                Dim row As System.Windows.Forms.DataGridViewRow = mOwner.TableControl.CurrentRow
-                If row Is Nothing OrElse row.IsNewRow OrElse row.DataBoundItem Is Nothing Then Return Nothing
-                Return New Syncfusion.Grouping.Record(mOwner, row.DataBoundItem)
-            End Get
-        End Property
-
         Public Property DefaultCaptionRowHeight As Integer
             Get
                 Return mCaptionHeight
@@ -395,33 +386,6 @@ Namespace Global.Syncfusion.Windows.Forms.Grid.Grouping
 
     Public Delegate Sub GridTableCellStyleInfoEventHandler(sender As Object, e As GridTableCellStyleInfoEventArgs)
 
-    ''' <summary>The cell clicked: RowIndex and ColIndex of the TableControl (DataGridView) cell.</summary>
-    Public Class GridCellClickEventArgs
-        Inherits EventArgs
-
-        Friend Sub New(rowIndex As Integer, colIndex As Integer)
-            Me.RowIndex = rowIndex
-            Me.ColIndex = colIndex
-        End Sub
-
-        Public ReadOnly Property RowIndex As Integer
-        Public ReadOnly Property ColIndex As Integer
-    End Class
-
-    Public Class GridTableControlCellClickEventArgs
-        Inherits EventArgs
-
-        Friend Sub New(tableControl As GridTableControl, inner As GridCellClickEventArgs)
-            Me.TableControl = tableControl
-            Me.Inner = inner
-        End Sub
-
-        Public ReadOnly Property TableControl As GridTableControl
-        Public ReadOnly Property Inner As GridCellClickEventArgs
-    End Class
-
-    Public Delegate Sub GridTableControlCellClickEventHandler(sender As Object, e As GridTableControlCellClickEventArgs)
-
     ''' <summary>
     ''' A grid over a DataTable, DataView or list given as DataSource. TableDescriptor.Columns holds one column per
     ''' bound field, VisibleColumns the ones shown; Table gives the records. The rows are drawn by TableControl,
@@ -446,8 +410,6 @@ Namespace Global.Syncfusion.Windows.Forms.Grid.Grouping
         Private Const RowHeaderWidth As Integer = 20
 
         Public Event QueryCellStyleInfo As GridTableCellStyleInfoEventHandler
-        Public Event TableControlCellClick As GridTableControlCellClickEventHandler
-        Public Event TableControlCellDoubleClick As GridTableControlCellClickEventHandler
 
         Public Sub New()
             TableControl = New GridTableControl(Me)
@@ -476,8 +438,6 @@ Namespace Global.Syncfusion.Windows.Forms.Grid.Grouping
             End With
             AddHandler TableControl.CellFormatting, AddressOf TableControl_CellFormatting
             AddHandler TableControl.CellPainting, AddressOf TableControl_CellPainting
-            AddHandler TableControl.CellClick, AddressOf TableControl_CellClick
-            AddHandler TableControl.CellDoubleClick, AddressOf TableControl_CellDoubleClick
             AddHandler TableControl.DataError, Sub(s, e) e.ThrowException = False
             AddHandler TableControl.Resize, Sub(s, e) ApplyColWidths()
             AddHandler TableControl.DataBindingComplete, Sub(s, e) ApplyRowHeights()
@@ -690,8 +650,7 @@ Namespace Global.Syncfusion.Windows.Forms.Grid.Grouping
             Dim style As GridTableCellStyleInfo = col.Appearance.AnyRecordFieldCell.CloneStyle(Of GridTableCellStyleInfo)()
             Dim value As Object = FieldProperty(col.Name).GetValue(item)
             style.Text = FormatValue(value, style)
-            Dim rec As New Syncfusion.Grouping.Record(Me, item)
-            Dim id As New GridTableCellStyleInfoIdentity(col, New Syncfusion.Grouping.Element(Syncfusion.Grouping.DisplayElementKind.Record, rec))
+            Dim id As New GridTableCellStyleInfoIdentity(col, New Syncfusion.Grouping.Element(Syncfusion.Grouping.DisplayElementKind.Record))
             RaiseEvent QueryCellStyleInfo(Me, New GridTableCellStyleInfoEventArgs(id, style))
             Return style
         End Function
@@ -814,8 +773,14 @@ Namespace Global.Syncfusion.Windows.Forms.Grid.Grouping
                 Dim alpha As Color = TableModel.Options.AlphaBlendSelectionColor
                 If mAlpha <> Color.FromArgb(64, 0, 120, 215) Then alpha = mAlpha
                 Dim selBack As Color = If(TableOptions.SelectionBackColor.IsEmpty, Blend(alpha, SystemColors.Window), TableOptions.SelectionBackColor)
+                Dim selText As Color = If(TableOptions.SelectionTextColor.IsEmpty, SystemColors.WindowText, TableOptions.SelectionTextColor)
+                ' Without ListBoxSelectionMode no row shows as selected.
+                If TableOptions.ListBoxSelectionMode = System.Windows.Forms.SelectionMode.None Then
+                    selBack = SystemColors.Window
+                    selText = SystemColors.WindowText
+                End If
                 .DefaultCellStyle.SelectionBackColor = selBack
-                .DefaultCellStyle.SelectionForeColor = If(TableOptions.SelectionTextColor.IsEmpty, SystemColors.WindowText, TableOptions.SelectionTextColor)
+                .DefaultCellStyle.SelectionForeColor = selText
             End With
             GridGroupDropArea.Visible = mShowGroupDropArea
             mCaption.Visible = TopLevelGroupOptions.ShowCaption AndAlso mList IsNot Nothing
@@ -850,8 +815,6 @@ Namespace Global.Syncfusion.Windows.Forms.Grid.Grouping
             Dim st As GridTableCellStyleInfo = CellStyle(row.DataBoundItem, d)
             e.Value = st.Text
             e.FormattingApplied = True
-            If Not st.BackColor.IsEmpty Then e.CellStyle.BackColor = st.BackColor
-            If Not st.TextColor.IsEmpty Then e.CellStyle.ForeColor = st.TextColor
         End Sub
 
         Private Sub TableControl_CellPainting(sender As Object, e As System.Windows.Forms.DataGridViewCellPaintingEventArgs)
@@ -860,15 +823,33 @@ Namespace Global.Syncfusion.Windows.Forms.Grid.Grouping
             If row.IsNewRow OrElse row.DataBoundItem Is Nothing Then Return
             Dim st As GridTableCellStyleInfo = CellStyle(row.DataBoundItem, Descriptor(e.ColumnIndex))
             e.PaintBackground(e.ClipBounds, False)
-            DrawProgressBar(e.Graphics, e.CellBounds, st, e.CellStyle.Font)
+            Syncfusion.Drawing.BrushPaint.DrawProgressBar(e.Graphics, e.CellBounds, st, e.CellStyle.Font)
             e.Handled = True
         End Sub
 
+#End Region
+
+        ''' <summary>A column whose cells the grid paints as progress bars.</summary>
+        Private Class ProgressBarColumn
+            Inherits System.Windows.Forms.DataGridViewTextBoxColumn
+        End Class
+
+    End Class
+
+End Namespace
+
+Namespace Global.Syncfusion.Drawing
+
+    ''' <summary>Painting shared by the grid and its printout.</summary>
+    Public NotInheritable Class BrushPaint
+        Private Sub New()
+        End Sub
+
         ''' <summary>Draws a progress-bar cell: the bar for ProgressValue (0-100) and the percentage.</summary>
-        Friend Shared Sub DrawProgressBar(g As Graphics, bounds As Rectangle, st As GridStyleInfo, font As Font)
+        Friend Shared Sub DrawProgressBar(g As Graphics, bounds As Rectangle, st As Syncfusion.Windows.Forms.Grid.GridStyleInfo, font As Font)
             Dim r As New Rectangle(bounds.X + 2, bounds.Y + 2, bounds.Width - 5, bounds.Height - 5)
             If r.Width <= 0 OrElse r.Height <= 0 Then Return
-            Dim pb As GridProgressBarInfo = st.ProgressBar
+            Dim pb As Syncfusion.Windows.Forms.Grid.GridProgressBarInfo = st.ProgressBar
             Dim fraction As Double = Math.Min(100, Math.Max(0, pb.ProgressValue)) / 100.0
             Dim filled As New Rectangle(r.X, r.Y, CInt(r.Width * fraction), r.Height)
             If filled.Width > 0 Then
@@ -881,22 +862,6 @@ Namespace Global.Syncfusion.Windows.Forms.Grid.Grouping
                 g.DrawString(CInt(fraction * 100).ToString() & " %", font, b, New RectangleF(r.X, r.Y, r.Width, r.Height), sf)
             End Using
         End Sub
-
-        Private Sub TableControl_CellClick(sender As Object, e As System.Windows.Forms.DataGridViewCellEventArgs)
-            RaiseEvent TableControlCellClick(Me, New GridTableControlCellClickEventArgs(TableControl, New GridCellClickEventArgs(e.RowIndex, e.ColumnIndex)))
-        End Sub
-
-        Private Sub TableControl_CellDoubleClick(sender As Object, e As System.Windows.Forms.DataGridViewCellEventArgs)
-            RaiseEvent TableControlCellDoubleClick(Me, New GridTableControlCellClickEventArgs(TableControl, New GridCellClickEventArgs(e.RowIndex, e.ColumnIndex)))
-        End Sub
-
-#End Region
-
-        ''' <summary>A column whose cells the grid paints as progress bars.</summary>
-        Private Class ProgressBarColumn
-            Inherits System.Windows.Forms.DataGridViewTextBoxColumn
-        End Class
-
     End Class
 
 End Namespace

@@ -148,20 +148,13 @@ Namespace Global.Syncfusion.Grouping
         End Sub
     End Class
 
-    ''' <summary>What a grid cell shows: its kind, and for a record cell the record.</summary>
+    ''' <summary>What a grid cell shows.</summary>
     Public Class Element
-        Private ReadOnly mRecord As Record
-
-        Friend Sub New(kind As DisplayElementKind, record As Record)
+        Friend Sub New(kind As DisplayElementKind)
             Me.Kind = kind
-            mRecord = record
         End Sub
 
         Public ReadOnly Property Kind As DisplayElementKind
-
-        Public Function GetRecord() As Record
-            Return mRecord
-        End Function
     End Class
 
 End Namespace

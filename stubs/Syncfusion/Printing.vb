@@ -22,7 +22,7 @@ Namespace Global.Syncfusion.GridHelperClasses
     ''' <summary>
     ''' Prints the visible columns and records of the grid whose TableControl it is given: each page has the
     ''' header band (HeaderHeight, drawn by DrawGridPrintHeader), the column headers and as many records as fit,
-    ''' and the footer band (FooterHeight, drawn by DrawGridPrintFooter). ScaleColumnsToFitPage shrinks the
+    ''' and the footer band (FooterHeight, drawn by DrawGridPrintFooter). ScaleColumnsToFitPage scales the
     ''' columns to the page width.
     ''' </summary>
     Public Class GridPrintDocumentAdv
@@ -58,24 +58,16 @@ Namespace Global.Syncfusion.GridHelperClasses
 
         Protected Overrides Sub OnBeginPrint(e As System.Drawing.Printing.PrintEventArgs)
             MyBase.OnBeginPrint(e)
-            Dim list As New ArrayList(mGrid.RecordItems())
-            mItems = list
+            mItems = New ArrayList(mGrid.RecordItems())
             mNextRecord = 0
             mPageNumber = 0
-            Dim bounds As Rectangle = DefaultPageSettings.Bounds
-            Dim m As System.Drawing.Printing.Margins = DefaultPageSettings.Margins
-            bounds = New Rectangle(bounds.Left + m.Left, bounds.Top + m.Top, bounds.Width - m.Left - m.Right, bounds.Height - m.Top - m.Bottom)
-            Using bmp As New Bitmap(1, 1), g As Graphics = Graphics.FromImage(bmp)
-                g.PageUnit = GraphicsUnit.Display
-                Dim per As Integer = RecordsPerPage(g, bounds)
-                mPageCount = Math.Max(1, CInt(Math.Ceiling(list.Count / per)))
-            End Using
         End Sub
 
         Protected Overrides Sub OnPrintPage(e As System.Drawing.Printing.PrintPageEventArgs)
             MyBase.OnPrintPage(e)
             Dim g As Graphics = e.Graphics
             Dim area As Rectangle = e.MarginBounds
+            If mPageNumber = 0 Then mPageCount = Math.Max(1, CInt(Math.Ceiling(mItems.Count / RecordsPerPage(g, area))))
             mPageNumber += 1
 
             Dim headerRect As New Rectangle(area.Left, area.Top, area.Width, HeaderHeight)
@@ -86,8 +78,10 @@ Namespace Global.Syncfusion.GridHelperClasses
             Dim widths As New List(Of Single)
             Dim total As Single = 0
             For Each c As Syncfusion.Windows.Forms.Grid.Grouping.GridColumnDescriptor In cols
-                widths.Add(c.Width)
-                total += c.Width
+                Dim shown As System.Windows.Forms.DataGridViewColumn = mGrid.TableControl.Columns(c.Name)
+                Dim w As Integer = If(shown Is Nothing, c.Width, shown.Width)
+                widths.Add(w)
+                total += w
             Next
             Dim scale As Single = If(ScaleColumnsToFitPage AndAlso total > 0, area.Width / total, 1.0F)
 
@@ -117,7 +111,7 @@ Namespace Global.Syncfusion.GridHelperClasses
                         Dim st As Syncfusion.Windows.Forms.Grid.GridStyleInfo = mGrid.CellStyle(mItems(r), cols(i))
                         Dim cell As New RectangleF(x + 2, y, w - 4, rh)
                         If st.CellType = Syncfusion.Windows.Forms.Grid.GridCellTypeName.ProgressBar Then
-                            Syncfusion.Windows.Forms.Grid.Grouping.GridGroupingControl.DrawProgressBar(g, Rectangle.Round(cell), st, mGrid.Font)
+                            Syncfusion.Drawing.BrushPaint.DrawProgressBar(g, Rectangle.Round(cell), st, mGrid.Font)
                         Else
                             sf.Alignment = If(st.HorizontalAlignment = Syncfusion.Windows.Forms.Grid.GridHorizontalAlignment.Center, StringAlignment.Center,
                                            If(st.HorizontalAlignment = Syncfusion.Windows.Forms.Grid.GridHorizontalAlignment.Right, StringAlignment.Far, StringAlignment.Near))

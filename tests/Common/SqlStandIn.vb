@@ -4,7 +4,7 @@ Public Module SqlStandIn
     Private ReadOnly startLock As New Object()
     Private port As Integer
     Private counter As Integer
-    Private sourceFile As String
+    Private erpTemplate As String
 
     ''' <summary>"127.0.0.1,port" of the running stand-in (started on first use).</summary>
     Public ReadOnly Property Server As String
@@ -28,31 +28,40 @@ Public Module SqlStandIn
         Return b.ConnectionString
     End Function
 
-    ''' <summary>Creates a fresh catalog; withErp loads stubs/Sage100c/empresa.sql and 005_PIckingBO/src/Scripts/TB*.sql.</summary>
-    Public Function NewCatalog(Optional withErp As Boolean = True, <System.Runtime.CompilerServices.CallerFilePath> Optional callerFile As String = "") As String
-        If sourceFile Is Nothing Then sourceFile = callerFile
+    ''' <summary>Creates a fresh catalog (CREATE DATABASE on master); withErp loads stubs/Sage100c/empresa.sql and 005_PIckingBO/src/Scripts/TB*.sql.</summary>
+    Public Function NewCatalog(Optional withErp As Boolean = True) As String
         Dim name As String
         SyncLock startLock
             counter += 1
             name = "T" & counter & "_" & Guid.NewGuid().ToString("N").Substring(0, 6)
         End SyncLock
-        RunBatch("master", "CREATE DATABASE [" & name & "]")
-        If withErp Then
-            Dim root = RepoRoot()
-            Dim files As New List(Of String)
-            If root IsNot Nothing Then
-                files.Add(System.IO.Path.Combine(root, "stubs", "Sage100c", "empresa.sql"))
-                Dim scripts = System.IO.Path.Combine(root, "005_PIckingBO", "src", "Scripts")
-                If System.IO.Directory.Exists(scripts) Then
-                    Dim tb = System.IO.Directory.GetFiles(scripts, "TB*.sql")
-                    Array.Sort(tb, StringComparer.OrdinalIgnoreCase)
-                    files.AddRange(tb)
-                End If
-            End If
-            For Each f In files
-                If System.IO.File.Exists(f) Then RunScript(name, System.IO.File.ReadAllText(f))
-            Next
+        If Not withErp Then
+            RunBatch("master", "CREATE DATABASE [" & name & "]")
+            Return name
         End If
+        SyncLock startLock
+            ' the first ERP catalog is built from the scripts; later ones are copies of it
+            If erpTemplate Is Nothing Then
+                Dim tpl = "ERP_" & Guid.NewGuid().ToString("N").Substring(0, 6)
+                RunBatch("master", "CREATE DATABASE [" & tpl & "]")
+                Dim root = RepoRoot()
+                Dim files As New List(Of String)
+                If root IsNot Nothing Then
+                    files.Add(System.IO.Path.Combine(root, "stubs", "Sage100c", "empresa.sql"))
+                    Dim scripts = System.IO.Path.Combine(root, "005_PIckingBO", "src", "Scripts")
+                    If System.IO.Directory.Exists(scripts) Then
+                        Dim tb = System.IO.Directory.GetFiles(scripts, "TB*.sql")
+                        Array.Sort(tb, StringComparer.OrdinalIgnoreCase)
+                        files.AddRange(tb)
+                    End If
+                End If
+                For Each f In files
+                    If System.IO.File.Exists(f) Then RunScript(tpl, System.IO.File.ReadAllText(f))
+                Next
+                erpTemplate = tpl
+            End If
+        End SyncLock
+        SqlServer.Engine.CloneCatalog(erpTemplate, name)
         Return name
     End Function
 
@@ -86,9 +95,13 @@ Public Module SqlStandIn
         End Using
     End Sub
 
+    Private Function ThisFile(<System.Runtime.CompilerServices.CallerFilePath> Optional f As String = "") As String
+        Return f
+    End Function
+
     ' The repository root: walk up from the test assembly's folder; else from this source file's folder.
     Private Function RepoRoot() As String
-        For Each start In {System.IO.Path.GetDirectoryName(GetType(SqlStandIn).Assembly.Location), System.IO.Path.GetDirectoryName(sourceFile)}
+        For Each start In {System.IO.Path.GetDirectoryName(GetType(SqlStandIn).Assembly.Location), System.IO.Path.GetDirectoryName(ThisFile())}
             Dim d = start
             While Not String.IsNullOrEmpty(d)
                 If System.IO.Directory.Exists(System.IO.Path.Combine(d, "stubs")) AndAlso System.IO.Directory.Exists(System.IO.Path.Combine(d, "005_PIckingBO")) Then Return d

@@ -132,10 +132,10 @@ Public Class Part002Form1Tests
         Chama(f, "frmViewOperacoes_PrintGrid", grd, "Operações", logo)
 
         Dim ppd As PrintPreviewDialog = Application.OpenForms.OfType(Of PrintPreviewDialog).Last()
-        Dim ctl As New Printing.PreviewPrintController()
-        ppd.Document.PrintController = ctl
+        Dim previa As New Printing.PreviewPrintController()
+        ppd.Document.PrintController = previa
         ppd.Document.Print()
-        Using page As New Bitmap(ctl.GetPreviewPageInfo()(0).Image)
+        Using page As New Bitmap(previa.GetPreviewPageInfo()(0).Image)
             Dim cor = Function(x0 As Double, x1 As Double, y0 As Double, y1 As Double, teste As Func(Of Color, Boolean)) As Boolean
                           For x As Integer = CInt(page.Width * x0) To CInt(page.Width * x1) - 1
                               For y As Integer = CInt(page.Height * y0) To CInt(page.Height * y1) - 1

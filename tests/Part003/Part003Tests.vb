@@ -165,6 +165,8 @@ Public Class Part003Tests
             Xunit.Assert.Contains("A003", pic("IntegrResultTexto").ToString())
         Next
         Xunit.Assert.Equal(0, Ler("SELECT * FROM DOCGCCAB WHERE TPDOC = 'GR'").Rows.Count)
+        ' The ERP's refusal reaches the provider's log as an error entry.
+        Xunit.Assert.Equal(1, Ler("SELECT * FROM velvovoKernel_Log WHERE Tipo = 'Error' AND Origem = 'velvovoPicking5 M22' AND Mensagem LIKE 'WEB004 %A003%'").Rows.Count)
     End Sub
 
     ' A failure after the document went into the ERP (as Integrador reports any later step):

@@ -53,7 +53,7 @@ Public Module Part004ScreensDados
 
     ''' <summary>As Form1.OnComandoSelected: TopLevel False, added to the body panel, no border, docked, visible.</summary>
     Public Function Embutir(frm As System.Windows.Forms.Form, Optional modulos As String = Nothing) As System.Windows.Forms.Form
-        Dim host As New System.Windows.Forms.Form With {.Width = 1300, .Height = 700}
+        Dim host As New System.Windows.Forms.Form With {.StartPosition = System.Windows.Forms.FormStartPosition.Manual, .Left = 0, .Top = 0, .Width = 1270, .Height = 700}
         Dim pnlBody As New System.Windows.Forms.Panel With {.Dock = System.Windows.Forms.DockStyle.Fill}
         host.Controls.Add(pnlBody)
         host.Show()

@@ -120,12 +120,13 @@ Public Class Part004ScreensTests
             Dim g = Grelha(frm)
             Xunit.Assert.Equal(2, g.Table.Records.Count)
             Dim rec = g.Table.Records(0)
-            Xunit.Assert.Equal(CDbl(Valor(b, "SELECT EXISTENC FROM ARTARM WHERE ARMAZEM='A1' AND ARTIGO='" & rec.GetValue("Artigo").ToString & "'")), CDbl(rec.GetValue("ExActual")))
+            Dim artigo = rec.GetValue("Artigo").ToString
+            Xunit.Assert.Equal(CDbl(Valor(b, "SELECT EXISTENC FROM ARTARM WHERE ARMAZEM='A1' AND ARTIGO='" & artigo & "'")), CDbl(rec.GetValue("ExActual")))
 
             rec.SetSelected(True)
             CType(Ctl(frm, "txtContagem"), System.Windows.Forms.TextBox).Text = "995"
             Clicar(frm, "BtAlterar")
-            Xunit.Assert.Equal(995.0, CDbl(Valor(b, "SELECT Qtd_Pic FROM isiPicking5_DocLin WHERE Artigo='" & rec.GetValue("Artigo").ToString & "'")))
+            Xunit.Assert.Equal(995.0, CDbl(Valor(b, "SELECT Qtd_Pic FROM isiPicking5_DocLin WHERE Artigo='" & artigo & "'")))
         Finally
             host.Close()
         End Try

@@ -209,6 +209,10 @@ Public Class Part005Tests
             Xunit.Assert.True(Marcado(Ctl(f, "CheckedListBox_Armazens"), "A1"))
             Xunit.Assert.False(Marcado(Ctl(f, "CheckedListBox_Armazens"), "A2"))
             Xunit.Assert.True(Marcado(Ctl(f, "CheckedListBox_ArmazensVirtuais"), "AV"))
+            ' The series lists follow the document type shown (EFO: "Série 1" and "Todas").
+            Xunit.Assert.Equal("Encomenda a fornecedor", Ctl(f, "Cb_OrTpdoc").Text)
+            Xunit.Assert.Equal(2, Ctl(f, "Cb_OrSerie").Items.Count)
+            Xunit.Assert.Equal(2, Ctl(f, "Cb_DesSerie").Items.Count)
             Dim tv As Windows.Forms.TreeView = Ctl(f, "Tv_OperacoesOpcoes")
             Xunit.Assert.Equal(6, tv.Nodes.Count)
             Dim op10 As Windows.Forms.TreeNode = tv.Nodes("OPE10")
@@ -232,7 +236,7 @@ Public Class Part005Tests
             Dim docs As Data.DataTable = CType(Ctl(f, "Grid_next"), Object).DataSource
             Xunit.Assert.Equal(1, docs.Rows.Count)
             Dim d As Data.DataRow = docs.Rows(0)
-            Xunit.Assert.Equal({"Expedição para cliente", "*", "ECL", "S02", "GR", "2", "1", "0"},
+            Xunit.Assert.Equal({"Expedição para cliente", "S01", "ECL", "S02", "GR", "2", "1", "0"},
                                {d("Operacao"), d("Or-Sector"), d("Or-TpDoc"), d("De-Sector"), d("De-TpDoc"), d("De-Serie"), d("CTB"), d("Finaliza")}.Select(Function(o) o.ToString).ToArray)
 
             ' Anular, confirmed: the user and all its rights are gone.

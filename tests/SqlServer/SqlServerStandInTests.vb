@@ -71,6 +71,8 @@ Public Class SqlServerStandInTests
             Xunit.Assert.Equal(1, dt.Rows.Count)
             Xunit.Assert.Equal(New DateTime(2024, 12, 25), dt.Rows(0)("ENTVIGOR"))
             Xunit.Assert.Equal(1D, dt.Rows(0)("SERIE"))
+            ' text compares like Latin1_General_CI_AS (case, trailing spaces), dates compare as dates
+            Xunit.Assert.Equal(1, Query(cn, "SELECT * FROM NOMSERIE WHERE DESCR = 'SÉRIE 1 ' AND ENTVIGOR = '2024-12-25' AND TIPODOC = @t", P("@t", "ft")).Rows.Count)
             ' CONVERT(NVARCHAR(3), numeric) + string concatenation; NULL propagates through +
             dt = Query(cn, "SELECT SERIE AS [Código], CONVERT(NVARCHAR(3),SERIE) + ' - ' + DESCR AS [Nome] FROM [NOMSERIE] ORDER BY [Código]")
             Xunit.Assert.Equal("1 - Série 1", dt.Rows(0)("Nome"))
@@ -140,7 +142,7 @@ Public Class SqlServerStandInTests
             End Using
             Xunit.Assert.Equal(2, CInt(New System.Data.SqlClient.SqlCommand("SELECT SUM(Id) FROM T", cn).ExecuteScalar()))
             Dim ex = Xunit.Assert.Throws(Of System.Data.SqlClient.SqlException)(Sub() Exec(cn, "SELECT * FROM Nada"))
-            Xunit.Assert.Equal("Invalid object name 'Nada'.", ex.Message)
+            Xunit.Assert.Equal("Invalid object name 'Nada'.", ex.Errors(0).Message)
             Xunit.Assert.Equal(208, ex.Number)
             ex = Xunit.Assert.Throws(Of System.Data.SqlClient.SqlException)(Sub() Exec(cn, "INSERT INTO T (Id) VALUES (2)"))
             Xunit.Assert.Equal(2627, ex.Number)
@@ -148,7 +150,7 @@ Public Class SqlServerStandInTests
             Xunit.Assert.Equal(1, Query(cn, "SELECT * FROM T").Rows.Count)
         End Using
         Dim login = Xunit.Assert.Throws(Of System.Data.SqlClient.SqlException)(Sub() Open("NaoExiste"))
-        Xunit.Assert.Equal("Cannot open database ""NaoExiste"" requested by the login. The login failed.", login.Message)
+        Xunit.Assert.Equal("Cannot open database ""NaoExiste"" requested by the login. The login failed.", login.Errors(0).Message)
         Xunit.Assert.Equal(4060, login.Number)
     End Sub
 
