@@ -241,7 +241,7 @@ Public Class Form1
         mConn = New DbXRTLConnector(ipServer, dbSource, dbUser, dbPass)
         mConn.SysCreateTables()
 
-        Me.Text = Me.Text & "  [ " & HelpDb.DbServer & " - " & HelpDb.DbDataBase & " ]"
+        Me.Text = Split(Me.Text, "  [ ")(0) & "  [ " & HelpDb.DbServer & " - " & HelpDb.DbDataBase & " ]"
 
     End Sub
 

@@ -54,6 +54,11 @@ Public Class FrmAnaliseContagens
             gridGroupingControl1.BrowseOnly = True
             gridGroupingControl1.TableDescriptor.VisibleColumns.Remove("OBS")
             gridGroupingControl1.TableDescriptor.VisibleColumns.Remove("Linha_Id")
+            gridGroupingControl1.TableDescriptor.VisibleColumns.Remove("TpMov")
+            gridGroupingControl1.TableDescriptor.VisibleColumns.Remove("PrecoUnitario")
+            gridGroupingControl1.TableDescriptor.VisibleColumns.Remove("Qtd")
+            gridGroupingControl1.TableDescriptor.VisibleColumns.Remove("Contagem")
+            gridGroupingControl1.TableDescriptor.VisibleColumns.Remove("UNBASE")
 
             gridGroupingControl1.TableDescriptor.Columns("Pic_Id").HeaderText = "Contagem"
             CType(gridGroupingControl1.TableDescriptor.Columns("DataHora").Appearance.AnyRecordFieldCell, Syncfusion.Windows.Forms.Grid.GridStyleInfo).Format = "dd/MM/yyyy HH:mm:ss"

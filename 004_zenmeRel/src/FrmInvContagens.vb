@@ -100,6 +100,12 @@ Public Class FrmInvContagens
             gridGroupingControl1.BrowseOnly = True
             gridGroupingControl1.TableDescriptor.VisibleColumns.Remove("OBS")
             gridGroupingControl1.TableDescriptor.VisibleColumns.Remove("Linha_Id")
+            gridGroupingControl1.TableDescriptor.VisibleColumns.Remove("Estado")
+            gridGroupingControl1.TableDescriptor.VisibleColumns.Remove("TpMov")
+            gridGroupingControl1.TableDescriptor.VisibleColumns.Remove("PrecoUnitario")
+            gridGroupingControl1.TableDescriptor.VisibleColumns.Remove("Qtd")
+            gridGroupingControl1.TableDescriptor.VisibleColumns.Remove("Contagem")
+            gridGroupingControl1.TableDescriptor.VisibleColumns.Remove("UNBASE")
             gridGroupingControl1.TableDescriptor.VisibleColumns.Remove("Preparacao_Id")
 
             gridGroupingControl1.TableDescriptor.Columns("Pic_Id").HeaderText = "Contagem"

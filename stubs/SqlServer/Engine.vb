@@ -528,6 +528,7 @@ Public Class EngineSession
 
     Private Function RunNonQuery(sql As String, rw As Rewriter, curCmd As Integer) As Long
         If fmtOnly Then Return 0
+        If curCmd = 0 Then columnTypes = Nothing
         Program.Log("  -> " & sql)
         Try
             PendingError = Nothing
@@ -550,8 +551,14 @@ Public Class EngineSession
                 Using r = cmd.ExecuteReader()
                     Dim n = r.FieldCount
                     Dim decl(n - 1) As String
+                    Dim st As DataTable = Nothing
+                    Try
+                        st = r.GetSchemaTable()
+                    Catch
+                    End Try
                     For i As Integer = 0 To n - 1
-                        decl(i) = DeclaredType(r, i)
+                        decl(i) = ""
+                        If st IsNot Nothing AndAlso i < st.Rows.Count AndAlso Not TypeOf st.Rows(i)("DataTypeName") Is DBNull Then decl(i) = CStr(st.Rows(i)("DataTypeName"))
                     Next
                     While r.Read()
                         Dim row(n - 1) As Object
@@ -563,6 +570,12 @@ Public Class EngineSession
                     If PendingError IsNot Nothing Then Throw PendingError
                     For i As Integer = 0 To n - 1
                         Dim c = KindFromDecl(decl(i))
+                        If c Is Nothing AndAlso rs.Rows.TrueForAll(Function(x) TypeOf x(i) Is DBNull) AndAlso rw.SelectItems IsNot Nothing AndAlso i < rw.SelectItems.Count Then
+                            Try
+                                c = HintKind(rw.SelectItems(i))
+                            Catch
+                            End Try
+                        End If
                         If c Is Nothing Then c = InferKind(rs.Rows, i)
                         c.Name = r.GetName(i)
                         If c.Kind = ColKind.NVarChar AndAlso c.MaxChars > 0 Then
@@ -589,14 +602,70 @@ Public Class EngineSession
         Return rs
     End Function
 
-    Private Shared Function DeclaredType(r As SqliteDataReader, i As Integer) As String
-        Try
-            Dim st = r.GetSchemaTable()
-            Dim v = st.Rows(i)("DataTypeName")
-            Return If(TypeOf v Is DBNull, "", CStr(v))
-        Catch
-            Return ""
-        End Try
+    ''' <summary>Type of a select-list item when no row tells it: literals, CONVERT/CAST, + with text, CASE, COALESCE,
+    ''' scalar subqueries and column names looked up in the catalog's tables.</summary>
+    Private Function HintKind(item As List(Of Token)) As ColumnInfo
+        If item Is Nothing OrElse item.Count = 0 Then Return Nothing
+        Dim t = item(0)
+        Select Case t.Kind
+            Case TokKind.Str : Return New ColumnInfo With {.Kind = ColKind.NVarChar}
+            Case TokKind.Num : Return New ColumnInfo With {.Kind = If(t.Text.Contains("."), ColKind.Float, ColKind.Int)}
+            Case TokKind.QName : Return ColumnKind(If(item.Count > 2 AndAlso item(1).IsOp("."), item(2).Text, t.Text))
+        End Select
+        If t.IsOp("-") Then Return HintKind(item.GetRange(1, item.Count - 1))
+        If t.IsOp("(") Then
+            Dim fromAt = item.FindIndex(Function(x) x.IsWord("FROM"))
+            If item.Count > 2 AndAlso item(1).IsWord("SELECT") AndAlso fromAt > 2 Then Return HintKind(item.GetRange(2, fromAt - 2))
+            Return HintKind(item.GetRange(1, item.Count - 1))
+        End If
+        If t.Kind <> TokKind.Word Then Return Nothing
+        Dim w = t.Text.ToLowerInvariant()
+        If w.StartsWith("strftime") Then Return New ColumnInfo With {.Kind = ColKind.DateTime}
+        If w.StartsWith("last_insert_rowid") OrElse w = "count" OrElse w = "tsql_len" OrElse w = "tsql_charindex" OrElse w.StartsWith("tsql_date") AndAlso w <> "tsql_dateadd" Then Return New ColumnInfo With {.Kind = ColKind.Int}
+        If w = "tsql_dateadd" Then Return New ColumnInfo With {.Kind = ColKind.DateTime}
+        If w = "tsql_convert" AndAlso item.Count > 2 Then Return KindFromDecl(item(2).Text.Replace("max", "4000"))
+        If w = "tsql_add" Then
+            Dim j = 0
+            While j < item.Count
+                If item(j).IsWord("tsql_convert") AndAlso j + 2 < item.Count Then
+                    Dim k = KindFromDecl(item(j + 2).Text.Replace("max", "4000"))
+                    If k IsNot Nothing AndAlso k.Kind = ColKind.NVarChar Then Return k
+                    j += 3
+                    Continue While
+                End If
+                If item(j).Kind = TokKind.Str AndAlso Not item(j).Text.StartsWith("%") Then Return New ColumnInfo With {.Kind = ColKind.NVarChar}
+                j += 1
+            End While
+            Return HintKind(item.GetRange(2, item.Count - 2))
+        End If
+        If w = "case" Then
+            Dim th = item.FindIndex(Function(x) x.IsWord("THEN"))
+            If th > 0 Then Return HintKind(item.GetRange(th + 1, item.Count - th - 1))
+            Return Nothing
+        End If
+        If (w = "ifnull" OrElse w = "coalesce" OrElse w = "max" OrElse w = "min" OrElse w = "sum" OrElse w = "tsql_left" OrElse w = "tsql_right" OrElse w = "substr" OrElse w = "upper" OrElse w = "lower" OrElse w = "ltrim" OrElse w = "rtrim" OrElse w = "replace") AndAlso item.Count > 2 Then
+            Return HintKind(item.GetRange(2, item.Count - 2))
+        End If
+        If w = "null" OrElse w = "avg" Then Return Nothing
+        Return ColumnKind(If(item.Count > 2 AndAlso item(1).IsOp("."), item(2).Text, t.Text))
+    End Function
+
+    Private columnTypes As Dictionary(Of String, String)
+
+    Private Function ColumnKind(col As String) As ColumnInfo
+        If columnTypes Is Nothing Then
+            columnTypes = New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
+            Using cmd As New SqliteCommand("SELECT p.name, p.type FROM (SELECT name FROM main.sqlite_master WHERE type = 'table' UNION ALL SELECT name FROM temp.sqlite_master WHERE type = 'table') m JOIN pragma_table_info(m.name) p", conn)
+                Using r = cmd.ExecuteReader()
+                    While r.Read()
+                        If Not columnTypes.ContainsKey(r.GetString(0)) Then columnTypes(r.GetString(0)) = r.GetString(1)
+                    End While
+                End Using
+            End Using
+        End If
+        Dim decl As String = Nothing
+        If columnTypes.TryGetValue(col, decl) Then Return KindFromDecl(decl)
+        Return Nothing
     End Function
 
     Private Shared Function RawValue(r As SqliteDataReader, i As Integer) As Object

@@ -294,7 +294,36 @@ Public Class Rewriter
 
     ''' <summary>The general rewrite of an expression / DML / query token list.</summary>
     Public Function Rewrite(toks As List(Of Token)) As String
-        Return Join(Transform(StripSchemas(toks)))
+        Dim out = Transform(StripSchemas(toks))
+        If SelectItems Is Nothing Then SelectItems = ItemsOfSelect(out)
+        Return Join(out)
+    End Function
+
+    ''' <summary>The items of the first SELECT list (rewritten tokens, aliases dropped), for typing empty results.</summary>
+    Public SelectItems As List(Of List(Of Token))
+
+    Private Shared Function ItemsOfSelect(out As List(Of Token)) As List(Of List(Of Token))
+        Dim s = out.FindIndex(Function(t) t.IsWord("SELECT"))
+        If s < 0 Then Return Nothing
+        Dim p = s + 1
+        If p < out.Count AndAlso out(p).IsWord("DISTINCT", "ALL") Then p += 1
+        Dim e = p, d = 0
+        While e < out.Count
+            If out(e).IsOp("(") Then d += 1
+            If out(e).IsOp(")") Then d -= 1
+            If d = 0 AndAlso out(e).IsWord("FROM", "UNION", "WHERE", "ORDER", "GROUP", "LIMIT", "INTO") Then Exit While
+            e += 1
+        End While
+        Dim items = SplitCommas(out, p, e)
+        If items.Exists(Function(it) it.Count > 0 AndAlso it(it.Count - 1).IsOp("*")) Then Return Nothing
+        For Each it In items
+            If it.Count >= 2 AndAlso it(it.Count - 2).IsWord("AS") Then
+                it.RemoveRange(it.Count - 2, 2)
+            ElseIf it.Count >= 2 AndAlso (it(it.Count - 1).Kind = TokKind.QName OrElse it(it.Count - 1).Kind = TokKind.Word) AndAlso Not it(it.Count - 2).IsOp(".") AndAlso Not it(it.Count - 1).IsWord("END") Then
+                it.RemoveAt(it.Count - 1)
+            End If
+        Next
+        Return items
     End Function
 
     Private Const NowExpr As String = "strftime('%Y-%m-%d %H:%M:%f','now','localtime')"

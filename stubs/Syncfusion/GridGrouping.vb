@@ -465,7 +465,6 @@ Namespace Global.Syncfusion.Windows.Forms.Grid.Grouping
         Public Property ShowCurrentCellBorderBehavior As GridShowCurrentCellBorder
         Public Property UseRightToLeftCompatibleTextBox As Boolean
         Public Property VersionInfo As String
-        Public Property WantTabKey As Boolean = True
         Public Property EnableAutoSize As Boolean
         Public Property AllowedOptimizations As Syncfusion.Grouping.EngineOptimizations
 
@@ -498,6 +497,16 @@ Namespace Global.Syncfusion.Windows.Forms.Grid.Grouping
                 ApplyColumns()
                 TableControl.DataSource = mList
                 ApplyOptions()
+            End Set
+        End Property
+
+        ''' <summary>Without WantTabKey the Tab key leaves the grid for the next control.</summary>
+        Public Property WantTabKey As Boolean
+            Get
+                Return Not TableControl.StandardTab
+            End Get
+            Set(value As Boolean)
+                TableControl.StandardTab = Not value
             End Set
         End Property
 

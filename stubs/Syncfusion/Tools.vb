@@ -179,6 +179,7 @@ Namespace Global.Syncfusion.Windows.Forms.Tools
 
         Private ReadOnly mItems As ItemCollection
         Private mMultiColumn As Boolean
+        Private mColumnWidths As List(Of Integer)
 
         Public Sub New()
             mItems = New ItemCollection(Me)
@@ -255,44 +256,47 @@ Namespace Global.Syncfusion.Windows.Forms.Tools
             Return texts
         End Function
 
+        ''' <summary>Before the list opens, each column gets the width of its widest text.</summary>
         Protected Overrides Sub OnDropDown(e As EventArgs)
-            If mMultiColumn AndAlso Items IsNot Nothing Then
-                Dim widest As Integer = Width
+            If mMultiColumn Then
+                Dim base As System.Windows.Forms.ComboBox = Me
+                Dim widths As New List(Of Integer)
                 Using g As Graphics = CreateGraphics()
-                    Dim base As System.Windows.Forms.ComboBox = Me
                     For Each item As Object In base.Items
-                        Dim w As Integer = 0
-                        For Each t As String In ColumnTexts(item)
-                            w += ColumnWidth(g, t)
+                        Dim texts As String() = ColumnTexts(item)
+                        For i As Integer = 0 To texts.Length - 1
+                            Dim w As Integer = CInt(g.MeasureString(texts(i), Font).Width) + 12
+                            If i < widths.Count Then widths(i) = Math.Max(widths(i), w) Else widths.Add(w)
                         Next
-                        widest = Math.Max(widest, w + 20)
                     Next
                 End Using
-                DropDownWidth = Math.Min(widest, 800)
+                mColumnWidths = widths
+                Dim total As Integer = 20
+                For Each w As Integer In widths
+                    total += w
+                Next
+                DropDownWidth = Math.Min(Math.Max(Width, total), 800)
             End If
             MyBase.OnDropDown(e)
         End Sub
-
-        Private Function ColumnWidth(g As Graphics, t As String) As Integer
-            Return Math.Max(60, CInt(g.MeasureString(t, Font).Width) + 12)
-        End Function
 
         Protected Overrides Sub OnDrawItem(e As System.Windows.Forms.DrawItemEventArgs)
             e.DrawBackground()
             If e.Index >= 0 Then
                 Dim base As System.Windows.Forms.ComboBox = Me
                 Dim item As Object = base.Items(e.Index)
-                Dim brush As New SolidBrush(e.ForeColor)
-                If (e.State And System.Windows.Forms.DrawItemState.ComboBoxEdit) <> 0 Then
-                    e.Graphics.DrawString(GetItemText(item), e.Font, brush, e.Bounds.X, e.Bounds.Y)
-                Else
-                    Dim x As Integer = e.Bounds.X
-                    For Each t As String In ColumnTexts(item)
-                        e.Graphics.DrawString(t, e.Font, brush, x, e.Bounds.Y)
-                        x += ColumnWidth(e.Graphics, t)
-                    Next
-                End If
-                brush.Dispose()
+                Using brush As New SolidBrush(e.ForeColor)
+                    If (e.State And System.Windows.Forms.DrawItemState.ComboBoxEdit) <> 0 OrElse mColumnWidths Is Nothing Then
+                        e.Graphics.DrawString(GetItemText(item), e.Font, brush, e.Bounds.X, e.Bounds.Y)
+                    Else
+                        Dim x As Integer = e.Bounds.X
+                        Dim texts As String() = ColumnTexts(item)
+                        For i As Integer = 0 To Math.Min(texts.Length, mColumnWidths.Count) - 1
+                            e.Graphics.DrawString(texts(i), e.Font, brush, x, e.Bounds.Y)
+                            x += mColumnWidths(i)
+                        Next
+                    End If
+                End Using
             End If
             e.DrawFocusRectangle()
         End Sub

@@ -35,9 +35,10 @@ Public Class Part003Tests
                 "De_TpDoc", tipoDoc, "De_Serie", "1", "De_Sector", "S01", "Finaliza", 1, "GeraCtb", 0, "Imprimir", 0, "Observacoes", "Picking " & picId)
     End Sub
 
-    ' A picking line; origem = {tipo, serie, numero, ano} of the order it serves, or Nothing.
-    Private Shared Sub Linha(picId As String, numLinha As Integer, artigo As String, qtdPic As Double, qtdNec As Double, stockArm As Double, Optional origem() As Object = Nothing)
-        Inserir("isiPicking5_DocLin", "Pic_Id", picId, "NumLinha", numLinha, "LinhaRel", 0, "Ordenaca", numLinha,
+    ' A picking line; origem = {tipo, serie, numero, ano} of the order it serves, or Nothing;
+    ' linhaRel = NumLinha of its parent line, or 0.
+    Private Shared Sub Linha(picId As String, numLinha As Integer, artigo As String, qtdPic As Double, qtdNec As Double, stockArm As Double, Optional origem() As Object = Nothing, Optional linhaRel As Integer = 0)
+        Inserir("isiPicking5_DocLin", "Pic_Id", picId, "NumLinha", numLinha, "LinhaRel", linhaRel, "Ordenaca", numLinha,
                 "Or_TpDoc", If(origem Is Nothing, Nothing, origem(0)), "Or_Serie", If(origem Is Nothing, Nothing, origem(1)),
                 "Or_Numero", If(origem Is Nothing, Nothing, origem(2)), "Or_Ano", If(origem Is Nothing, Nothing, origem(3)),
                 "Armazem", "A1", "Artigo", artigo, "Nome", "Artigo " & artigo, "Unidade", "UN", "Qtd_Pic", qtdPic, "Qtd_Nec", qtdNec, "TpLinha", 1,
@@ -110,25 +111,26 @@ Public Class Part003Tests
     End Sub
 
     ' Lines serving an order: a title line for the order, the picked quantity cut to the need with
-    ' the excess on a line of its own without origin, the order's data on the header, and the order
-    ' lines satisfied by what the document took.
+    ' the excess on a line of its own without origin (a child's excess line tied to its parent's
+    ' excess line), the order's data on the header, and the order lines satisfied by what the
+    ' document took.
     <Xunit.Fact>
     Public Sub PickingDeEncomendaSeparaExcessoESatisfazOrigem()
         Dim ecl() As Object = {"ECL", "1", 1, 2026}
         Picking("WEB002", "GR")
         Linha("WEB002", 1, "A001", 12, 10, 1000, ecl)
         Linha("WEB002", 2, "A002", 4, 10, 40, ecl)
+        Linha("WEB002", 3, "L001", 3, 2, 30, ecl, 1)
 
         Dim doc = Integrar("WEB002")
 
         Xunit.Assert.True(doc.Res.Tipo = velvovoKernel2022S.Result.EnumResultType.ok, doc.Res.Mensagem)
         Dim lns = LinhasErp("GR", doc.Header.NossoNoDocumento, 2026)
-        Xunit.Assert.Equal(4, lns.Rows.Count)
+        Dim l = Function(i As Integer) String.Join(" ", lns.Rows(i)("ARTIGO"), CDbl(lns.Rows(i)("QUANT")), lns.Rows(i)("ORDOC"), lns.Rows(i)("LINHAREL"))
+        Xunit.Assert.Equal(6, lns.Rows.Count)
         Xunit.Assert.Equal(4, CInt(lns.Rows(0)("TPLINHA")))
         Xunit.Assert.StartsWith("ECL-1-1-2026 de ", lns.Rows(0)("DESCR").ToString())
-        Xunit.Assert.Equal({"A001", "10", "ECL"}, {lns.Rows(1)("ARTIGO").ToString(), CDbl(lns.Rows(1)("QUANT")).ToString(), lns.Rows(1)("ORDOC").ToString()})
-        Xunit.Assert.Equal({"A002", "4", "ECL"}, {lns.Rows(2)("ARTIGO").ToString(), CDbl(lns.Rows(2)("QUANT")).ToString(), lns.Rows(2)("ORDOC").ToString()})
-        Xunit.Assert.Equal({"A001", "2", ""}, {lns.Rows(3)("ARTIGO").ToString(), CDbl(lns.Rows(3)("QUANT")).ToString(), lns.Rows(3)("ORDOC").ToString()})
+        Xunit.Assert.Equal({"A001 10 ECL 0", "L001 2 ECL 2", "A002 4 ECL 0", "A001 2  0", "L001 1  5"}, {l(1), l(2), l(3), l(4), l(5)})
         Dim cab = Ler("SELECT * FROM DOCGCCAB WHERE TPDOC = 'GR' AND NNUMDOC = @n", "@n", doc.Header.NossoNoDocumento).Rows(0)
         Xunit.Assert.Equal("Rua Exemplo 1", cab("MORADADSG").ToString())
         Xunit.Assert.Equal("PO-778", cab("VNUMDOC").ToString())

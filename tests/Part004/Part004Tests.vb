@@ -56,7 +56,9 @@ Public Class Part004Tests
                                For Each f As System.Windows.Forms.Form In System.Windows.Forms.Application.OpenForms.Cast(Of System.Windows.Forms.Form).ToList()
                                    If f.Modal AndAlso f.Visible AndAlso Not vistos.Contains(f) Then
                                        vistos.Add(f)
-                                       If fila.Count > 0 Then fila.Dequeue()(f) Else sobras.Add(f.Text) : f.Close()
+                                       ' Posted, so the step (and any modal window it opens) runs outside this tick.
+                                       Dim passo As Action(Of System.Windows.Forms.Form) = If(fila.Count > 0, fila.Dequeue(), Sub(x) sobras.Add(x.Text) : Fecha(x))
+                                       f.BeginInvoke(New System.Windows.Forms.MethodInvoker(Sub() passo(f)))
                                        Exit For
                                    End If
                                Next
@@ -82,7 +84,7 @@ Public Class Part004Tests
                End Sub
     End Function
 
-    Private Shared ReadOnly Fecha As Action(Of System.Windows.Forms.Form) = Sub(f) f.Close()
+    Private Shared ReadOnly Fecha As Action(Of System.Windows.Forms.Form) = Sub(f) Responde("")(f)
 
     ' zenmeRel.FrmEditInventarios step: description, warehouse (the other filters at their defaults), "Gravar".
     Private Shared Function Preenche(descr As String, armazem As String) As Action(Of System.Windows.Forms.Form)

@@ -85,7 +85,7 @@ Public Class Part005Tests
         Dim t As New Windows.Forms.Timer With {.Interval = 200}
         AddHandler t.Tick, Sub()
                                For Each f As Windows.Forms.Form In Windows.Forms.Application.OpenForms
-                                   If f.Modal Then
+                                   If f.Modal AndAlso Not f.InvokeRequired Then
                                        t.Stop()
                                        acao(f)
                                        Return
@@ -174,7 +174,7 @@ Public Class Part005Tests
     End Sub
 
     <Xunit.Fact>
-    Public Sub Sistema_SemTabelaDeConfiguracaoAvisaEDevolveVazio()
+    Public Sub SemTabelas_AvisaOuDevolveVazio()
         Dim cat As String = SqlStandIn.NewCatalog(False)
         Using main As New PIcking_BO.FrmMain(SqlStandIn.ConnectionString(cat), Ini(cat))
             Dim db As New PIcking_BO.MasterDB
@@ -183,6 +183,7 @@ Public Class Part005Tests
             Xunit.Assert.Equal("", db.Parametro_Get(1))
             Xunit.Assert.False(db.Parametro_Put(1, "x"))
             Xunit.Assert.Equal({"Deve verificar a base de dados", "Deve verificar a base de dados"}, avisos.ToArray)
+            Xunit.Assert.Null(New PIcking_BO.cl_Utilizadores().Ler("U1"))
         End Using
     End Sub
 
@@ -194,8 +195,15 @@ Public Class Part005Tests
         Exec(cs, "INSERT INTO isiPicking5_OperacoesOpcoes (CodOper, Id, Titulo) VALUES (10, 2, N'')")
         Using main As New PIcking_BO.FrmMain(cs, Ini(cat))
             main.Show()
+            ' An empty code does not let the focus leave the field.
+            Dim f As PIcking_BO.frmUtilizadores = AbreUtilizador(main, "")
+            Dim vazio As New ComponentModel.CancelEventArgs()
+            Evento(f, "tb_Codigo_Validating", vazio)
+            Xunit.Assert.True(vazio.Cancel)
+
             ' New user: code, name, password and warehouses.
-            Dim f As PIcking_BO.frmUtilizadores = AbreUtilizador(main, "U1")
+            Ctl(f, "tb_Codigo").Text = "U1"
+            Evento(f, "tb_Codigo_Validating", New ComponentModel.CancelEventArgs())
             Ctl(f, "Tb_Nome").Text = "Ana"
             Ctl(f, "Tb_Password").Text = "pw"
             Marca(Ctl(f, "CheckedListBox_Armazens"), "A1")
@@ -255,15 +263,21 @@ Public Class Part005Tests
         Dim cs As String = SqlStandIn.ConnectionString(cat)
         Exec(cs, "INSERT INTO isiPicking5_Utilizadores (CodUtil, Nome, Password) VALUES (N'A', N'Um', N''), (N'B', N'Dois', N'')")
         Using main As New PIcking_BO.FrmMain(cs, Ini(cat))
-            Dim lista As New PIcking_BO.cl_Listas
+            main.Show()
+            Dim f As PIcking_BO.frmUtilizadores = AbreUtilizador(main, "")
+            ' "..." with a user picked puts its code in the field; cancelled, it leaves the field as it was.
             Responde(Sub(box)
                          Dim g As Windows.Forms.DataGridView = Ctl(box, "Grelha")
                          g.CurrentCell = g.Rows(1).Cells(0)
                          CType(Ctl(box, "CmdOk"), Windows.Forms.Button).PerformClick()
                      End Sub)
-            Xunit.Assert.Equal("B", lista.Utilizadores)
+            Evento(f, "bt_Lista_Click")
+            Xunit.Assert.Equal("B", Ctl(f, "tb_Codigo").Text)
             Responde(Sub(box) CType(Ctl(box, "CmdCancelar"), Windows.Forms.Button).PerformClick())
-            Xunit.Assert.Equal("", lista.Utilizadores)
+            Evento(f, "bt_Lista_Click")
+            Xunit.Assert.Equal("B", Ctl(f, "tb_Codigo").Text)
+            Responde(Sub(box) CType(Ctl(box, "CmdCancelar"), Windows.Forms.Button).PerformClick())
+            Xunit.Assert.Equal("", New PIcking_BO.cl_Listas().Utilizadores)
         End Using
     End Sub
 

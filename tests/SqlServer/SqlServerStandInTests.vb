@@ -149,7 +149,8 @@ Public Class SqlServerStandInTests
             ' the connection stays usable after an error
             Xunit.Assert.Equal(1, Query(cn, "SELECT * FROM T").Rows.Count)
         End Using
-        Dim login = Xunit.Assert.Throws(Of System.Data.SqlClient.SqlException)(Sub() Open("NaoExiste"))
+        ' 4060 is a transient error for SqlClient, which retries after 10 s unless ConnectRetryCount=0
+        Dim login = Xunit.Assert.Throws(Of System.Data.SqlClient.SqlException)(Sub() Call New System.Data.SqlClient.SqlConnection(SqlStandIn.ConnectionString("NaoExiste") & ";ConnectRetryCount=0").Open())
         Xunit.Assert.Equal("Cannot open database ""NaoExiste"" requested by the login. The login failed.", login.Errors(0).Message)
         Xunit.Assert.Equal(4060, login.Number)
     End Sub
