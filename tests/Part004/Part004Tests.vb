@@ -57,7 +57,8 @@ Public Class Part004Tests
                                    If f.Modal AndAlso f.Visible AndAlso Not vistos.Contains(f) Then
                                        vistos.Add(f)
                                        ' Posted, so the step (and any modal window it opens) runs outside this tick.
-                                       Dim passo As Action(Of System.Windows.Forms.Form) = If(fila.Count > 0, fila.Dequeue(), Sub(x) sobras.Add(x.Text) : Fecha(x))
+                                       Dim passo As Action(Of System.Windows.Forms.Form) = Fecha
+                                       If fila.Count > 0 Then passo = fila.Dequeue() Else sobras.Add(f.Text)
                                        f.BeginInvoke(New System.Windows.Forms.MethodInvoker(Sub() passo(f)))
                                        Exit For
                                    End If

@@ -84,6 +84,7 @@ Public Class Part004ScreensTests
             Xunit.Assert.Equal(1, CInt(Valor(b, "SELECT COUNT(*) FROM DOCGCCAB WHERE TPDOC='II'")))
             Xunit.Assert.Equal(3, CInt(Valor(b, "SELECT COUNT(*) FROM DOCGCLIN WHERE TPDOCUM='II'")))
             Xunit.Assert.Equal(999.0, CDbl(Valor(b, "SELECT QUANT FROM DOCGCLIN WHERE TPDOCUM='II' AND ARTIGO='A001'")))
+            Xunit.Assert.False(IsDBNull(Valor(b, "SELECT DataFecho FROM isiPicking5_InventarioPrepHdr WHERE Id=" & b.PrepId)))
         Finally
             host.Close()
         End Try
