@@ -124,6 +124,7 @@ Public Module Engine
             Case ColKind.Int, ColKind.BigInt, ColKind.SmallInt, ColKind.TinyInt
                 If TypeOf v Is String Then
                     Dim dd As Double
+                    If CStr(v).Trim() = "" Then Return 0L
                     If Not Double.TryParse(CStr(v), NumberStyles.Float, CultureInfo.InvariantCulture, dd) Then Throw New SqlError(245, "Conversion failed when converting the nvarchar value '" & CStr(v) & "' to data type int.")
                     Return CLng(Math.Truncate(dd))
                 End If
@@ -254,6 +255,18 @@ Public Class EngineSession
             tranDepth = 0
         End If
         noCount = False : fmtOnly = False : BrowseMode = False
+        ' a reset connection loses its #temp tables, as on SQL Server
+        Dim temps As New List(Of String)
+        Using cmd As New SqliteCommand("SELECT name FROM temp.sqlite_master WHERE type = 'table' AND name LIKE '#%'", conn)
+            Using r = cmd.ExecuteReader()
+                While r.Read()
+                    temps.Add(r.GetString(0))
+                End While
+            End Using
+        End Using
+        For Each t In temps
+            Exec("DROP TABLE temp.""" & t.Replace("""", """""") & """")
+        Next
     End Sub
 
     Public Sub Close()

@@ -1,7 +1,7 @@
 ' Fixtures for the tests of the inventory screens 5.2-5.6 (zenmeRel): a stand-in catalog with one open
 ' preparation of warehouse A1 (A001, A002, A003 not counted yet), one terminal count "C1" (A001 990,
-' A002 38) and the screens embedded the way Form1 embeds them.
-Public Module Part004ScreensDados
+' A002 38) and the screens embedded the way Form1 embeds them. The test class inherits these helpers.
+Public Class Part004ScreensDados
 
     Public Class Base
         Public Catalogo As String
@@ -9,7 +9,7 @@ Public Module Part004ScreensDados
         Public PrepId As Integer
     End Class
 
-    Public Function NovaBase() As Base
+    Public Shared Function NovaBase() As Base
         Dim b As New Base
         b.Catalogo = SqlStandIn.NewCatalog()
         SqlStandIn.UseHelpDb(b.Catalogo)
@@ -30,7 +30,7 @@ Public Module Part004ScreensDados
         Return b
     End Function
 
-    Public Function Sql(b As Base, texto As String, ParamArray pars() As Object) As Integer
+    Public Shared Function Sql(b As Base, texto As String, ParamArray pars() As Object) As Integer
         Using cn As New System.Data.SqlClient.SqlConnection(b.Cs)
             cn.Open()
             Using cmd As New System.Data.SqlClient.SqlCommand(texto, cn)
@@ -42,7 +42,7 @@ Public Module Part004ScreensDados
         End Using
     End Function
 
-    Public Function Valor(b As Base, texto As String) As Object
+    Public Shared Function Valor(b As Base, texto As String) As Object
         Using cn As New System.Data.SqlClient.SqlConnection(b.Cs)
             cn.Open()
             Using cmd As New System.Data.SqlClient.SqlCommand(texto, cn)
@@ -52,7 +52,7 @@ Public Module Part004ScreensDados
     End Function
 
     ''' <summary>As Form1.OnComandoSelected: TopLevel False, added to the body panel, no border, docked, visible.</summary>
-    Public Function Embutir(frm As System.Windows.Forms.Form, Optional modulos As String = Nothing) As System.Windows.Forms.Form
+    Public Shared Function Embutir(frm As System.Windows.Forms.Form, Optional modulos As String = Nothing) As System.Windows.Forms.Form
         Dim host As New System.Windows.Forms.Form With {.StartPosition = System.Windows.Forms.FormStartPosition.Manual, .Left = 0, .Top = 0, .Width = 1270, .Height = 700}
         Dim pnlBody As New System.Windows.Forms.Panel With {.Dock = System.Windows.Forms.DockStyle.Fill}
         host.Controls.Add(pnlBody)
@@ -69,19 +69,19 @@ Public Module Part004ScreensDados
     End Function
 
     ''' <summary>A designer control or field of the screen (Private/Friend WithEvents).</summary>
-    Public Function Ctl(frm As Object, nome As String) As Object
+    Public Shared Function Ctl(frm As Object, nome As String) As Object
         Dim f = System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic Or System.Reflection.BindingFlags.Public
         Dim p = frm.GetType().GetProperty(nome, f)
         If p IsNot Nothing Then Return p.GetValue(frm)
         Return frm.GetType().GetField(nome, f).GetValue(frm)
     End Function
 
-    Public Function Grelha(frm As Object) As Syncfusion.Windows.Forms.Grid.Grouping.GridGroupingControl
+    Public Shared Function Grelha(frm As Object) As Syncfusion.Windows.Forms.Grid.Grouping.GridGroupingControl
         Return CType(Ctl(frm, "gridGroupingControl1"), Syncfusion.Windows.Forms.Grid.Grouping.GridGroupingControl)
     End Function
 
-    Public Sub Clicar(frm As Object, botao As String)
+    Public Shared Sub Clicar(frm As Object, botao As String)
         CType(Ctl(frm, botao), System.Windows.Forms.Button).PerformClick()
     End Sub
 
-End Module
+End Class

@@ -3,6 +3,7 @@
 ' taken; 5.4's generation is reached through InventarioGerar, which its button calls after the dates dialog.
 <Xunit.Collection("InvHelpDb")>
 Public Class Part004ScreensTests
+    Inherits Part004ScreensDados
 
     <Xunit.Fact>
     Public Sub Contagens_IntegrarSomaAsContagensNaPreparacaoEMarcaAsImportadas()
