@@ -35,7 +35,7 @@ Public Class Licenca
     End Property
 
     Public Function VerificaLicenca() As Boolean
-        mMensagem = String.Format("Não existe uma licença válida para {0} versão {1}." & ControlChars.NewLine & "Contacte a LorveNo, Lda.", Aplicacao, VersaoApp)
+        mMensagem = String.Format("Não existe uma licença válida para {0} versão {1}.", Aplicacao, VersaoApp)
         Return False
     End Function
 

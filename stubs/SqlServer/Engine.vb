@@ -583,14 +583,22 @@ Public Class EngineSession
                     If PendingError IsNot Nothing Then Throw PendingError
                     For i As Integer = 0 To n - 1
                         Dim c = KindFromDecl(decl(i))
-                        If c Is Nothing AndAlso rs.Rows.TrueForAll(Function(x) TypeOf x(i) Is DBNull) AndAlso rw.SelectItems IsNot Nothing AndAlso i < rw.SelectItems.Count Then
+                        If c Is Nothing AndAlso typed AndAlso rw.SelectItems IsNot Nothing AndAlso rw.SelectItems.Count = n Then
+                            ' an expression: the type its T-SQL would have, when every value fits it
                             Try
                                 c = HintKind(rw.SelectItems(i))
+                                If c IsNot Nothing Then
+                                    For Each row In rs.Rows
+                                        ConvertValue(c, row(i))
+                                    Next
+                                End If
                             Catch
+                                c = Nothing
                             End Try
                         End If
                         If c Is Nothing Then c = InferKind(rs.Rows, i)
                         c.Name = r.GetName(i)
+                        If typed AndAlso rw.SelectItems IsNot Nothing AndAlso rw.SelectItems.Count = n AndAlso rw.SelectUnnamed(i) Then c.Name = ""
                         If c.Kind = ColKind.NVarChar AndAlso c.MaxChars > 0 Then
                             For Each row In rs.Rows
                                 Dim sv = TryCast(row(i), String)

@@ -295,14 +295,16 @@ Public Class Rewriter
     ''' <summary>The general rewrite of an expression / DML / query token list.</summary>
     Public Function Rewrite(toks As List(Of Token)) As String
         Dim out = Transform(StripSchemas(toks))
-        If SelectItems Is Nothing Then SelectItems = ItemsOfSelect(out)
+        If SelectItems Is Nothing Then SelectItems = ItemsOfSelect(out, SelectUnnamed)
         Return Join(out)
     End Function
 
     ''' <summary>The items of the first SELECT list (rewritten tokens, aliases dropped), for typing empty results.</summary>
     Public SelectItems As List(Of List(Of Token))
+    ''' <summary>Per select item: True when it is an expression without alias (SQL Server leaves it unnamed).</summary>
+    Public SelectUnnamed As New List(Of Boolean)
 
-    Private Shared Function ItemsOfSelect(out As List(Of Token)) As List(Of List(Of Token))
+    Private Shared Function ItemsOfSelect(out As List(Of Token), unnamed As List(Of Boolean)) As List(Of List(Of Token))
         Dim s = out.FindIndex(Function(t) t.IsWord("SELECT"))
         If s < 0 Then Return Nothing
         Dim p = s + 1
@@ -317,11 +319,16 @@ Public Class Rewriter
         Dim items = SplitCommas(out, p, e)
         If items.Exists(Function(it) it.Count > 0 AndAlso it(it.Count - 1).IsOp("*")) Then Return Nothing
         For Each it In items
+            Dim named = True
             If it.Count >= 2 AndAlso it(it.Count - 2).IsWord("AS") Then
                 it.RemoveRange(it.Count - 2, 2)
             ElseIf it.Count >= 2 AndAlso (it(it.Count - 1).Kind = TokKind.QName OrElse it(it.Count - 1).Kind = TokKind.Word) AndAlso Not it(it.Count - 2).IsOp(".") AndAlso Not it(it.Count - 1).IsWord("END") Then
                 it.RemoveAt(it.Count - 1)
+            ElseIf Not (it.Count = 1 AndAlso (it(0).Kind = TokKind.QName OrElse (it(0).Kind = TokKind.Word AndAlso Not it(0).Text.Contains("("))) OrElse
+                        it.Count = 3 AndAlso it(1).IsOp(".")) Then
+                named = False
             End If
+            unnamed.Add(Not named)
         Next
         Return items
     End Function

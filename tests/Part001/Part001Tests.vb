@@ -1,6 +1,3 @@
-Imports System.IO
-Imports System.Data.SqlClient
-Imports Xunit
 
 ' Does the host's part for the Integrador service (part 001): mono-service calls OnStart/OnStop, the
 ' SCM would call OnCustomCommand, the Timer calls OnTimer. All of them are Protected or Private.

@@ -41,8 +41,9 @@ Public Class Part004Tests
         Return CType(f.Controls.Find(nome, True)(0), T)
     End Function
 
+    ' Raises the button's Click (PerformClick is ignored while a closed dialog has left the form disabled).
     Private Shared Sub Clica(f As System.Windows.Forms.Control, nome As String)
-        C(Of System.Windows.Forms.Button)(f, nome).PerformClick()
+        GetType(System.Windows.Forms.Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(C(Of System.Windows.Forms.Button)(f, nome), {EventArgs.Empty})
     End Sub
 
     ' Runs acao; each modal window it opens (the program's dialogs and message boxes) is handed in turn
@@ -51,11 +52,13 @@ Public Class Part004Tests
         Dim fila As New Queue(Of Action(Of System.Windows.Forms.Form))(passos)
         Dim vistos As New List(Of System.Windows.Forms.Form)
         Dim sobras As New List(Of String)
+        Dim traco As New List(Of String)
         Dim t As New System.Windows.Forms.Timer With {.Interval = 200}
         AddHandler t.Tick, Sub()
                                For Each f As System.Windows.Forms.Form In System.Windows.Forms.Application.OpenForms.Cast(Of System.Windows.Forms.Form).ToList()
                                    If f.Modal AndAlso f.Visible AndAlso Not vistos.Contains(f) Then
                                        vistos.Add(f)
+                                       traco.Add(f.Name & ":" & f.Text)
                                        ' Posted, so the step (and any modal window it opens) runs outside this tick.
                                        Dim passo As Action(Of System.Windows.Forms.Form) = Fecha
                                        If fila.Count > 0 Then passo = fila.Dequeue() Else sobras.Add(f.Text)
@@ -71,8 +74,7 @@ Public Class Part004Tests
             t.Stop()
             t.Dispose()
         End Try
-        Xunit.Assert.Empty(sobras)
-        Xunit.Assert.Empty(fila)
+        Xunit.Assert.True(sobras.Count = 0 AndAlso fila.Count = 0, String.Join(" | ", traco))
     End Sub
 
     ' Message box step: presses the button whose text is resposta (Yes/Sim, No/Não) or closes the box.
