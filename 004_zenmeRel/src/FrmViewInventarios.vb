@@ -56,12 +56,12 @@ Public Class FrmViewInventarios
             gridGroupingControl1.TableDescriptor.VisibleColumns.Remove("Id")
             gridGroupingControl1.TableDescriptor.VisibleColumns.Remove("Gama")
 
-            CType(gridGroupingControl1.TableDescriptor.Columns("DataCriacao").Appearance.AnyRecordFieldCell, GridStyleInfo).Format = "dd/MM/yyyy hh:mm:ss"
+            CType(gridGroupingControl1.TableDescriptor.Columns("DataCriacao").Appearance.AnyRecordFieldCell, GridStyleInfo).Format = "dd/MM/yyyy HH:mm:ss"
             gridGroupingControl1.TableDescriptor.Columns("DataCriacao").HeaderText = "Data Criação"
             CType(gridGroupingControl1.TableDescriptor.Columns("DataCriacao").Appearance.AnyRecordFieldCell, GridStyleInfo).ShowButtons = False
             gridGroupingControl1.TableDescriptor.Columns("DataCriacao").Width = 130
 
-            CType(gridGroupingControl1.TableDescriptor.Columns("DataFecho").Appearance.AnyRecordFieldCell, GridStyleInfo).Format = "dd/MM/yyyy hh:mm:ss"
+            CType(gridGroupingControl1.TableDescriptor.Columns("DataFecho").Appearance.AnyRecordFieldCell, GridStyleInfo).Format = "dd/MM/yyyy HH:mm:ss"
             gridGroupingControl1.TableDescriptor.Columns("DataFecho").HeaderText = "Data Fecho"
             CType(gridGroupingControl1.TableDescriptor.Columns("DataFecho").Appearance.AnyRecordFieldCell, GridStyleInfo).ShowButtons = False
             gridGroupingControl1.TableDescriptor.Columns("DataFecho").Width = 130

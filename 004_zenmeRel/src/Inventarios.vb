@@ -431,7 +431,7 @@ Public Class Inventarios
 
                     'insere o documento
                     oResultTmp = mDocCom.InsertFromVelvovoDoc(doc, Nothing)
-                    If oResultTmp.Tipo = Result.EnumResultType.Success Then DocsCriadosInsert(dtDocsCriados, "ACFI", doc)
+                    If oResultTmp.Tipo = Result.EnumResultType.Success Then DocsCriadosInsert(dtDocsCriados, "ACFI", doc) ' type 0 lines are linked to the ACFI entries
 
                 Case 1 '1 - Parametrizado
 

@@ -13,7 +13,7 @@ Public Module Engine
     Private ReadOnly DateFormats As String() = {
         "yyyy-MM-dd HH:mm:ss.FFFFFFF", "yyyy-MM-dd HH:mm:ss", "yyyy-MM-dd HH:mm", "yyyy-MM-dd", "yyyy-MM-ddTHH:mm:ss.FFFFFFF",
         "yyyy-M-d H:m:s.FFFFFFF", "yyyy-M-d H:m:s", "yyyy-M-d H:m", "yyyy-M-d", "yyyy.M.d H:m:s.FFFFFFF", "yyyy.M.d H:m:s", "yyyy.M.d",
-        "yyyyMMdd", "yyyyMMdd H:m:s", "yyyy/M/d H:m:s", "yyyy/M/d", "M/d/yyyy H:m:s", "M/d/yyyy", "d-M-yyyy", "d-M-yyyy H:m:s", "d.M.yyyy"}
+        "yyyyMMdd", "yyyyMMdd H:m:s", "yyyy/M/d H:m:s", "yyyy/M/d", "M/d/yyyy H:m:s", "M/d/yyyy", "d-M-yyyy", "d-M-yyyy H:m:s", "d.M.yyyy", "d/M/yyyy H:m:s", "d/M/yyyy"}
 
     Public Function TryParseDate(v As Object, ByRef d As DateTime) As Boolean
         If v Is Nothing OrElse TypeOf v Is DBNull Then Return False
@@ -220,15 +220,15 @@ Public Class EngineSession
             Throw New SqlError(4060, "Cannot open database """ & cat & """ requested by the login. The login failed.", 11)
         End If
         Catalog = cat
-        conn = New SqliteConnection("Data Source=" & CatalogPath(cat) & ";Version=3;Journal Mode=WAL;")
+        conn = New SqliteConnection("Data Source=" & CatalogPath(cat) & ";Version=3;Journal Mode=WAL;Default Timeout=10;")
         conn.Open()
-        Exec("PRAGMA busy_timeout=20000")
+        Exec("PRAGMA busy_timeout=10000")
         Exec("PRAGMA journal_mode=WAL")
         Dim catLit = "'" & cat.Replace("'", "''") & "'"
-        Exec("CREATE TEMP VIEW ""INFORMATION_SCHEMA_TABLES"" AS SELECT " & catLit & " AS TABLE_CATALOG, 'dbo' AS TABLE_SCHEMA, name COLLATE NOCASE AS TABLE_NAME, CASE type WHEN 'view' THEN 'VIEW' ELSE 'BASE TABLE' END AS TABLE_TYPE FROM main.sqlite_master WHERE type IN ('table','view') AND name NOT LIKE 'sqlite%'")
-        Exec("CREATE TEMP VIEW ""INFORMATION_SCHEMA_VIEWS"" AS SELECT " & catLit & " AS TABLE_CATALOG, 'dbo' AS TABLE_SCHEMA, name COLLATE NOCASE AS TABLE_NAME, sql AS VIEW_DEFINITION, 'NONE' AS CHECK_OPTION, 'NO' AS IS_UPDATABLE FROM main.sqlite_master WHERE type = 'view'")
+        Exec("CREATE TEMP VIEW ""INFORMATION_SCHEMA_TABLES"" AS SELECT " & catLit & " COLLATE NOCASE AS TABLE_CATALOG, 'dbo' COLLATE NOCASE AS TABLE_SCHEMA, name COLLATE NOCASE AS TABLE_NAME, CASE type WHEN 'view' THEN 'VIEW' ELSE 'BASE TABLE' END COLLATE NOCASE AS TABLE_TYPE FROM main.sqlite_master WHERE type IN ('table','view') AND name NOT LIKE 'sqlite%'")
+        Exec("CREATE TEMP VIEW ""INFORMATION_SCHEMA_VIEWS"" AS SELECT " & catLit & " COLLATE NOCASE AS TABLE_CATALOG, 'dbo' COLLATE NOCASE AS TABLE_SCHEMA, name COLLATE NOCASE AS TABLE_NAME, sql AS VIEW_DEFINITION, 'NONE' AS CHECK_OPTION, 'NO' AS IS_UPDATABLE FROM main.sqlite_master WHERE type = 'view'")
         Exec("CREATE TEMP VIEW ""INFORMATION_SCHEMA_ROUTINES"" AS SELECT " & catLit & " AS SPECIFIC_CATALOG, 'dbo' AS SPECIFIC_SCHEMA, name COLLATE NOCASE AS SPECIFIC_NAME, " & catLit & " AS ROUTINE_CATALOG, 'dbo' AS ROUTINE_SCHEMA, name COLLATE NOCASE AS ROUTINE_NAME, 'PROCEDURE' AS ROUTINE_TYPE FROM main.sqlite_master WHERE 0")
-        Exec("CREATE TEMP VIEW ""INFORMATION_SCHEMA_COLUMNS"" AS SELECT " & catLit & " AS TABLE_CATALOG, 'dbo' AS TABLE_SCHEMA, m.name COLLATE NOCASE AS TABLE_NAME, p.name COLLATE NOCASE AS COLUMN_NAME, p.cid + 1 AS ORDINAL_POSITION, p.dflt_value AS COLUMN_DEFAULT, CASE WHEN p.""notnull"" = 0 AND p.pk = 0 THEN 'YES' ELSE 'NO' END AS IS_NULLABLE, " &
+        Exec("CREATE TEMP VIEW ""INFORMATION_SCHEMA_COLUMNS"" AS SELECT " & catLit & " COLLATE NOCASE AS TABLE_CATALOG, 'dbo' COLLATE NOCASE AS TABLE_SCHEMA, m.name COLLATE NOCASE AS TABLE_NAME, p.name COLLATE NOCASE AS COLUMN_NAME, p.cid + 1 AS ORDINAL_POSITION, p.dflt_value AS COLUMN_DEFAULT, CASE WHEN p.""notnull"" = 0 AND p.pk = 0 THEN 'YES' ELSE 'NO' END AS IS_NULLABLE, " &
              "lower(CASE WHEN p.type = 'INTEGER' THEN 'int' WHEN instr(p.type, '(') > 0 THEN substr(p.type, 1, instr(p.type, '(') - 1) WHEN p.type LIKE '%\_max' ESCAPE '\' THEN substr(p.type, 1, length(p.type) - 4) ELSE p.type END) COLLATE NOCASE AS DATA_TYPE, " &
              "CASE WHEN p.type LIKE '%\_max' ESCAPE '\' THEN -1 WHEN p.type LIKE '%char(%' THEN CAST(substr(p.type, instr(p.type, '(') + 1) AS INTEGER) END AS CHARACTER_MAXIMUM_LENGTH " &
              "FROM main.sqlite_master m JOIN pragma_table_info(m.name) p WHERE m.type IN ('table','view') AND m.name NOT LIKE 'sqlite%'")
@@ -278,7 +278,13 @@ Public Class EngineSession
     End Sub
 
     Public Sub BeginTransaction()
-        If tranDepth = 0 Then Exec("BEGIN")
+        If tranDepth = 0 Then
+            Try
+                Exec("BEGIN IMMEDIATE")
+            Catch ex As SqliteException
+                Throw Translate(ex)
+            End Try
+        End If
         tranDepth += 1
     End Sub
 
@@ -448,7 +454,7 @@ Public Class EngineSession
             Case "SELECT"
                 ' SELECT @v = expr [, @w = expr] FROM ...
                 Dim p = 1
-                If p < s.Count AndAlso s(p).IsWord("TOP") Then p += 2
+                If p + 1 < s.Count AndAlso s(p).IsWord("TOP") Then p = If(s(p + 1).IsOp("("), Rewriter.MatchParen(s, p + 1) + 1, p + 2)
                 If p + 1 < s.Count AndAlso s(p).Kind = TokKind.Var AndAlso s(p + 1).IsOp("=") Then
                     Dim targets As New List(Of String)
                     Dim stripped As New List(Of Token)(s)
@@ -738,6 +744,7 @@ Public Class EngineSession
             Dim tc = tail("NOT NULL constraint failed:").Split("."c)
             Return New SqlError(515, "Cannot insert the value NULL into column '" & tc(tc.Length - 1) & "', table 'dbo." & tc(0) & "'; column does not allow nulls. The statement has been terminated.")
         End If
+        If m.Contains("locked") OrElse m.Contains("busy") Then Return New SqlError(1222, "Lock request time out period exceeded.")
         If m.Contains("syntax error") Then Return New SqlError(102, "Incorrect syntax (" & m & ").", 15)
         Return New SqlError(50000, m)
     End Function

@@ -105,7 +105,7 @@ Public Class FnConvert
             Case "char", "varchar", "nchar", "nvarchar", "text", "ntext", "sysname"
                 Dim s As String
                 Dim d As DateTime
-                If TypeOf v Is String AndAlso style <> 0 AndAlso Engine.LooksLikeStoredDate(CStr(v)) AndAlso ToDate(v, d) Then
+                If TypeOf v Is String AndAlso style <> 0 AndAlso CStr(v).Trim() <> "" AndAlso ToDate(v, d) Then
                     s = DateStyle(d, style)
                 ElseIf TypeOf v Is Long AndAlso len > 0 AndAlso Str(v).Length > len Then
                     Return "*"

@@ -26,12 +26,6 @@ Public Class Token
     Public Function IsOp(o As String) As Boolean
         Return Kind = TokKind.Op AndAlso Text = o
     End Function
-    ''' <summary>Identifier text of a Word or QName (brackets removed).</summary>
-    Public ReadOnly Property Ident As String
-        Get
-            Return Text
-        End Get
-    End Property
     Public Function ToSqlite() As String
         Select Case Kind
             Case TokKind.QName : Return """" & Text.Replace("""", """""") & """"
@@ -176,8 +170,6 @@ Public Module Lexer
                 ElseIf (t.IsWord("DELETE", "UPDATE") AndAlso prev.IsWord("ON")) Then
                     doSplit = False
                 ElseIf t.IsWord("DROP", "SET") AndAlso first.IsWord("ALTER") Then
-                    doSplit = False
-                ElseIf first.IsWord("BEGIN", "COMMIT", "ROLLBACK", "SAVE") AndAlso cur.Count = 1 AndAlso False Then
                     doSplit = False
                 ElseIf prev.IsWord("BEGIN", "COMMIT", "ROLLBACK") AndAlso t.IsWord("TRAN", "TRANSACTION") Then
                     doSplit = False
@@ -341,8 +333,7 @@ Public Class Rewriter
         Dim i As Integer = 0
         While i < toks.Count
             Dim t = toks(i)
-            If t.Kind = TokKind.Word AndAlso i + 1 < toks.Count AndAlso toks(i + 1).IsOp("(") AndAlso Not Keywords.Contains(t.Text) OrElse
-               (t.IsWord("EXISTS", "IN", "VALUES") AndAlso i + 1 < toks.Count AndAlso toks(i + 1).IsOp("(") AndAlso False) Then
+            If t.Kind = TokKind.Word AndAlso i + 1 < toks.Count AndAlso toks(i + 1).IsOp("(") AndAlso Not Keywords.Contains(t.Text) Then
                 Dim e = MatchParen(toks, i + 1)
                 units.Add(CallUnit(t, toks, i + 1, e))
                 i = e + 1

@@ -11,13 +11,32 @@ Public Module SqlStandIn
         Get
             SyncLock startLock
                 If port = 0 Then
-                    Dim dir = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "sqlstandin_" & Guid.NewGuid().ToString("N").Substring(0, 8))
+                    ' data folders of earlier runs whose process has ended are removed
+                    For Each old In System.IO.Directory.GetDirectories(System.IO.Path.GetTempPath(), "sqlstandin_*")
+                        Dim parts = System.IO.Path.GetFileName(old).Split("_"c)
+                        Dim pid As Integer
+                        If parts.Length = 3 AndAlso Integer.TryParse(parts(1), pid) AndAlso Not ProcessRuns(pid) Then
+                            Try
+                                System.IO.Directory.Delete(old, True)
+                            Catch
+                            End Try
+                        End If
+                    Next
+                    Dim dir = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "sqlstandin_" & System.Diagnostics.Process.GetCurrentProcess().Id & "_" & Guid.NewGuid().ToString("N").Substring(0, 6))
                     port = SqlServer.Program.Start(0, dir)
                 End If
             End SyncLock
             Return "127.0.0.1," & port
         End Get
     End Property
+
+    Private Function ProcessRuns(pid As Integer) As Boolean
+        Try
+            Return Not System.Diagnostics.Process.GetProcessById(pid).HasExited
+        Catch
+            Return False
+        End Try
+    End Function
 
     Public Function ConnectionString(catalog As String) As String
         Dim b As New System.Data.SqlClient.SqlConnectionStringBuilder()

@@ -122,7 +122,7 @@ Public Class Part004Tests
         End Using
     End Sub
 
-    ' ERP documents created, as "TPDOC:lines" in order of creation.
+    ' ERP documents created, as "TPDOC:lines", by type and number.
     Private Shared Function Docs(cs As String) As String
         Dim l As New List(Of String)
         For Each r As DataRow In Sql(cs, "SELECT C.TPDOC, C.SERIE, C.NNUMDOC, C.ANO, (SELECT COUNT(0) FROM DOCGCLIN L WHERE L.TPDOCUM=C.TPDOC AND L.SERIE=C.SERIE AND L.NNUMDOC=C.NNUMDOC AND L.ANO=C.ANO) AS N FROM DOCGCCAB C WHERE C.TPDOC IN ('II','ACE','ACS') ORDER BY C.TPDOC, C.NNUMDOC").Rows
@@ -333,10 +333,12 @@ Public Class Part004Tests
         Using g As New Syncfusion.Windows.Forms.Grid.Grouping.GridGroupingControl
             g.DataSource = dt
             Xunit.Assert.Equal(velvovoKernel2022S.Result.EnumResultType.Success, inv.NaoContadosCriarDesdeGrid(g, "Não contados", False).Tipo)
-            Xunit.Assert.Equal(velvovoKernel2022S.Result.EnumResultType.Success, inv.NaoContadosCriarDesdeGrid(g, "Não contados", False).Tipo)
+            ' With the shipping option, what open picking documents (not counts) already picked is reported.
+            Sql(cs, "INSERT INTO isiPicking5_DocCab (Pic_Id, Estado, TpMov) VALUES ('P1', 0, 'S'), ('P2', 0, 'I'); INSERT INTO isiPicking5_DocLin (Pic_Id, Armazem, Artigo, Qtd_Pic) VALUES ('P1', 'A1', 'A002', 3), ('P2', 'A1', 'A002', 7)")
+            Xunit.Assert.Equal(velvovoKernel2022S.Result.EnumResultType.Success, inv.NaoContadosCriarDesdeGrid(g, "Não contados", True).Tipo)
         End Using
-        Dim cm As DataTable = Sql(cs, "SELECT IdContagem, Origem, Artigo, Unidade, Existencia, Contagem FROM isiPicking5_InventarioContManuais ORDER BY Id")
-        Xunit.Assert.Equal("1 NAOCONTADOS A002 UN 40 0|1 NAOCONTADOS L001 UN 30 0|2 NAOCONTADOS A002 UN 40 0|2 NAOCONTADOS L001 UN 30 0",
+        Dim cm As DataTable = Sql(cs, "SELECT IdContagem, Origem, Artigo, Unidade, Existencia, Contagem, EmExpedicao FROM isiPicking5_InventarioContManuais ORDER BY Id")
+        Xunit.Assert.Equal("1 NAOCONTADOS A002 UN 40 0 0|1 NAOCONTADOS L001 UN 30 0 0|2 NAOCONTADOS A002 UN 40 0 3|2 NAOCONTADOS L001 UN 30 0 0",
                      String.Join("|", cm.Rows.Cast(Of DataRow).Select(Function(r) String.Join(" ", r.ItemArray.Select(Function(v) If(TypeOf v Is String, v, CDbl(v).ToString))))))
     End Sub
 
