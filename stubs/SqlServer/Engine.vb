@@ -137,11 +137,17 @@ Public Module Engine
                     Return s = "1" OrElse s.Equals("true", StringComparison.OrdinalIgnoreCase)
                 End If
                 Return CDbl(v) <> 0
-            Case ColKind.Float, ColKind.Real
-                If TypeOf v Is String Then Return Double.Parse(CStr(v), CultureInfo.InvariantCulture)
-                Return CDbl(v)
-            Case ColKind.Money, ColKind.Decimal
-                If TypeOf v Is String Then Return Decimal.Parse(CStr(v), NumberStyles.Float, CultureInfo.InvariantCulture)
+            Case ColKind.Float, ColKind.Real, ColKind.Money, ColKind.Decimal
+                If TypeOf v Is String Then
+                    Dim dd As Double
+                    If CStr(v).Trim() = "" Then
+                        dd = 0
+                    ElseIf Not Double.TryParse(CStr(v), NumberStyles.Float, CultureInfo.InvariantCulture, dd) Then
+                        Throw New SqlError(8114, "Error converting data type nvarchar to numeric.")
+                    End If
+                    v = dd
+                End If
+                If c.Kind = ColKind.Float OrElse c.Kind = ColKind.Real Then Return CDbl(v)
                 If TypeOf v Is Double Then Return Math.Round(CDec(CDbl(v)), If(c.Kind = ColKind.Money, 4, c.Scale))
                 Return CDec(v)
             Case ColKind.DateTime

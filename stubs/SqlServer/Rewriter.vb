@@ -286,7 +286,11 @@ Public Class Rewriter
 
     ''' <summary>The general rewrite of an expression / DML / query token list.</summary>
     Public Function Rewrite(toks As List(Of Token)) As String
-        Dim out = Transform(StripSchemas(toks))
+        Dim src = StripSchemas(toks)
+        ' INSERT t ... / DELETE t ... (INTO / FROM are optional in T-SQL)
+        If src.Count > 1 AndAlso src(0).IsWord("INSERT") AndAlso Not src(1).IsWord("INTO") Then src.Insert(1, W("INTO"))
+        If src.Count > 1 AndAlso src(0).IsWord("DELETE") AndAlso Not src(1).IsWord("FROM") Then src.Insert(1, W("FROM"))
+        Dim out = Transform(src)
         If SelectItems Is Nothing Then SelectItems = ItemsOfSelect(out, SelectUnnamed)
         Return Join(out)
     End Function
