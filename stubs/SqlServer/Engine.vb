@@ -598,7 +598,10 @@ Public Class EngineSession
                         If c Is Nothing AndAlso typed AndAlso rw.SelectItems IsNot Nothing AndAlso rw.SelectItems.Count = n Then
                             ' an expression: the type its T-SQL would have, when every value fits it
                             Try
-                                c = HintKind(rw.SelectItems(i))
+                                Dim it = rw.SelectItems(i)
+                                Dim bare = it.Count = 1 OrElse (it.Count = 3 AndAlso it(1).IsOp("."))
+                                ' a bare column of a derived table / UNION: looked up by name only when no value tells the type
+                                If Not bare OrElse rs.Rows.TrueForAll(Function(x) TypeOf x(i) Is DBNull) Then c = HintKind(it)
                                 If c IsNot Nothing Then
                                     For Each row In rs.Rows
                                         ConvertValue(c, row(i))

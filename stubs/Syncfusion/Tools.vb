@@ -231,6 +231,7 @@ Namespace Global.Syncfusion.Windows.Forms.Tools
                 Return MyBase.SelectedValue
             End Get
             Set(value As Object)
+                If SelectedIndex >= 0 AndAlso SelectedIndex = IndexOfValue(Me, value) Then Text = GetItemText(SelectedItem) ' same index: Mono keeps a blanked Text
                 SelectedIndex = IndexOfValue(Me, value)
             End Set
         End Property
@@ -337,6 +338,7 @@ Namespace Global.Syncfusion.Windows.Forms.Tools
                 Return MyBase.SelectedValue
             End Get
             Set(value As Object)
+                If SelectedIndex >= 0 AndAlso SelectedIndex = IndexOfValue(Me, value) Then Text = GetItemText(SelectedItem) ' same index: Mono keeps a blanked Text
                 SelectedIndex = IndexOfValue(Me, value)
             End Set
         End Property
