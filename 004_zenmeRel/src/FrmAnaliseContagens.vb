@@ -13,7 +13,6 @@ Public Class FrmAnaliseContagens
 #Region "Private Variables"
 
     Private mConnectionString As String = String.Empty
-    Private mConfigFile As String = String.Empty
 
 #End Region
 
@@ -27,7 +26,6 @@ Public Class FrmAnaliseContagens
         InitializeComponent()
         InvHelpDb.ConnectionString = ConnectionString
         mConnectionString = ConnectionString
-        mConfigFile = ConfigFile
         Dim mInv As New Inventarios(ConnectionString, ConfigFile)
     End Sub
 
@@ -136,7 +134,7 @@ Public Class FrmAnaliseContagens
             Dim frm As New FrmEditObsContagens(mConnectionString)
             frm.Origem = OrigemObservacoes
             frm.LinhaId = LinhaId
-            Dim dt As DataTable = InvHelpDb.InventarioContObservacoesGenericQuery("Origem='" & OrigemObservacoes & "' AND LinhaId=" & LinhaId, "Id")
+            Dim dt As DataTable = InvHelpDb.InventarioContObservacoesGenericQuery("Origem=@Origem AND LinhaId=@LinhaId", "Id", New System.Data.SqlClient.SqlParameter("@Origem", OrigemObservacoes), New System.Data.SqlClient.SqlParameter("@LinhaId", LinhaId))
             If dt.Rows.Count > 0 Then frm.Obs = CLng(dt.Rows(0)("Id"))
             frm.ShowDialog(Me)
         Catch ex As Exception

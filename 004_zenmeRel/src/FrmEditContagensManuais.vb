@@ -6,8 +6,6 @@ Public Class FrmEditContagensManuais
 
 #Region "Private Variables"
 
-    Private mConnectionString As String = String.Empty
-    Private mConfigFile As String = String.Empty
     Private mLoading As Boolean = False
 
 #End Region
@@ -21,8 +19,6 @@ Public Class FrmEditContagensManuais
     Public Sub New(ConnectionString As String, ConfigFile As String)
         InitializeComponent()
         InvHelpDb.ConnectionString = ConnectionString
-        mConnectionString = ConnectionString
-        mConfigFile = ConfigFile
         Dim mInv As New Inventarios(ConnectionString, ConfigFile)
     End Sub
 
@@ -69,7 +65,7 @@ Public Class FrmEditContagensManuais
             Dim IdContagem As Integer = -1
             If Not IsNothing(cbxContagem.SelectedValue) Then IdContagem = CInt(cbxContagem.SelectedValue)
 
-            Dim dt As DataTable = InvHelpDb.InventarioContManuaisGenericQuery("IdContagem=" & IdContagem, "Id")
+            Dim dt As DataTable = InvHelpDb.InventarioContManuaisGenericQuery("IdContagem=@IdContagem", "Id", New System.Data.SqlClient.SqlParameter("@IdContagem", IdContagem))
 
             gridGroupingControl1.DataSource = dt
             gridGroupingControl1.BrowseOnly = True

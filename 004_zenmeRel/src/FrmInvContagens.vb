@@ -7,8 +7,6 @@ Public Class FrmInvContagens
 
 #Region "Private Variables"
 
-    Private mConnectionString As String = String.Empty
-    Private mConfigFile As String = String.Empty
     Private mInv As Inventarios = Nothing
     Private mLoading As Boolean = False
     Private mModulosLicenciados As String = String.Empty
@@ -24,8 +22,6 @@ Public Class FrmInvContagens
     Public Sub New(ConnectionString As String, ConfigFile As String)
         InitializeComponent()
         InvHelpDb.ConnectionString = ConnectionString
-        mConnectionString = ConnectionString
-        mConfigFile = ConfigFile
         mInv = New Inventarios(ConnectionString, ConfigFile)
     End Sub
 

@@ -7,8 +7,6 @@ Public Class FrmViewNaoContados
 
 #Region "Private Variables"
 
-    Private mConnectionString As String = String.Empty
-    Private mConfigFile As String = String.Empty
     Private mInv As Inventarios = Nothing
     Private mLoading As Boolean = False
     Private mModulosLicenciados As String = String.Empty
@@ -24,8 +22,6 @@ Public Class FrmViewNaoContados
     Public Sub New(ConnectionString As String, ConfigFile As String)
         InitializeComponent()
         InvHelpDb.ConnectionString = ConnectionString
-        mConnectionString = ConnectionString
-        mConfigFile = ConfigFile
         mInv = New Inventarios(ConnectionString, ConfigFile)
     End Sub
 
@@ -84,7 +80,7 @@ Public Class FrmViewNaoContados
             Dim headerId As Integer = -1
             If Not IsNothing(cbxPreparacao.SelectedValue) Then headerId = CInt(cbxPreparacao.SelectedValue)
 
-            Dim dt As DataTable = InvHelpDb.InventarioPrepLnsGenericQuery("Header_Id=" & headerId & " AND Contagem IS NULL", "Artigo")
+            Dim dt As DataTable = InvHelpDb.InventarioPrepLnsGenericQuery("Header_Id=@HeaderId AND Contagem IS NULL", "Artigo", New System.Data.SqlClient.SqlParameter("@HeaderId", headerId))
             dt = dt.DefaultView.ToTable(False, "Artigo", "Lote", "VossoLote", "NumSerie", "DataValidade", "Armazem", "ArmExistencia")
             dt.Columns("Artigo").ColumnName = "ARTIGO"
             dt.Columns("Lote").ColumnName = "CODLOTE"

@@ -6,8 +6,6 @@ Public Class FrmViewPreparacoes
 
 #Region "Private Variables"
 
-    Private mConnectionString As String = String.Empty
-    Private mConfigFile As String = String.Empty
     Private mInv As Inventarios = Nothing
     Private mLoading As Boolean = False
 
@@ -25,8 +23,6 @@ Public Class FrmViewPreparacoes
     Public Sub New(ConnectionString As String, ConfigFile As String)
         InitializeComponent()
         InvHelpDb.ConnectionString = ConnectionString
-        mConnectionString = ConnectionString
-        mConfigFile = ConfigFile
         mInv = New Inventarios(ConnectionString, ConfigFile)
     End Sub
 
@@ -65,7 +61,7 @@ Public Class FrmViewPreparacoes
             Dim headerId As Integer = -1
             If Not IsNothing(cbxPreparacao.SelectedValue) Then headerId = CInt(cbxPreparacao.SelectedValue)
 
-            Dim dt As DataTable = InvHelpDb.InventarioPrepLnsGenericQuery("Header_Id=" & headerId, "Artigo")
+            Dim dt As DataTable = InvHelpDb.InventarioPrepLnsGenericQuery("Header_Id=@HeaderId", "Artigo", New System.Data.SqlClient.SqlParameter("@HeaderId", headerId))
 
             gridGroupingControl1.DataSource = dt
             gridGroupingControl1.BrowseOnly = True
@@ -107,7 +103,7 @@ Public Class FrmViewPreparacoes
             Return
         End If
         Dim headerId As Integer = CInt(cbxPreparacao.SelectedValue)
-        Dim dt As DataTable = InvHelpDb.InventarioPrepHdrGenericQuery("Id=" & headerId, "")
+        Dim dt As DataTable = InvHelpDb.InventarioPrepHdrGenericQuery("Id=@Id", "", New System.Data.SqlClient.SqlParameter("@Id", headerId))
         If dt.Rows.Count = 0 OrElse Not IsDBNull(dt.Rows(0)("DataFecho")) Then
             lblMensagem.Text = "A preparação está fechada."
             Return

@@ -33,7 +33,7 @@ Partial Public Class InvHelpDb
 
         Return oDs
     End Function
-    Public Shared Function InventarioContManuaisGenericQuery(ByVal Where As String, ByVal Order As String) As DataTable
+    Public Shared Function InventarioContManuaisGenericQuery(ByVal Where As String, ByVal Order As String, ParamArray Parametros() As System.Data.SqlClient.SqlParameter) As DataTable
         Dim oDs As New DataTable
         Dim oSqlStr As String
 
@@ -47,6 +47,7 @@ Partial Public Class InvHelpDb
             Using oCn As New System.Data.SqlClient.SqlConnection(ConnectionString)
                 oCn.Open()
                 Using oDa As New System.Data.SqlClient.SqlDataAdapter(oSqlStr, oCn)
+                    oDa.SelectCommand.Parameters.AddRange(Parametros)
                     oDa.Fill(oDs)
                 End Using
                 oCn.Close()

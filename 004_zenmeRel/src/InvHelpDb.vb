@@ -130,7 +130,7 @@ Partial Public Class InvHelpDb
         End Try
 
     End Sub
-    Public Shared Function InventarioPrepHdrGenericQuery(ByVal Where As String, ByVal Order As String) As DataTable
+    Public Shared Function InventarioPrepHdrGenericQuery(ByVal Where As String, ByVal Order As String, ParamArray Parametros() As SqlParameter) As DataTable
         Dim oDs As New DataTable
         Dim oSqlStr As String
 
@@ -144,6 +144,7 @@ Partial Public Class InvHelpDb
             Using oCn As New SqlConnection(ConnectionString)
                 oCn.Open()
                 Using oDa As New SqlDataAdapter(oSqlStr, oCn)
+                    oDa.SelectCommand.Parameters.AddRange(Parametros)
                     oDa.Fill(oDs)
                 End Using
                 oCn.Close()
@@ -320,7 +321,7 @@ Partial Public Class InvHelpDb
         End Try
 
     End Sub
-    Public Shared Function InventarioPrepLnsGenericQuery(ByVal Where As String, ByVal Order As String) As DataTable
+    Public Shared Function InventarioPrepLnsGenericQuery(ByVal Where As String, ByVal Order As String, ParamArray Parametros() As SqlParameter) As DataTable
         Dim oDs As New DataTable
         Dim oSqlStr As String
 
@@ -334,6 +335,7 @@ Partial Public Class InvHelpDb
             Using oCn As New SqlConnection(ConnectionString)
                 oCn.Open()
                 Using oDa As New SqlDataAdapter(oSqlStr, oCn)
+                    oDa.SelectCommand.Parameters.AddRange(Parametros)
                     oDa.Fill(oDs)
                 End Using
                 oCn.Close()
@@ -1339,7 +1341,7 @@ Partial Public Class InvHelpDb
     ''' <summary>
     ''' Notes on count lines (Id, Origem, LinhaId, Observacoes).
     ''' </summary>
-    Public Shared Function InventarioContObservacoesGenericQuery(ByVal Where As String, ByVal Order As String) As DataTable
+    Public Shared Function InventarioContObservacoesGenericQuery(ByVal Where As String, ByVal Order As String, ParamArray Parametros() As SqlParameter) As DataTable
         Dim oDs As New DataTable
         Dim oSqlStr As String
 
@@ -1353,6 +1355,7 @@ Partial Public Class InvHelpDb
             Using oCn As New SqlConnection(ConnectionString)
                 oCn.Open()
                 Using oDa As New SqlDataAdapter(oSqlStr, oCn)
+                    oDa.SelectCommand.Parameters.AddRange(Parametros)
                     oDa.Fill(oDs)
                 End Using
                 oCn.Close()

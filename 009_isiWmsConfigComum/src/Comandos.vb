@@ -29,13 +29,9 @@ End Class
 ''' </summary>
 Public Class Comandos
 
-    Private mLic As Geral.Licenca
-
     Public ReadOnly Property ListaComandos As New List(Of Comando)
 
     Public Sub New(lic As Geral.Licenca)
-        mLic = lic
-
         ListaComandos.Add(New Comando("0", "cmdInventario", "Inventário", 5) _
             .Add("5.1", "cmdInventarios", "Inventários") _
             .Add("5.2", "cmdInvContagens", "Contagens") _

@@ -29,9 +29,12 @@ Public Class Part004Tests
         Return cs
     End Function
 
-    Private Shared Function Sql(cs As String, q As String) As DataTable
+    Private Shared Function Sql(cs As String, q As String, ParamArray pars() As Object) As DataTable
         Dim dt As New DataTable
         Using da As New System.Data.SqlClient.SqlDataAdapter(q, cs)
+            For i = 0 To pars.Length - 1 Step 2
+                da.SelectCommand.Parameters.AddWithValue(CStr(pars(i)), pars(i + 1))
+            Next
             da.Fill(dt)
         End Using
         Return dt
@@ -132,11 +135,11 @@ Public Class Part004Tests
     End Function
 
     Private Shared Function Stock(cs As String, ParamArray artigos() As String) As String
-        Return String.Join(" ", artigos.Select(Function(a) CDbl(Sql(cs, "SELECT EXISTENC FROM ARTARM WHERE ARMAZEM='A1' AND ARTIGO='" & a & "'").Rows(0)(0)).ToString))
+        Return String.Join(" ", artigos.Select(Function(a) CDbl(Sql(cs, "SELECT EXISTENC FROM ARTARM WHERE ARMAZEM='A1' AND ARTIGO=@a", "@a", a).Rows(0)(0)).ToString))
     End Function
 
     Private Shared Function Fechada(id As Integer) As Boolean
-        Return Not IsDBNull(zenmeRel.InvHelpDb.InventarioPrepHdrGenericQuery("Id=" & id, "").Rows(0)("DataFecho"))
+        Return Not IsDBNull(zenmeRel.InvHelpDb.InventarioPrepHdrGenericQuery("Id=@Id", "", New System.Data.SqlClient.SqlParameter("@Id", id)).Rows(0)("DataFecho"))
     End Function
 
     <Xunit.Fact>
@@ -153,7 +156,7 @@ Public Class Part004Tests
             id = CInt(g.Table.Records(1).GetValue("Id"))
         End Using
         ' A001, A002 (serial SN0001), A003, L001 lots LT01 and LT02; S001 has no stock control.
-        Dim lns As DataTable = zenmeRel.InvHelpDb.InventarioPrepLnsGenericQuery("Header_Id=" & id, "Artigo, Lote")
+        Dim lns As DataTable = zenmeRel.InvHelpDb.InventarioPrepLnsGenericQuery("Header_Id=@Id", "Artigo, Lote", New System.Data.SqlClient.SqlParameter("@Id", id))
         Xunit.Assert.Equal("A001 A002 A003 L001 L001", String.Join(" ", lns.Rows.Cast(Of DataRow).Select(Function(r) r("Artigo").ToString)))
         Xunit.Assert.Equal({1000.0, 1, 2, 20, 10}, lns.Rows.Cast(Of DataRow).Select(Function(r) CDbl(r("ArmExistencia"))).ToArray())
 
@@ -181,7 +184,7 @@ Public Class Part004Tests
         Dim aberta As Integer = NovaPreparacao(cs, "A1")
         Dim fechada As Integer = NovaPreparacao(cs, "A2")
         zenmeRel.InvHelpDb.InventarioPrepHdrMarcaFechado(fechada, "")
-        Dim fecho As Object = zenmeRel.InvHelpDb.InventarioPrepHdrGenericQuery("Id=" & fechada, "").Rows(0)("DataFecho")
+        Dim fecho As Object = zenmeRel.InvHelpDb.InventarioPrepHdrGenericQuery("Id=@Id", "", New System.Data.SqlClient.SqlParameter("@Id", fechada)).Rows(0)("DataFecho")
         Dim duplicados As Integer = -1
         Using frm As New zenmeRel.FrmViewInventarios(cs)
             frm.Show()
@@ -201,7 +204,7 @@ Public Class Part004Tests
                                                    C(Of System.Windows.Forms.Control)(f, "txtDescricao").Text = "Loja"
                                                    Clica(f, "CmdConfirma")
                                                End Sub)
-            Dim hdr As DataRow = zenmeRel.InvHelpDb.InventarioPrepHdrGenericQuery("Id=" & fechada, "").Rows(0)
+            Dim hdr As DataRow = zenmeRel.InvHelpDb.InventarioPrepHdrGenericQuery("Id=@Id", "", New System.Data.SqlClient.SqlParameter("@Id", fechada)).Rows(0)
             Xunit.Assert.Equal("Loja", hdr("Descricao"))
             Xunit.Assert.Equal(CDate(fecho).ToString("yyyy-MM-dd HH:mm:ss"), CDate(hdr("DataFecho")).ToString("yyyy-MM-dd HH:mm:ss"))
             ' "Anular" removes an unused preparation with its lines.
@@ -209,7 +212,7 @@ Public Class Part004Tests
             Conduz(Sub() Clica(frm, "BtEdit"), Sub(f) Clica(f, "CmdAnular"))
             Xunit.Assert.Equal(1, g.Table.Records.Count)
         End Using
-        Xunit.Assert.Equal(0, zenmeRel.InvHelpDb.InventarioPrepLnsGenericQuery("Header_Id=" & aberta, "").Rows.Count)
+        Xunit.Assert.Equal(0, zenmeRel.InvHelpDb.InventarioPrepLnsGenericQuery("Header_Id=@Id", "", New System.Data.SqlClient.SqlParameter("@Id", aberta)).Rows.Count)
     End Sub
 
     <Xunit.Fact>
@@ -248,14 +251,14 @@ Public Class Part004Tests
         Xunit.Assert.Equal(velvovoKernel2022S.Result.EnumResultType.Success, New zenmeRel.Inventarios(cs, "").PreparacaoGerarInventario(id, tipo, Hoje, Hoje, Nothing).Tipo)
         Xunit.Assert.Equal(esperado, Docs(cs))
         Xunit.Assert.True(Fechada(id))
-        Dim q = Function(tp As String) String.Join(" ", Sql(cs, "SELECT ARTIGO, QUANT FROM DOCGCLIN WHERE TPDOCUM='" & tp & "' ORDER BY ARTIGO").Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString & "=" & CDbl(r(1)).ToString))
+        Dim q = Function(tp As String) String.Join(" ", Sql(cs, "SELECT ARTIGO, QUANT FROM DOCGCLIN WHERE TPDOCUM=@tp ORDER BY ARTIGO", "@tp", tp).Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString & "=" & CDbl(r(1)).ToString))
         Select Case tipo
             Case 0 : Xunit.Assert.Equal("A001=990 A003=5", q("II"))
             Case 1 : Xunit.Assert.Equal("A003=3", q("ACE")) : Xunit.Assert.Equal("A001=10", q("ACS"))
             Case 2 : Xunit.Assert.Equal("A001=1000 A003=2", q("ACS"))
         End Select
         ' Lines are linked to their documents.
-        Dim a001 As DataRow = zenmeRel.InvHelpDb.InventarioPrepLnsGenericQuery("Header_Id=" & id & " AND Artigo='A001'", "").Rows(0)
+        Dim a001 As DataRow = zenmeRel.InvHelpDb.InventarioPrepLnsGenericQuery("Header_Id=@Id AND Artigo='A001'", "", New System.Data.SqlClient.SqlParameter("@Id", id)).Rows(0)
         Xunit.Assert.Equal(If(tipo = 0, "II", "ACS"), a001(If(tipo = 0, "IdNxtInvTpDoc", "IdNxtQueTpDoc")).ToString)
         Xunit.Assert.Equal(1000.0, CDbl(a001("QuantContagemDoc")))
     End Sub
@@ -292,7 +295,7 @@ Public Class Part004Tests
         Xunit.Assert.Equal("", Docs(cs))
         Xunit.Assert.Equal("1000", Stock(cs, "A001"))
         Xunit.Assert.False(Fechada(id))
-        Xunit.Assert.Equal(5, zenmeRel.InvHelpDb.InventarioPrepLnsGenericQuery("Header_Id=" & id & " AND DataGeracao IS NULL", "").Rows.Count)
+        Xunit.Assert.Equal(5, zenmeRel.InvHelpDb.InventarioPrepLnsGenericQuery("Header_Id=@Id AND DataGeracao IS NULL", "", New System.Data.SqlClient.SqlParameter("@Id", id)).Rows.Count)
     End Sub
 
     ' Stock per kind of line: plain article from ARTARM, lot from ARTLOT (in - out), serial 1 when in stock;
@@ -301,7 +304,7 @@ Public Class Part004Tests
     Public Sub LinhasLoadExistenciasPorTipoDeLinha()
         Dim cs As String = NovaBase()
         Dim id As Integer = NovaPreparacao(cs, "A1")
-        For Each r As DataRow In zenmeRel.InvHelpDb.InventarioPrepLnsGenericQuery("Header_Id=" & id & " AND Artigo<>'A003'", "").Rows
+        For Each r As DataRow In zenmeRel.InvHelpDb.InventarioPrepLnsGenericQuery("Header_Id=@Id AND Artigo<>'A003'", "", New System.Data.SqlClient.SqlParameter("@Id", id)).Rows
             zenmeRel.InvHelpDb.InventarioPrepLnsAlteraArt(id, r("Artigo"), zenmeRel.InvHelpDb.NotNull(r("Lote"), ""), "", zenmeRel.InvHelpDb.NotNull(r("NumSerie"), ""), "", 0, "A1", 0, "", 1, Criacao)
         Next
         Dim doc As New velvovoGcoConnector2022S.VelvovoDocComercial
@@ -324,7 +327,7 @@ Public Class Part004Tests
         Dim inv As New zenmeRel.Inventarios(cs, "")
         Xunit.Assert.Equal(velvovoKernel2022S.Result.EnumResultType.Success, inv.PreparacaoActualizarDesdeRecordSet(id, dt).Tipo)
         Xunit.Assert.Equal(velvovoKernel2022S.Result.EnumResultType.Success, inv.PreparacaoActualizarDesdeRecordSet(id, dt).Tipo)
-        Dim lns As DataTable = zenmeRel.InvHelpDb.InventarioPrepLnsGenericQuery("Header_Id=" & id, "Artigo")
+        Dim lns As DataTable = zenmeRel.InvHelpDb.InventarioPrepLnsGenericQuery("Header_Id=@Id", "Artigo", New System.Data.SqlClient.SqlParameter("@Id", id))
         Xunit.Assert.Equal(2, lns.Rows.Count)
         Xunit.Assert.Equal(4.5, CDbl(lns.Rows(0)("PrCustoMedio")))
         Xunit.Assert.Equal("VL01", lns.Rows(1)("VossoLote"))

@@ -42,10 +42,13 @@ Public Class Part004ScreensDados
         End Using
     End Function
 
-    Public Shared Function Valor(b As Base, texto As String) As Object
+    Public Shared Function Valor(b As Base, texto As String, ParamArray pars() As Object) As Object
         Using cn As New System.Data.SqlClient.SqlConnection(b.Cs)
             cn.Open()
             Using cmd As New System.Data.SqlClient.SqlCommand(texto, cn)
+                For i = 0 To pars.Length - 1 Step 2
+                    cmd.Parameters.AddWithValue(CStr(pars(i)), pars(i + 1))
+                Next
                 Return cmd.ExecuteScalar()
             End Using
         End Using

@@ -85,7 +85,7 @@ Public Class Part004ScreensTests
             Xunit.Assert.Equal(1, CInt(Valor(b, "SELECT COUNT(*) FROM DOCGCCAB WHERE TPDOC='II'")))
             Xunit.Assert.Equal(3, CInt(Valor(b, "SELECT COUNT(*) FROM DOCGCLIN WHERE TPDOCUM='II'")))
             Xunit.Assert.Equal(999.0, CDbl(Valor(b, "SELECT QUANT FROM DOCGCLIN WHERE TPDOCUM='II' AND ARTIGO='A001'")))
-            Xunit.Assert.False(IsDBNull(Valor(b, "SELECT DataFecho FROM isiPicking5_InventarioPrepHdr WHERE Id=" & b.PrepId)))
+            Xunit.Assert.False(IsDBNull(Valor(b, "SELECT DataFecho FROM isiPicking5_InventarioPrepHdr WHERE Id=@Id", "@Id", b.PrepId)))
         Finally
             host.Close()
         End Try
@@ -106,8 +106,8 @@ Public Class Part004ScreensTests
             CType(Ctl(frm, "txtContagem"), System.Windows.Forms.TextBox).Text = "7"
             Clicar(frm, "BtGravar")
 
-            Xunit.Assert.Equal(7.0, CDbl(Valor(b, "SELECT ContagemFinal FROM isiPicking5_InventarioContManuais WHERE Id=" & id2)))
-            Xunit.Assert.Equal(0.0, CDbl(Valor(b, "SELECT ContagemFinal FROM isiPicking5_InventarioContManuais WHERE Id=" & id1)))
+            Xunit.Assert.Equal(7.0, CDbl(Valor(b, "SELECT ContagemFinal FROM isiPicking5_InventarioContManuais WHERE Id=@Id", "@Id", id2)))
+            Xunit.Assert.Equal(0.0, CDbl(Valor(b, "SELECT ContagemFinal FROM isiPicking5_InventarioContManuais WHERE Id=@Id", "@Id", id1)))
         Finally
             host.Close()
         End Try
@@ -123,12 +123,12 @@ Public Class Part004ScreensTests
             Xunit.Assert.Equal(2, g.Table.Records.Count)
             Dim rec = g.Table.Records(0)
             Dim artigo = rec.GetValue("Artigo").ToString
-            Xunit.Assert.Equal(CDbl(Valor(b, "SELECT EXISTENC FROM ARTARM WHERE ARMAZEM='A1' AND ARTIGO='" & artigo & "'")), CDbl(rec.GetValue("ExActual")))
+            Xunit.Assert.Equal(CDbl(Valor(b, "SELECT EXISTENC FROM ARTARM WHERE ARMAZEM='A1' AND ARTIGO=@Artigo", "@Artigo", artigo)), CDbl(rec.GetValue("ExActual")))
 
             rec.SetSelected(True)
             CType(Ctl(frm, "txtContagem"), System.Windows.Forms.TextBox).Text = "995"
             Clicar(frm, "BtAlterar")
-            Xunit.Assert.Equal(995.0, CDbl(Valor(b, "SELECT Qtd_Pic FROM isiPicking5_DocLin WHERE Artigo='" & artigo & "'")))
+            Xunit.Assert.Equal(995.0, CDbl(Valor(b, "SELECT Qtd_Pic FROM isiPicking5_DocLin WHERE Artigo=@Artigo", "@Artigo", artigo)))
         Finally
             host.Close()
         End Try

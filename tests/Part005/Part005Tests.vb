@@ -4,10 +4,13 @@ Public Class Part005Tests
 
     Private Const Flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
 
-    Private Shared Sub Exec(cs As String, sql As String)
+    Private Shared Sub Exec(cs As String, sql As String, ParamArray pars() As Object)
         Using cn As New Data.SqlClient.SqlConnection(cs)
             cn.Open()
             Using cmd As New Data.SqlClient.SqlCommand(sql, cn)
+                For i = 0 To pars.Length - 1 Step 2
+                    cmd.Parameters.AddWithValue(CStr(pars(i)), pars(i + 1))
+                Next
                 cmd.ExecuteNonQuery()
             End Using
         End Using
@@ -329,10 +332,10 @@ Public Class Part005Tests
         Exec(cs, "CREATE TABLE isi_LOG_Rateio_Artigos (Id int NOT NULL PRIMARY KEY, Estado int NULL)")
         Exec(cs, "INSERT INTO isi_LOG_Rateio_Artigos (Id, Estado) VALUES (55, 1)")
         For Each p As String() In {New String() {"P1", "20", "2", "C001"}, New String() {"P2", "40", "4", "A2"}}
-            Exec(cs, String.Format("INSERT INTO isiPicking5_DocCab (Pic_Id, CodOper, Estado, DataHora, Terminal, CodUtil, Tpterc, Terceiro) VALUES (N'{0}', {1}, 0, GETDATE(), 1, N'U', {2}, N'{3}')", p))
-            Exec(cs, String.Format("INSERT INTO isiPicking5_DocLin (Pic_Id, KeyDoc, Artigo, Nome, Qtd_Pic, Qtd_Nec, Armazem, NumLinha, rateio_LinId) VALUES (N'{0}', N'ECL 1/1', N'ART1', N'Artigo', 1, 2, N'A1', 1, 55)", p))
-            Exec(cs, String.Format("INSERT INTO isiPicking5_DocLotesSerie (Pic_Id, Linha_Id, NossoLote, Qtd) VALUES (N'{0}', 1, N'L1', 1)", p))
-            Exec(cs, String.Format("INSERT INTO isiPicking5_KeyPic_KeyDoc (Pic_Id, KeyDoc) VALUES (N'{0}', N'ECL 1/1')", p))
+            Exec(cs, "INSERT INTO isiPicking5_DocCab (Pic_Id, CodOper, Estado, DataHora, Terminal, CodUtil, Tpterc, Terceiro) VALUES (@p, @op, 0, GETDATE(), 1, N'U', @tp, @t)", "@p", p(0), "@op", CInt(p(1)), "@tp", CInt(p(2)), "@t", p(3))
+            Exec(cs, "INSERT INTO isiPicking5_DocLin (Pic_Id, KeyDoc, Artigo, Nome, Qtd_Pic, Qtd_Nec, Armazem, NumLinha, rateio_LinId) VALUES (@p, N'ECL 1/1', N'ART1', N'Artigo', 1, 2, N'A1', 1, 55)", "@p", p(0))
+            Exec(cs, "INSERT INTO isiPicking5_DocLotesSerie (Pic_Id, Linha_Id, NossoLote, Qtd) VALUES (@p, 1, N'L1', 1)", "@p", p(0))
+            Exec(cs, "INSERT INTO isiPicking5_KeyPic_KeyDoc (Pic_Id, KeyDoc) VALUES (@p, N'ECL 1/1')", "@p", p(0))
         Next
         Dim pic As New PIcking_BO.Picagens With {.Coneccao = cs}
         Dim cab As Data.DataTable = pic.GetPicagensCab()
