@@ -105,6 +105,18 @@ Public Module SqlStandIn
         Next
     End Sub
 
+    ''' <summary>Runs sql with name/value parameter pairs ("@a", 1, ...); returns its rows (an empty table for a statement without rows).</summary>
+    Public Function Query(cs As String, sql As String, ParamArray pairs() As Object) As DataTable
+        Dim dt As New DataTable
+        Using da As New System.Data.SqlClient.SqlDataAdapter(sql, cs)
+            For i = 0 To pairs.Length - 1 Step 2
+                da.SelectCommand.Parameters.AddWithValue(CStr(pairs(i)), pairs(i + 1))
+            Next
+            da.Fill(dt)
+        End Using
+        Return dt
+    End Function
+
     Private Sub RunBatch(catalog As String, sql As String)
         Using cn As New System.Data.SqlClient.SqlConnection(ConnectionString(catalog))
             cn.Open()

@@ -68,32 +68,17 @@ Public Class Part001Tests
         Return String.Join(vbLf, Directory.GetFiles(d, "*", SearchOption.AllDirectories).Select(Function(f) File.ReadAllText(f)))
     End Function
 
-    Private Function Q(sql As String, ParamArray valores() As Object) As DataTable
-        Dim dt As New DataTable()
-        Using cn As New SqlConnection(SqlStandIn.ConnectionString(mCatalogo))
-            Using cmd As New SqlCommand(sql, cn)
-                For i As Integer = 0 To valores.Length - 1
-                    cmd.Parameters.AddWithValue("@p" & i, valores(i))
-                Next
-                Using da As New SqlDataAdapter(cmd)
-                    da.Fill(dt)
-                End Using
-            End Using
-        End Using
-        Return dt
-    End Function
-
     ' A pending picking (one line of A001 for customer C001) to become an ERP document tpdoc series 1.
     Private Sub Picking(picId As String, tpdoc As String, dataHora As String)
         If mCatalogo Is Nothing Then mCatalogo = SqlStandIn.NewCatalog()
-        Q("INSERT INTO isiPicking5_DocCab (Pic_Id, CodOper, Estado, Importar, DataHora, Terminal, CodUtil, TpMov, Tpterc, Terceiro, DataDoc, CabDesc, De_TpDoc, De_Serie, De_Sector, Finaliza, GeraCtb, Imprimir) " &
-          "VALUES (@p0, 1, 0, 1, @p1, 1, 'U1', 'S', 2, 'C001', '2026-03-15', 0, @p2, '1', 'S01', 1, 0, 1)", picId, dataHora, tpdoc)
-        Q("INSERT INTO isiPicking5_DocLin (Pic_Id, KeyDoc, NumLinha, LinhaRel, Ordenaca, Or_TpDoc, Armazem, Artigo, Nome, Unidade, PrecoUnitario, Qtd_Pic, Qtd_Nec, TpLinha, StockArm, CtrlStock, ArtOuDesc) " &
-          "VALUES (@p0, '', 1, 0, 1, '', 'A1', 'A001', 'Parafuso inox 5mm', 'UN', 0.1, 10, 10, 1, 1000, -1, 0)", picId)
+        SqlStandIn.Query(SqlStandIn.ConnectionString(mCatalogo), "INSERT INTO isiPicking5_DocCab (Pic_Id, CodOper, Estado, Importar, DataHora, Terminal, CodUtil, TpMov, Tpterc, Terceiro, DataDoc, CabDesc, De_TpDoc, De_Serie, De_Sector, Finaliza, GeraCtb, Imprimir) " &
+          "VALUES (@p0, 1, 0, 1, @p1, 1, 'U1', 'S', 2, 'C001', '2026-03-15', 0, @p2, '1', 'S01', 1, 0, 1)", "@p0", picId, "@p1", dataHora, "@p2", tpdoc)
+        SqlStandIn.Query(SqlStandIn.ConnectionString(mCatalogo), "INSERT INTO isiPicking5_DocLin (Pic_Id, KeyDoc, NumLinha, LinhaRel, Ordenaca, Or_TpDoc, Armazem, Artigo, Nome, Unidade, PrecoUnitario, Qtd_Pic, Qtd_Nec, TpLinha, StockArm, CtrlStock, ArtOuDesc) " &
+          "VALUES (@p0, '', 1, 0, 1, '', 'A1', 'A001', 'Parafuso inox 5mm', 'UN', 0.1, 10, 10, 1, 1000, -1, 0)", "@p0", picId)
     End Sub
 
     Private Function Operacoes() As DataTable
-        Return Q("SELECT * FROM Pick5_Operations ORDER BY Id")
+        Return SqlStandIn.Query(SqlStandIn.ConnectionString(mCatalogo), "SELECT * FROM Pick5_Operations ORDER BY Id")
     End Function
 
     <Fact>
@@ -143,13 +128,13 @@ Public Class Part001Tests
         Assert.Equal("WEB0001", op("ComandoTxt").ToString())
         Assert.Equal(CInt(velvovoKernel2022S.HelpDb.ServiceOperations.CONCLUIDO), CInt(op("Estado")))
         Assert.StartsWith("Estado= 0|", op("Resultado").ToString())
-        Dim doc As DataRow = Q("SELECT * FROM DOCGCCAB WHERE TPDOC = 'GR'").Rows.Cast(Of DataRow).Single()
+        Dim doc As DataRow = SqlStandIn.Query(SqlStandIn.ConnectionString(mCatalogo), "SELECT * FROM DOCGCCAB WHERE TPDOC = 'GR'").Rows.Cast(Of DataRow).Single()
         Assert.Equal("C001", doc("TERCEIRO").ToString())
-        Assert.NotEqual(0, CInt(Q("SELECT Estado FROM isiPicking5_DocCab WHERE Pic_Id = 'WEB0001'").Rows(0)(0)))
-        Assert.Equal(0, CInt(Q("SELECT Estado FROM isiPicking5_DocCab WHERE Pic_Id = 'WEB0002'").Rows(0)(0)))
+        Assert.NotEqual(0, CInt(SqlStandIn.Query(SqlStandIn.ConnectionString(mCatalogo), "SELECT Estado FROM isiPicking5_DocCab WHERE Pic_Id = 'WEB0001'").Rows(0)(0)))
+        Assert.Equal(0, CInt(SqlStandIn.Query(SqlStandIn.ConnectionString(mCatalogo), "SELECT Estado FROM isiPicking5_DocCab WHERE Pic_Id = 'WEB0002'").Rows(0)(0)))
         Dim pdf As String = Path.Combine(mPasta, String.Format("GR-1-{0}-{1}.PDF", doc("NNUMDOC"), doc("ANO")))
         Assert.StartsWith("%PDF", File.ReadAllText(pdf))
-        Assert.Equal(2, Q("SELECT * FROM IMPRESSA WHERE UTILIZ = 'GALNELIA'").Rows.Count)   ' TPDOC GR: 2 copies
+        Assert.Equal(2, SqlStandIn.Query(SqlStandIn.ConnectionString(mCatalogo), "SELECT * FROM IMPRESSA WHERE UTILIZ = 'GALNELIA'").Rows.Count)   ' TPDOC GR: 2 copies
         Assert.Contains("MainDocInsert:: 2 Imprimir documento FIM OK", Log())
     End Sub
 
@@ -176,7 +161,7 @@ Public Class Part001Tests
         Assert.StartsWith("Estado= 1|Mensagem= ", op("Resultado").ToString())
         Assert.Contains("XX", op("Resultado").ToString())
         Assert.Contains("MainDocInsert::Cancelamento de Importação terminou", Log())
-        Assert.Equal(0, Q("SELECT * FROM DOCGCCAB WHERE TPDOC = 'XX'").Rows.Count)
+        Assert.Equal(0, SqlStandIn.Query(SqlStandIn.ConnectionString(mCatalogo), "SELECT * FROM DOCGCCAB WHERE TPDOC = 'XX'").Rows.Count)
     End Sub
 
     <Fact>
@@ -191,7 +176,7 @@ Public Class Part001Tests
         Assert.All(ops.Rows.Cast(Of DataRow), Sub(r) Assert.Equal(CInt(velvovoKernel2022S.HelpDb.ServiceOperations.CONCLUIDO), CInt(r("Estado"))))
         Assert.StartsWith("Estado= 0|", ops.Select("Id=" & idOk)(0)("Resultado").ToString())
         Assert.Equal("Estado= 1|Mensagem= Documento Inserir - Não existe o documento com o Id=WEB9999", ops.Select("Id=" & idFalta)(0)("Resultado").ToString())
-        Assert.Equal(1, Q("SELECT * FROM DOCGCCAB WHERE TPDOC = 'GR'").Rows.Count)
+        Assert.Equal(1, SqlStandIn.Query(SqlStandIn.ConnectionString(mCatalogo), "SELECT * FROM DOCGCCAB WHERE TPDOC = 'GR'").Rows.Count)
         Assert.Contains("DocumentoInsert:: 2. Documentos integrados: 2", Log())
 
         s.Comando(143)                                                       ' nothing queued any more
@@ -247,7 +232,7 @@ Public Class Part001Tests
     <Fact>
     Public Sub Descontos_LetraDoGrupoDaEmpresaSoDeAaD()
         Dim s As Part001Servico = Servico("N")
-        Q("INSERT INTO CLIENTES (CODIGO, NOME, GRUPO_EMPRESA) VALUES ('C003', 'Grupo', 'GRP1')")
+        SqlStandIn.Query(SqlStandIn.ConnectionString(mCatalogo), "INSERT INTO CLIENTES (CODIGO, NOME, GRUPO_EMPRESA) VALUES ('C003', 'Grupo', 'GRP1')")
         Assert.Equal("12", Descontos(s, "C003", "15-03-2026", Linha("A001", "")).Lines(0).Desconto)    ' GRP1,A
         s.Campo("mEspGALRONIX_CliGrupoDescontos", "GRP0,A;GRP1,d")
         Assert.Equal("25", Descontos(s, "C003", "15-03-2026", Linha("A001", "")).Lines(0).Desconto)

@@ -29,17 +29,6 @@ Public Class Part004Tests
         Return cs
     End Function
 
-    Private Shared Function Sql(cs As String, q As String, ParamArray pars() As Object) As DataTable
-        Dim dt As New DataTable
-        Using da As New System.Data.SqlClient.SqlDataAdapter(q, cs)
-            For i = 0 To pars.Length - 1 Step 2
-                da.SelectCommand.Parameters.AddWithValue(CStr(pars(i)), pars(i + 1))
-            Next
-            da.Fill(dt)
-        End Using
-        Return dt
-    End Function
-
     Private Shared Function C(Of T As System.Windows.Forms.Control)(f As System.Windows.Forms.Control, nome As String) As T
         Return CType(f.Controls.Find(nome, True)(0), T)
     End Function
@@ -128,14 +117,14 @@ Public Class Part004Tests
     ' ERP documents created, as "TPDOC:lines", by type and number.
     Private Shared Function Docs(cs As String) As String
         Dim l As New List(Of String)
-        For Each r As DataRow In Sql(cs, "SELECT C.TPDOC, C.SERIE, C.NNUMDOC, C.ANO, (SELECT COUNT(0) FROM DOCGCLIN L WHERE L.TPDOCUM=C.TPDOC AND L.SERIE=C.SERIE AND L.NNUMDOC=C.NNUMDOC AND L.ANO=C.ANO) AS N FROM DOCGCCAB C WHERE C.TPDOC IN ('II','ACE','ACS') ORDER BY C.TPDOC, C.NNUMDOC").Rows
+        For Each r As DataRow In SqlStandIn.Query(cs, "SELECT C.TPDOC, C.SERIE, C.NNUMDOC, C.ANO, (SELECT COUNT(0) FROM DOCGCLIN L WHERE L.TPDOCUM=C.TPDOC AND L.SERIE=C.SERIE AND L.NNUMDOC=C.NNUMDOC AND L.ANO=C.ANO) AS N FROM DOCGCCAB C WHERE C.TPDOC IN ('II','ACE','ACS') ORDER BY C.TPDOC, C.NNUMDOC").Rows
             l.Add(r("TPDOC").ToString & ":" & r("N").ToString)
         Next
         Return String.Join(" ", l)
     End Function
 
     Private Shared Function Stock(cs As String, ParamArray artigos() As String) As String
-        Return String.Join(" ", artigos.Select(Function(a) CDbl(Sql(cs, "SELECT EXISTENC FROM ARTARM WHERE ARMAZEM='A1' AND ARTIGO=@a", "@a", a).Rows(0)(0)).ToString))
+        Return String.Join(" ", artigos.Select(Function(a) CDbl(SqlStandIn.Query(cs, "SELECT EXISTENC FROM ARTARM WHERE ARMAZEM='A1' AND ARTIGO=@a", "@a", a).Rows(0)(0)).ToString))
     End Function
 
     Private Shared Function Fechada(id As Integer) As Boolean
@@ -251,7 +240,7 @@ Public Class Part004Tests
         Xunit.Assert.Equal(velvovoKernel2022S.Result.EnumResultType.Success, New zenmeRel.Inventarios(cs, "").PreparacaoGerarInventario(id, tipo, Hoje, Hoje, Nothing).Tipo)
         Xunit.Assert.Equal(esperado, Docs(cs))
         Xunit.Assert.True(Fechada(id))
-        Dim q = Function(tp As String) String.Join(" ", Sql(cs, "SELECT ARTIGO, QUANT FROM DOCGCLIN WHERE TPDOCUM=@tp ORDER BY ARTIGO", "@tp", tp).Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString & "=" & CDbl(r(1)).ToString))
+        Dim q = Function(tp As String) String.Join(" ", SqlStandIn.Query(cs, "SELECT ARTIGO, QUANT FROM DOCGCLIN WHERE TPDOCUM=@tp ORDER BY ARTIGO", "@tp", tp).Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString & "=" & CDbl(r(1)).ToString))
         Select Case tipo
             Case 0 : Xunit.Assert.Equal("A001=990 A003=5", q("II"))
             Case 1 : Xunit.Assert.Equal("A003=3", q("ACE")) : Xunit.Assert.Equal("A001=10", q("ACS"))
@@ -337,10 +326,10 @@ Public Class Part004Tests
             g.DataSource = dt
             Xunit.Assert.Equal(velvovoKernel2022S.Result.EnumResultType.Success, inv.NaoContadosCriarDesdeGrid(g, "Não contados", False).Tipo)
             ' With the shipping option, what open picking documents (not counts) already picked is reported.
-            Sql(cs, "INSERT INTO isiPicking5_DocCab (Pic_Id, Estado, TpMov) VALUES ('P1', 0, 'S'), ('P2', 0, 'I'); INSERT INTO isiPicking5_DocLin (Pic_Id, Armazem, Artigo, Qtd_Pic) VALUES ('P1', 'A1', 'A002', 3), ('P2', 'A1', 'A002', 7)")
+            SqlStandIn.Query(cs, "INSERT INTO isiPicking5_DocCab (Pic_Id, Estado, TpMov) VALUES ('P1', 0, 'S'), ('P2', 0, 'I'); INSERT INTO isiPicking5_DocLin (Pic_Id, Armazem, Artigo, Qtd_Pic) VALUES ('P1', 'A1', 'A002', 3), ('P2', 'A1', 'A002', 7)")
             Xunit.Assert.Equal(velvovoKernel2022S.Result.EnumResultType.Success, inv.NaoContadosCriarDesdeGrid(g, "Não contados", True).Tipo)
         End Using
-        Dim cm As DataTable = Sql(cs, "SELECT IdContagem, Origem, Artigo, Unidade, Existencia, Contagem, EmExpedicao FROM isiPicking5_InventarioContManuais ORDER BY Id")
+        Dim cm As DataTable = SqlStandIn.Query(cs, "SELECT IdContagem, Origem, Artigo, Unidade, Existencia, Contagem, EmExpedicao FROM isiPicking5_InventarioContManuais ORDER BY Id")
         Xunit.Assert.Equal("1 NAOCONTADOS A002 UN 40 0 0|1 NAOCONTADOS L001 UN 30 0 0|2 NAOCONTADOS A002 UN 40 0 3|2 NAOCONTADOS L001 UN 30 0 0",
                      String.Join("|", cm.Rows.Cast(Of DataRow).Select(Function(r) String.Join(" ", r.ItemArray.Select(Function(v) If(TypeOf v Is String, v, CDbl(v).ToString))))))
     End Sub

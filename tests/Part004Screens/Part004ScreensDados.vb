@@ -20,38 +20,14 @@ Public Class Part004ScreensDados
 
         zenmeRel.InvHelpDb.InventarioPrepHdrInsert(Now.ToString("yyyy-MM-dd HH:mm:ss"), "Inventário A1", "A1", 0, "", b.PrepId)
         For Each l In {New Object() {"A001", 1000, 0.05}, New Object() {"A002", 40, 4.5}, New Object() {"A003", 2, 4.5}}
-            Sql(b, "INSERT INTO isiPicking5_InventarioPrepLns (Header_Id, Artigo, Armazem, ArmExistencia, PrCustoMedio, ArmDataExist) VALUES (@h, @a, 'A1', @e, @p, @d)",
+            SqlStandIn.Query(b.Cs, "INSERT INTO isiPicking5_InventarioPrepLns (Header_Id, Artigo, Armazem, ArmExistencia, PrCustoMedio, ArmDataExist) VALUES (@h, @a, 'A1', @e, @p, @d)",
                 "@h", b.PrepId, "@a", l(0), "@e", l(1), "@p", l(2), "@d", Now)
         Next
 
-        Sql(b, "INSERT INTO isiPicking5_DocCab (Pic_Id, Estado, Importar, DataHora, Terminal, CodUtil, TpMov, Preparacao_Id, Observacoes) VALUES ('C1', 0, 0, @d, 1, 'U1', 'I', -1, 'Contagem terminal')", "@d", Now)
-        Sql(b, "INSERT INTO isiPicking5_DocLin (Pic_Id, Armazem, Artigo, Nome, Unidade, Qtd_Pic, Qtd_Nec) VALUES ('C1', 'A1', 'A001', 'Parafuso inox 5mm', 'UN', 990, 1000)")
-        Sql(b, "INSERT INTO isiPicking5_DocLin (Pic_Id, Armazem, Artigo, Nome, Unidade, Qtd_Pic, Qtd_Nec) VALUES ('C1', 'A1', 'A002', 'Esmalte branco 1L', 'UN', 38, 40)")
+        SqlStandIn.Query(b.Cs, "INSERT INTO isiPicking5_DocCab (Pic_Id, Estado, Importar, DataHora, Terminal, CodUtil, TpMov, Preparacao_Id, Observacoes) VALUES ('C1', 0, 0, @d, 1, 'U1', 'I', -1, 'Contagem terminal')", "@d", Now)
+        SqlStandIn.Query(b.Cs, "INSERT INTO isiPicking5_DocLin (Pic_Id, Armazem, Artigo, Nome, Unidade, Qtd_Pic, Qtd_Nec) VALUES ('C1', 'A1', 'A001', 'Parafuso inox 5mm', 'UN', 990, 1000)")
+        SqlStandIn.Query(b.Cs, "INSERT INTO isiPicking5_DocLin (Pic_Id, Armazem, Artigo, Nome, Unidade, Qtd_Pic, Qtd_Nec) VALUES ('C1', 'A1', 'A002', 'Esmalte branco 1L', 'UN', 38, 40)")
         Return b
-    End Function
-
-    Public Shared Function Sql(b As Base, texto As String, ParamArray pars() As Object) As Integer
-        Using cn As New System.Data.SqlClient.SqlConnection(b.Cs)
-            cn.Open()
-            Using cmd As New System.Data.SqlClient.SqlCommand(texto, cn)
-                For i = 0 To pars.Length - 1 Step 2
-                    cmd.Parameters.AddWithValue(CStr(pars(i)), pars(i + 1))
-                Next
-                Return cmd.ExecuteNonQuery()
-            End Using
-        End Using
-    End Function
-
-    Public Shared Function Valor(b As Base, texto As String, ParamArray pars() As Object) As Object
-        Using cn As New System.Data.SqlClient.SqlConnection(b.Cs)
-            cn.Open()
-            Using cmd As New System.Data.SqlClient.SqlCommand(texto, cn)
-                For i = 0 To pars.Length - 1 Step 2
-                    cmd.Parameters.AddWithValue(CStr(pars(i)), pars(i + 1))
-                Next
-                Return cmd.ExecuteScalar()
-            End Using
-        End Using
     End Function
 
     ''' <summary>As Form1.OnComandoSelected: TopLevel False, added to the body panel, no border, docked, visible.</summary>

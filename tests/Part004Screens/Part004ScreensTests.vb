@@ -14,11 +14,11 @@ Public Class Part004ScreensTests
             Xunit.Assert.Equal(2, Grelha(frm).Table.Records.Count)
             Clicar(frm, "BtIntegrar")
 
-            Xunit.Assert.Equal(990.0, CDbl(Valor(b, "SELECT Contagem FROM isiPicking5_InventarioPrepLns WHERE Artigo='A001'")))
-            Xunit.Assert.Equal(38.0, CDbl(Valor(b, "SELECT Contagem FROM isiPicking5_InventarioPrepLns WHERE Artigo='A002'")))
-            Xunit.Assert.True(IsDBNull(Valor(b, "SELECT Contagem FROM isiPicking5_InventarioPrepLns WHERE Artigo='A003'")))
-            Xunit.Assert.Equal(1, CInt(Valor(b, "SELECT Estado FROM isiPicking5_DocCab WHERE Pic_Id='C1'")))
-            Xunit.Assert.Equal(b.PrepId, CInt(Valor(b, "SELECT Preparacao_Id FROM isiPicking5_DocCab WHERE Pic_Id='C1'")))
+            Xunit.Assert.Equal(990.0, CDbl(SqlStandIn.Query(b.Cs, "SELECT Contagem FROM isiPicking5_InventarioPrepLns WHERE Artigo='A001'").Rows(0)(0)))
+            Xunit.Assert.Equal(38.0, CDbl(SqlStandIn.Query(b.Cs, "SELECT Contagem FROM isiPicking5_InventarioPrepLns WHERE Artigo='A002'").Rows(0)(0)))
+            Xunit.Assert.True(IsDBNull(SqlStandIn.Query(b.Cs, "SELECT Contagem FROM isiPicking5_InventarioPrepLns WHERE Artigo='A003'").Rows(0)(0)))
+            Xunit.Assert.Equal(1, CInt(SqlStandIn.Query(b.Cs, "SELECT Estado FROM isiPicking5_DocCab WHERE Pic_Id='C1'").Rows(0)(0)))
+            Xunit.Assert.Equal(b.PrepId, CInt(SqlStandIn.Query(b.Cs, "SELECT Preparacao_Id FROM isiPicking5_DocCab WHERE Pic_Id='C1'").Rows(0)(0)))
             Xunit.Assert.Equal(0, Grelha(frm).Table.Records.Count)
         Finally
             host.Close()
@@ -32,20 +32,20 @@ Public Class Part004ScreensTests
     <Xunit.Fact>
     Public Sub Contagens_ArtigoNovoEContagemManualComModuloCM()
         Dim b = NovaBase()
-        Sql(b, "INSERT INTO isiPicking5_DocLin (Pic_Id, Armazem, Artigo, Nome, Unidade, Qtd_Pic, Qtd_Nec) VALUES ('C1', 'A1', 'L001', 'Cola em lote', 'UN', 4, 0)")
+        SqlStandIn.Query(b.Cs, "INSERT INTO isiPicking5_DocLin (Pic_Id, Armazem, Artigo, Nome, Unidade, Qtd_Pic, Qtd_Nec) VALUES ('C1', 'A1', 'L001', 'Cola em lote', 'UN', 4, 0)")
         Dim idLinha As Long
         zenmeRel.InvHelpDb.InventarioContManuaisAddLine(1, "MANUAL", "A1", Now, 0, "Manual", "A003", "", 3, "UN", Now, 2, 0, 3, idLinha)
         Dim frm As New zenmeRel.FrmInvContagens(b.Cs, "")
         Dim host = Embutir(frm, "GAE;CM")
         Try
             Clicar(frm, "BtIntegrar")
-            Xunit.Assert.Equal(4.0, CDbl(Valor(b, "SELECT Contagem FROM isiPicking5_InventarioPrepLns WHERE Artigo='L001'")))
-            Xunit.Assert.Equal(30.0, CDbl(Valor(b, "SELECT ArmExistencia FROM isiPicking5_InventarioPrepLns WHERE Artigo='L001'")))
-            Xunit.Assert.Equal(3.0, CDbl(Valor(b, "SELECT Contagem FROM isiPicking5_InventarioPrepLns WHERE Artigo='A003'")))
-            Xunit.Assert.Equal(b.PrepId, CInt(Valor(b, "SELECT Preparacao_Id FROM isiPicking5_InventarioContManuaisIntegracao WHERE IdContagem=1")))
+            Xunit.Assert.Equal(4.0, CDbl(SqlStandIn.Query(b.Cs, "SELECT Contagem FROM isiPicking5_InventarioPrepLns WHERE Artigo='L001'").Rows(0)(0)))
+            Xunit.Assert.Equal(30.0, CDbl(SqlStandIn.Query(b.Cs, "SELECT ArmExistencia FROM isiPicking5_InventarioPrepLns WHERE Artigo='L001'").Rows(0)(0)))
+            Xunit.Assert.Equal(3.0, CDbl(SqlStandIn.Query(b.Cs, "SELECT Contagem FROM isiPicking5_InventarioPrepLns WHERE Artigo='A003'").Rows(0)(0)))
+            Xunit.Assert.Equal(b.PrepId, CInt(SqlStandIn.Query(b.Cs, "SELECT Preparacao_Id FROM isiPicking5_InventarioContManuaisIntegracao WHERE IdContagem=1").Rows(0)(0)))
 
             Clicar(frm, "BtIntegrar")
-            Xunit.Assert.Equal(3.0, CDbl(Valor(b, "SELECT Contagem FROM isiPicking5_InventarioPrepLns WHERE Artigo='A003'")))
+            Xunit.Assert.Equal(3.0, CDbl(SqlStandIn.Query(b.Cs, "SELECT Contagem FROM isiPicking5_InventarioPrepLns WHERE Artigo='A003'").Rows(0)(0)))
         Finally
             host.Close()
         End Try
@@ -54,16 +54,16 @@ Public Class Part004ScreensTests
     <Xunit.Fact>
     Public Sub NaoContados_CriarContagemFazUmaContagemManualDosArtigosSemContagem()
         Dim b = NovaBase()
-        Sql(b, "UPDATE isiPicking5_InventarioPrepLns SET Contagem=40 WHERE Artigo='A002'")
+        SqlStandIn.Query(b.Cs, "UPDATE isiPicking5_InventarioPrepLns SET Contagem=40 WHERE Artigo='A002'")
         Dim frm As New zenmeRel.FrmViewNaoContados(b.Cs, "")
         Dim host = Embutir(frm, "")
         Try
             Xunit.Assert.Equal(2, Grelha(frm).Table.Records.Count)
             Clicar(frm, "BtCriarContagem")
 
-            Xunit.Assert.Equal(2, CInt(Valor(b, "SELECT COUNT(*) FROM isiPicking5_InventarioContManuais WHERE Origem='NAOCONTADOS' AND IdContagem=1 AND Contagem=0")))
-            Xunit.Assert.Equal(1000.0, CDbl(Valor(b, "SELECT Existencia FROM isiPicking5_InventarioContManuais WHERE Artigo='A001'")))
-            Xunit.Assert.Equal("UN", CStr(Valor(b, "SELECT Unidade FROM isiPicking5_InventarioContManuais WHERE Artigo='A003'")))
+            Xunit.Assert.Equal(2, CInt(SqlStandIn.Query(b.Cs, "SELECT COUNT(*) FROM isiPicking5_InventarioContManuais WHERE Origem='NAOCONTADOS' AND IdContagem=1 AND Contagem=0").Rows(0)(0)))
+            Xunit.Assert.Equal(1000.0, CDbl(SqlStandIn.Query(b.Cs, "SELECT Existencia FROM isiPicking5_InventarioContManuais WHERE Artigo='A001'").Rows(0)(0)))
+            Xunit.Assert.Equal("UN", CStr(SqlStandIn.Query(b.Cs, "SELECT Unidade FROM isiPicking5_InventarioContManuais WHERE Artigo='A003'").Rows(0)(0)))
         Finally
             host.Close()
         End Try
@@ -72,8 +72,8 @@ Public Class Part004ScreensTests
     <Xunit.Fact>
     Public Sub Preparacoes_GerarCriaODocumentoDeInventarioEFechaAPreparacao()
         Dim b = NovaBase()
-        Sql(b, "UPDATE isiPicking5_InventarioPrepLns SET Contagem=ArmExistencia-1, DataContagem=@d", "@d", Now)
-        Sql(b, "INSERT INTO isiPicking5_InventarioParam (InventarioIniTpDoc, InventarioIniSerie, InventarioIniSector, InventarioTpDoc, InventarioSerie, InventarioSector, SobraTpDoc, SobraSerie, SobraSector, QuebraTpDoc, QuebraSerie, QuebraSector, MaxLinInventario, ValorizacaoAcerto, GeraSimetricos, GeraPelaDiferenca) " &
+        SqlStandIn.Query(b.Cs, "UPDATE isiPicking5_InventarioPrepLns SET Contagem=ArmExistencia-1, DataContagem=@d", "@d", Now)
+        SqlStandIn.Query(b.Cs, "INSERT INTO isiPicking5_InventarioParam (InventarioIniTpDoc, InventarioIniSerie, InventarioIniSector, InventarioTpDoc, InventarioSerie, InventarioSector, SobraTpDoc, SobraSerie, SobraSector, QuebraTpDoc, QuebraSerie, QuebraSector, MaxLinInventario, ValorizacaoAcerto, GeraSimetricos, GeraPelaDiferenca) " &
                "VALUES ('II', 1, 'S01', 'ACE', 1, 'S01', 'ACE', 1, 'S01', 'ACS', 1, 'S01', 200, 0, 1, 0)")
         Dim frm As New zenmeRel.FrmViewPreparacoes(b.Cs, "")
         Dim host = Embutir(frm)
@@ -82,10 +82,10 @@ Public Class Part004ScreensTests
             Dim hoje = Today.ToShortDateString
             frm.GetType().GetMethod("InventarioGerar", System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic).Invoke(frm, New Object() {b.PrepId, 0, hoje, hoje})
 
-            Xunit.Assert.Equal(1, CInt(Valor(b, "SELECT COUNT(*) FROM DOCGCCAB WHERE TPDOC='II'")))
-            Xunit.Assert.Equal(3, CInt(Valor(b, "SELECT COUNT(*) FROM DOCGCLIN WHERE TPDOCUM='II'")))
-            Xunit.Assert.Equal(999.0, CDbl(Valor(b, "SELECT QUANT FROM DOCGCLIN WHERE TPDOCUM='II' AND ARTIGO='A001'")))
-            Xunit.Assert.False(IsDBNull(Valor(b, "SELECT DataFecho FROM isiPicking5_InventarioPrepHdr WHERE Id=@Id", "@Id", b.PrepId)))
+            Xunit.Assert.Equal(1, CInt(SqlStandIn.Query(b.Cs, "SELECT COUNT(*) FROM DOCGCCAB WHERE TPDOC='II'").Rows(0)(0)))
+            Xunit.Assert.Equal(3, CInt(SqlStandIn.Query(b.Cs, "SELECT COUNT(*) FROM DOCGCLIN WHERE TPDOCUM='II'").Rows(0)(0)))
+            Xunit.Assert.Equal(999.0, CDbl(SqlStandIn.Query(b.Cs, "SELECT QUANT FROM DOCGCLIN WHERE TPDOCUM='II' AND ARTIGO='A001'").Rows(0)(0)))
+            Xunit.Assert.False(IsDBNull(SqlStandIn.Query(b.Cs, "SELECT DataFecho FROM isiPicking5_InventarioPrepHdr WHERE Id=@Id", "@Id", b.PrepId).Rows(0)(0)))
         Finally
             host.Close()
         End Try
@@ -106,8 +106,8 @@ Public Class Part004ScreensTests
             CType(Ctl(frm, "txtContagem"), System.Windows.Forms.TextBox).Text = "7"
             Clicar(frm, "BtGravar")
 
-            Xunit.Assert.Equal(7.0, CDbl(Valor(b, "SELECT ContagemFinal FROM isiPicking5_InventarioContManuais WHERE Id=@Id", "@Id", id2)))
-            Xunit.Assert.Equal(0.0, CDbl(Valor(b, "SELECT ContagemFinal FROM isiPicking5_InventarioContManuais WHERE Id=@Id", "@Id", id1)))
+            Xunit.Assert.Equal(7.0, CDbl(SqlStandIn.Query(b.Cs, "SELECT ContagemFinal FROM isiPicking5_InventarioContManuais WHERE Id=@Id", "@Id", id2).Rows(0)(0)))
+            Xunit.Assert.Equal(0.0, CDbl(SqlStandIn.Query(b.Cs, "SELECT ContagemFinal FROM isiPicking5_InventarioContManuais WHERE Id=@Id", "@Id", id1).Rows(0)(0)))
         Finally
             host.Close()
         End Try
@@ -123,12 +123,12 @@ Public Class Part004ScreensTests
             Xunit.Assert.Equal(2, g.Table.Records.Count)
             Dim rec = g.Table.Records(0)
             Dim artigo = rec.GetValue("Artigo").ToString
-            Xunit.Assert.Equal(CDbl(Valor(b, "SELECT EXISTENC FROM ARTARM WHERE ARMAZEM='A1' AND ARTIGO=@Artigo", "@Artigo", artigo)), CDbl(rec.GetValue("ExActual")))
+            Xunit.Assert.Equal(CDbl(SqlStandIn.Query(b.Cs, "SELECT EXISTENC FROM ARTARM WHERE ARMAZEM='A1' AND ARTIGO=@Artigo", "@Artigo", artigo).Rows(0)(0)), CDbl(rec.GetValue("ExActual")))
 
             rec.SetSelected(True)
             CType(Ctl(frm, "txtContagem"), System.Windows.Forms.TextBox).Text = "995"
             Clicar(frm, "BtAlterar")
-            Xunit.Assert.Equal(995.0, CDbl(Valor(b, "SELECT Qtd_Pic FROM isiPicking5_DocLin WHERE Artigo=@Artigo", "@Artigo", artigo)))
+            Xunit.Assert.Equal(995.0, CDbl(SqlStandIn.Query(b.Cs, "SELECT Qtd_Pic FROM isiPicking5_DocLin WHERE Artigo=@Artigo", "@Artigo", artigo).Rows(0)(0)))
         Finally
             host.Close()
         End Try

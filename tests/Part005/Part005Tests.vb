@@ -4,29 +4,8 @@ Public Class Part005Tests
 
     Private Const Flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
 
-    Private Shared Sub Exec(cs As String, sql As String, ParamArray pars() As Object)
-        Using cn As New Data.SqlClient.SqlConnection(cs)
-            cn.Open()
-            Using cmd As New Data.SqlClient.SqlCommand(sql, cn)
-                For i = 0 To pars.Length - 1 Step 2
-                    cmd.Parameters.AddWithValue(CStr(pars(i)), pars(i + 1))
-                Next
-                cmd.ExecuteNonQuery()
-            End Using
-        End Using
-    End Sub
-
-    Private Shared Function Scalar(cs As String, sql As String) As Object
-        Using cn As New Data.SqlClient.SqlConnection(cs)
-            cn.Open()
-            Using cmd As New Data.SqlClient.SqlCommand(sql, cn)
-                Return cmd.ExecuteScalar()
-            End Using
-        End Using
-    End Function
-
     Private Shared Function Conta(cs As String, tabela As String, Optional where As String = "1=1") As Integer
-        Return CInt(Scalar(cs, "SELECT COUNT(*) FROM " & tabela & " WHERE " & where))
+        Return CInt(SqlStandIn.Query(cs, "SELECT COUNT(*) FROM " & tabela & " WHERE " & where).Rows(0)(0))
     End Function
 
     Private Shared Function Ctl(f As Windows.Forms.Control, nome As String) As Object
@@ -115,7 +94,7 @@ Public Class Part005Tests
             CType(Ctl(f, "cb_LD"), Windows.Forms.CheckBox).Checked = True
             Evento(f, "CmdGravar_Click")
             Xunit.Assert.True(f.IsDisposed)
-            Xunit.Assert.Equal("Encriptado", Scalar(cs, "SELECT Titulo FROM isiPicking5_Config WHERE Id = 5"))
+            Xunit.Assert.Equal("Encriptado", SqlStandIn.Query(cs, "SELECT Titulo FROM isiPicking5_Config WHERE Id = 5").Rows(0)(0))
 
             f = AbreSistema(main)
             Xunit.Assert.Equal("C:\isi\ixviMex.exe", Ctl(f, "Tb_Localizacao").Text)
@@ -136,7 +115,7 @@ Public Class Part005Tests
             ' Cancelar leaves the saved settings as they were.
             Ctl(f, "Tb_Porta").Text = "1"
             Evento(f, "CmdCancelar_Click")
-            Xunit.Assert.Equal("9100", Scalar(cs, "SELECT Configuracao FROM isiPicking5_Config WHERE Id = 3"))
+            Xunit.Assert.Equal("9100", SqlStandIn.Query(cs, "SELECT Configuracao FROM isiPicking5_Config WHERE Id = 3").Rows(0)(0))
         End Using
     End Sub
 
@@ -152,8 +131,8 @@ Public Class Part005Tests
             If IO.Path.GetFileName(s) <> "TB0005.sql" Then IO.File.Copy(s, IO.Path.Combine(dir, IO.Path.GetFileName(s)))
         Next
         Xunit.Assert.Equal(21, IO.Directory.GetFiles(dir).Length)
-        Exec(cs, "CREATE TABLE isiPicking5_Config (Id int NOT NULL PRIMARY KEY, Titulo nvarchar(100) NULL, Configuracao nvarchar(1000) NULL)")
-        Exec(cs, "INSERT INTO isiPicking5_Config (Id, Titulo, Configuracao) VALUES (2, N'MIS', N'antes')")
+        SqlStandIn.Query(cs, "CREATE TABLE isiPicking5_Config (Id int NOT NULL PRIMARY KEY, Titulo nvarchar(100) NULL, Configuracao nvarchar(1000) NULL)")
+        SqlStandIn.Query(cs, "INSERT INTO isiPicking5_Config (Id, Titulo, Configuracao) VALUES (2, N'MIS', N'antes')")
 
         Dim antes As String = IO.Directory.GetCurrentDirectory()
         Try
@@ -172,7 +151,7 @@ Public Class Part005Tests
 
         Xunit.Assert.Equal(21, Conta(cs, "INFORMATION_SCHEMA.TABLES", "TABLE_NAME LIKE 'isiPicking5%'"))
         Xunit.Assert.Equal(0, Conta(cs, "INFORMATION_SCHEMA.TABLES", "TABLE_NAME = 'isiPicking5_Impressoras'"))
-        Xunit.Assert.Equal("antes", Scalar(cs, "SELECT Configuracao FROM isiPicking5_Config WHERE Id = 2"))
+        Xunit.Assert.Equal("antes", SqlStandIn.Query(cs, "SELECT Configuracao FROM isiPicking5_Config WHERE Id = 2").Rows(0)(0))
         Xunit.Assert.Equal(6, Conta(cs, "isiPicking5_Operacoes"))
     End Sub
 
@@ -194,8 +173,8 @@ Public Class Part005Tests
     Public Sub Utilizadores_GravaDireitosRelêEApaga()
         Dim cat As String = SqlStandIn.NewCatalog()
         Dim cs As String = SqlStandIn.ConnectionString(cat)
-        Exec(cs, "INSERT INTO isiPicking5_OperacoesOpcoes (CodOper, Id, Titulo) VALUES (10, 1, N'Pede lote')")
-        Exec(cs, "INSERT INTO isiPicking5_OperacoesOpcoes (CodOper, Id, Titulo) VALUES (10, 2, N'')")
+        SqlStandIn.Query(cs, "INSERT INTO isiPicking5_OperacoesOpcoes (CodOper, Id, Titulo) VALUES (10, 1, N'Pede lote')")
+        SqlStandIn.Query(cs, "INSERT INTO isiPicking5_OperacoesOpcoes (CodOper, Id, Titulo) VALUES (10, 2, N'')")
         Using main As New PIcking_BO.FrmMain(cs, Ini(cat))
             main.Show()
             ' An empty code does not let the focus leave the field.
@@ -264,7 +243,7 @@ Public Class Part005Tests
     Public Sub Utilizadores_ListaEscolheOuDesiste()
         Dim cat As String = SqlStandIn.NewCatalog()
         Dim cs As String = SqlStandIn.ConnectionString(cat)
-        Exec(cs, "INSERT INTO isiPicking5_Utilizadores (CodUtil, Nome, Password) VALUES (N'A', N'Um', N''), (N'B', N'Dois', N'')")
+        SqlStandIn.Query(cs, "INSERT INTO isiPicking5_Utilizadores (CodUtil, Nome, Password) VALUES (N'A', N'Um', N''), (N'B', N'Dois', N'')")
         Using main As New PIcking_BO.FrmMain(cs, Ini(cat))
             main.Show()
             Dim f As PIcking_BO.frmUtilizadores = AbreUtilizador(main, "")
@@ -299,9 +278,9 @@ Public Class Part005Tests
         Xunit.Assert.Equal({"Zebra 2", "9200"}, {dt.Rows(0)("Nome").ToString, dt.Rows(0)("Porta").ToString})
         Xunit.Assert.Equal(1, imp.Lista().Rows.Count)
 
-        Exec(cs, "INSERT INTO isiPicking5_Etiquetas (Etiq_Cod, Imp_Cod) VALUES (1, 7)")
+        SqlStandIn.Query(cs, "INSERT INTO isiPicking5_Etiquetas (Etiq_Cod, Imp_Cod) VALUES (1, 7)")
         Xunit.Assert.False(imp.PodeApagar("7"))
-        Exec(cs, "DELETE FROM isiPicking5_Etiquetas")
+        SqlStandIn.Query(cs, "DELETE FROM isiPicking5_Etiquetas")
         Xunit.Assert.True(imp.PodeApagar("7"))
         Xunit.Assert.True(imp.Apagar())
         Xunit.Assert.Equal(0, imp.Lista().Rows.Count)
@@ -310,9 +289,9 @@ Public Class Part005Tests
     <Xunit.Fact>
     Public Sub Log_ListaELimpa()
         Dim cs As String = SqlStandIn.ConnectionString(SqlStandIn.NewCatalog())
-        Exec(cs, "INSERT INTO isiPicking5_Terminais (Id, Nome) VALUES (3, N'PDA 3')")
-        Exec(cs, "INSERT INTO isiPicking5_Log (Tipo, DataHora, Terminal, Mensagem) VALUES (1, '2026-01-01 10:00:00', 3, N'velha')")
-        Exec(cs, "INSERT INTO isiPicking5_Log (Tipo, DataHora, Terminal, Mensagem) VALUES (2, '2026-02-01 10:00:00', 3, N'nova')")
+        SqlStandIn.Query(cs, "INSERT INTO isiPicking5_Terminais (Id, Nome) VALUES (3, N'PDA 3')")
+        SqlStandIn.Query(cs, "INSERT INTO isiPicking5_Log (Tipo, DataHora, Terminal, Mensagem) VALUES (1, '2026-01-01 10:00:00', 3, N'velha')")
+        SqlStandIn.Query(cs, "INSERT INTO isiPicking5_Log (Tipo, DataHora, Terminal, Mensagem) VALUES (2, '2026-02-01 10:00:00', 3, N'nova')")
         Dim log As New PIcking_BO.Log With {.Coneccao = cs}
         Dim dt As Data.DataTable = log.Lista()
         Xunit.Assert.Equal({"nova", "velha"}, dt.Rows.Cast(Of Data.DataRow).Select(Function(r) r("Mensagem").ToString).ToArray)
@@ -327,15 +306,15 @@ Public Class Part005Tests
     <Xunit.Fact>
     Public Sub Picagens_ListaFechaEApaga()
         Dim cs As String = SqlStandIn.ConnectionString(SqlStandIn.NewCatalog())
-        Exec(cs, "INSERT INTO isiPicking5_Terminais (Id, Nome) VALUES (1, N'PDA 1')")
-        Exec(cs, "INSERT INTO isiPicking5_Utilizadores (CodUtil, Nome, Password) VALUES (N'U', N'Rui', N'')")
-        Exec(cs, "CREATE TABLE isi_LOG_Rateio_Artigos (Id int NOT NULL PRIMARY KEY, Estado int NULL)")
-        Exec(cs, "INSERT INTO isi_LOG_Rateio_Artigos (Id, Estado) VALUES (55, 1)")
+        SqlStandIn.Query(cs, "INSERT INTO isiPicking5_Terminais (Id, Nome) VALUES (1, N'PDA 1')")
+        SqlStandIn.Query(cs, "INSERT INTO isiPicking5_Utilizadores (CodUtil, Nome, Password) VALUES (N'U', N'Rui', N'')")
+        SqlStandIn.Query(cs, "CREATE TABLE isi_LOG_Rateio_Artigos (Id int NOT NULL PRIMARY KEY, Estado int NULL)")
+        SqlStandIn.Query(cs, "INSERT INTO isi_LOG_Rateio_Artigos (Id, Estado) VALUES (55, 1)")
         For Each p As String() In {New String() {"P1", "20", "2", "C001"}, New String() {"P2", "40", "4", "A2"}}
-            Exec(cs, "INSERT INTO isiPicking5_DocCab (Pic_Id, CodOper, Estado, DataHora, Terminal, CodUtil, Tpterc, Terceiro) VALUES (@p, @op, 0, GETDATE(), 1, N'U', @tp, @t)", "@p", p(0), "@op", CInt(p(1)), "@tp", CInt(p(2)), "@t", p(3))
-            Exec(cs, "INSERT INTO isiPicking5_DocLin (Pic_Id, KeyDoc, Artigo, Nome, Qtd_Pic, Qtd_Nec, Armazem, NumLinha, rateio_LinId) VALUES (@p, N'ECL 1/1', N'ART1', N'Artigo', 1, 2, N'A1', 1, 55)", "@p", p(0))
-            Exec(cs, "INSERT INTO isiPicking5_DocLotesSerie (Pic_Id, Linha_Id, NossoLote, Qtd) VALUES (@p, 1, N'L1', 1)", "@p", p(0))
-            Exec(cs, "INSERT INTO isiPicking5_KeyPic_KeyDoc (Pic_Id, KeyDoc) VALUES (@p, N'ECL 1/1')", "@p", p(0))
+            SqlStandIn.Query(cs, "INSERT INTO isiPicking5_DocCab (Pic_Id, CodOper, Estado, DataHora, Terminal, CodUtil, Tpterc, Terceiro) VALUES (@p, @op, 0, GETDATE(), 1, N'U', @tp, @t)", "@p", p(0), "@op", CInt(p(1)), "@tp", CInt(p(2)), "@t", p(3))
+            SqlStandIn.Query(cs, "INSERT INTO isiPicking5_DocLin (Pic_Id, KeyDoc, Artigo, Nome, Qtd_Pic, Qtd_Nec, Armazem, NumLinha, rateio_LinId) VALUES (@p, N'ECL 1/1', N'ART1', N'Artigo', 1, 2, N'A1', 1, 55)", "@p", p(0))
+            SqlStandIn.Query(cs, "INSERT INTO isiPicking5_DocLotesSerie (Pic_Id, Linha_Id, NossoLote, Qtd) VALUES (@p, 1, N'L1', 1)", "@p", p(0))
+            SqlStandIn.Query(cs, "INSERT INTO isiPicking5_KeyPic_KeyDoc (Pic_Id, KeyDoc) VALUES (@p, N'ECL 1/1')", "@p", p(0))
         Next
         Dim pic As New PIcking_BO.Picagens With {.Coneccao = cs}
         Dim cab As Data.DataTable = pic.GetPicagensCab()
@@ -346,11 +325,11 @@ Public Class Part005Tests
 
         Xunit.Assert.True(pic.Fechar("P1"))
         Xunit.Assert.Equal(1, pic.GetPicagensCab().Rows.Count)
-        Xunit.Assert.EndsWith("Fechado pelo Backoffice.", Scalar(cs, "SELECT Observacoes FROM isiPicking5_DocCab WHERE Pic_Id = N'P1'").ToString)
+        Xunit.Assert.EndsWith("Fechado pelo Backoffice.", SqlStandIn.Query(cs, "SELECT Observacoes FROM isiPicking5_DocCab WHERE Pic_Id = N'P1'").Rows(0)(0).ToString)
 
         ' Deleting a rateio (40) picking frees its distribution lines again.
         Xunit.Assert.True(pic.Apagar("P2", 40))
-        Xunit.Assert.Equal(0, CInt(Scalar(cs, "SELECT Estado FROM isi_LOG_Rateio_Artigos WHERE Id = 55")))
+        Xunit.Assert.Equal(0, CInt(SqlStandIn.Query(cs, "SELECT Estado FROM isi_LOG_Rateio_Artigos WHERE Id = 55").Rows(0)(0)))
         For Each t As String In {"DocCab", "DocLin", "DocLotesSerie", "KeyPic_KeyDoc"}
             Xunit.Assert.Equal(0, Conta(cs, "isiPicking5_" & t, "Pic_Id = N'P2'"))
             Xunit.Assert.Equal(1, Conta(cs, "isiPicking5_" & t, "Pic_Id = N'P1'"))
