@@ -574,14 +574,13 @@ Public Class FrmEditInventarios
 
             mcbxArtIni.MultiColumn = True
             mcbxArtIni.ShowColumnHeader = True
-            ' The start and end article combos share the same DataTable instance.
             mcbxArtIni.DataSource = dt
             mcbxArtIni.DisplayMember = "Código"
             mcbxArtIni.ValueMember = "Código"
 
             mcbxArtFin.MultiColumn = True
             mcbxArtFin.ShowColumnHeader = True
-            mcbxArtFin.DataSource = dt
+            mcbxArtFin.DataSource = dt.Copy
             mcbxArtFin.DisplayMember = "Código"
             mcbxArtFin.ValueMember = "Código"
 

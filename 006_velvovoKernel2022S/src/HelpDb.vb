@@ -68,9 +68,9 @@ Partial Public Class HelpDb
         End Try
     End Function
 
-    Public Shared Function NotNull(Of T)(value As Object, defaultValue As T) As T
+    Public Shared Function NotNull(Of T)(value As T, defaultValue As T) As T
         If value Is Nothing OrElse IsDBNull(value) Then Return defaultValue
-        Return CType(value, T)
+        Return value
     End Function
 
     ' Lists the public properties of o as "Name=Value" lines, for the log.

@@ -108,7 +108,8 @@ Public Class DocumentoComercial
             End If
 
             Dim data As DateTime
-            If Not DateTime.TryParseExact(h.Data, "dd-MM-yyyy", CultureInfo.InvariantCulture, DateTimeStyles.None, data) Then data = DateTime.Today
+            If Not DateTime.TryParseExact(h.Data, "dd-MM-yyyy", CultureInfo.InvariantCulture, DateTimeStyles.None, data) AndAlso
+               Not DateTime.TryParse(h.Data, CultureInfo.CurrentCulture, DateTimeStyles.None, data) Then data = DateTime.Today
             Dim ano As Integer = data.Year
 
             ' Articles and, for a stock-out type, the stock each warehouse must hold.

@@ -87,7 +87,10 @@ Public Class Part003Tests
     Public Sub PickingImportadoNumDocumentoErp()
         Picking("WEB001", "GR")
         Linha("WEB001", 1, "A001", 10, 10, 1000)
-        Linha("WEB001", 2, "A002", 4, 4, 40)
+        Linha("WEB001", 2, "A002", 2.5, 2.5, 40)
+        velvovoKernel2022S.HelpDb.Execute("UPDATE isiPicking5_DocLin SET PrecoUnitario = 8.9 WHERE Pic_Id = 'WEB001' AND NumLinha = 2")
+        Dim stock = Function() CDbl(Ler("SELECT EXISTENC FROM ARTARM WHERE ARTIGO = 'A002' AND ARMAZEM = 'A1'").Rows(0)(0))
+        Dim stockAntes As Double = stock()
 
         Dim doc = Integrar("WEB001")
 
@@ -101,7 +104,8 @@ Public Class Part003Tests
         Dim lns = LinhasErp("GR", 1, 2026)
         Xunit.Assert.Equal(2, lns.Rows.Count)
         Xunit.Assert.Equal({"A001", "10", "A1"}, {lns.Rows(0)("ARTIGO").ToString(), CDbl(lns.Rows(0)("QUANT")).ToString(), lns.Rows(0)("ARMAZEM").ToString()})
-        Xunit.Assert.Equal({"A002", "4", "A1"}, {lns.Rows(1)("ARTIGO").ToString(), CDbl(lns.Rows(1)("QUANT")).ToString(), lns.Rows(1)("ARMAZEM").ToString()})
+        ' Fractions reach the ERP line and the stock as picked.
+        Xunit.Assert.Equal({2.5, 8.9, stockAntes - 2.5}, {CDbl(lns.Rows(1)("QUANT")), CDbl(lns.Rows(1)("PRUNIT")), stock()})
         Dim pic = Cabecalho("WEB001")
         Xunit.Assert.Equal(1, CInt(pic("Estado")))
         Xunit.Assert.Equal(1, CInt(pic("IntegrResultCod")))

@@ -167,6 +167,24 @@ Public Class Part004Tests
         frmpg.Close()
     End Sub
 
+    ' The start and end article are chosen apart: the preparation holds just the articles of the range.
+    <Xunit.Fact>
+    Public Sub PreparacaoDeUmIntervaloDeArtigos()
+        Dim cs As String = NovaBase()
+        Using frm As New zenmeRel.FrmViewInventarios(cs)
+            frm.Show()
+            Conduz(Sub() Clica(frm, "BtNovo"), Sub(f)
+                                                   C(Of System.Windows.Forms.Control)(f, "txtDescricao").Text = "Intervalo"
+                                                   C(Of System.Windows.Forms.Control)(f, "mcbxArmazens").Text = "A1"
+                                                   CObj(C(Of System.Windows.Forms.Control)(f, "mcbxArtIni")).SelectedValue = "A002"
+                                                   CObj(C(Of System.Windows.Forms.Control)(f, "mcbxArtFin")).SelectedValue = "A003"
+                                                   Clica(f, "CmdConfirma")
+                                               End Sub, Fecha)
+        End Using
+        Dim lns As DataTable = SqlStandIn.Query(cs, "SELECT Artigo FROM isiPicking5_InventarioPrepLns ORDER BY Artigo")
+        Xunit.Assert.Equal("A002 A003", String.Join(" ", lns.Rows.Cast(Of DataRow).Select(Function(r) r("Artigo").ToString)))
+    End Sub
+
     <Xunit.Fact>
     Public Sub DuplicadosEdicaoEAnulacao()
         Dim cs As String = NovaBase()

@@ -73,18 +73,27 @@ Public Class Part004ScreensTests
     Public Sub Preparacoes_GerarCriaODocumentoDeInventarioEFechaAPreparacao()
         Dim b = NovaBase()
         SqlStandIn.Query(b.Cs, "UPDATE isiPicking5_InventarioPrepLns SET Contagem=ArmExistencia-1, DataContagem=@d", "@d", Now)
+        SqlStandIn.Query(b.Cs, "UPDATE isiPicking5_InventarioPrepLns SET Contagem=4.5 WHERE Artigo='A002'")
         SqlStandIn.Query(b.Cs, "INSERT INTO isiPicking5_InventarioParam (InventarioIniTpDoc, InventarioIniSerie, InventarioIniSector, InventarioTpDoc, InventarioSerie, InventarioSector, SobraTpDoc, SobraSerie, SobraSector, QuebraTpDoc, QuebraSerie, QuebraSector, MaxLinInventario, ValorizacaoAcerto, GeraSimetricos, GeraPelaDiferenca) " &
                "VALUES ('II', 1, 'S01', 'ACE', 1, 'S01', 'ACE', 1, 'S01', 'ACS', 1, 'S01', 200, 0, 1, 0)")
         Dim frm As New zenmeRel.FrmViewPreparacoes(b.Cs, "")
         Dim host = Embutir(frm)
         Try
             Xunit.Assert.Equal(3, Grelha(frm).Table.Records.Count)
-            Dim hoje = Today.ToShortDateString
-            frm.GetType().GetMethod("InventarioGerar", System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic).Invoke(frm, New Object() {b.PrepId, 0, hoje, hoje})
+            ' The dates as BtGerar takes them from the dates dialog, shown here without its modal loop.
+            Dim datas As New zenmeRel.FrmEditDataInventarios
+            datas.Show()
+            System.Windows.Forms.Application.DoEvents()
+            Ctl(datas, "dtpAcertar").Value = New Date(2025, 11, 3)
+            Dim zerar As String = datas.DataZerar, acertar As String = datas.DataAcertar
+            datas.Close()
+            frm.GetType().GetMethod("InventarioGerar", System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic).Invoke(frm, New Object() {b.PrepId, 0, zerar, acertar})
 
             Xunit.Assert.Equal(1, CInt(SqlStandIn.Query(b.Cs, "SELECT COUNT(*) FROM DOCGCCAB WHERE TPDOC='II'").Rows(0)(0)))
             Xunit.Assert.Equal(3, CInt(SqlStandIn.Query(b.Cs, "SELECT COUNT(*) FROM DOCGCLIN WHERE TPDOCUM='II'").Rows(0)(0)))
             Xunit.Assert.Equal(999.0, CDbl(SqlStandIn.Query(b.Cs, "SELECT QUANT FROM DOCGCLIN WHERE TPDOCUM='II' AND ARTIGO='A001'").Rows(0)(0)))
+            Xunit.Assert.Equal(4.5, CDbl(SqlStandIn.Query(b.Cs, "SELECT QUANT FROM DOCGCLIN WHERE TPDOCUM='II' AND ARTIGO='A002'").Rows(0)(0)))
+            Xunit.Assert.Equal(New Date(2025, 11, 3), CDate(SqlStandIn.Query(b.Cs, "SELECT DATA FROM DOCGCCAB WHERE TPDOC='II'").Rows(0)(0)).Date)
             Xunit.Assert.False(IsDBNull(SqlStandIn.Query(b.Cs, "SELECT DataFecho FROM isiPicking5_InventarioPrepHdr WHERE Id=@Id", "@Id", b.PrepId).Rows(0)(0)))
         Finally
             host.Close()
