@@ -57,22 +57,26 @@ Public Class Part003Tests
             p.ExtraParam01 = picId : p.ExtraParam02 = "N"
             Dim dt As System.Data.DataTable = p.DocumentosParaImportar
             Xunit.Assert.Equal(1, dt.Rows.Count)
-            Dim id As String = dt.Rows(0)("Id").ToString()
-            Xunit.Assert.Equal(velvovoKernel2022S.Result.EnumResultType.ok, p.DocumentoEmProcessamento(id).Tipo)
-            Dim doc = p.DocumentoParaImportar(id)
-            If doc.Res.Tipo = velvovoKernel2022S.Result.EnumResultType.ok Then p.DocumentoPreProcessar(doc)
-            If doc.Res.Tipo = velvovoKernel2022S.Result.EnumResultType.ok Then p.DocumentoImportar(doc)
-            If doc.Res.Tipo = velvovoKernel2022S.Result.EnumResultType.ok Then p.DocumentoPosProcessar(doc)
-            If doc.Res.Tipo = velvovoKernel2022S.Result.EnumResultType.ok Then
-                p.DocumentoProcessado(id)
-            Else
-                p.DocumentoCancelarProcessamento(doc)
-            End If
-            Return doc
+            Return Processar(p, dt.Rows(0)("Id").ToString())
         Finally
             p.ConnectionsClose()
             importer.Dispose(p)
         End Try
+    End Function
+
+    ' One document of the provider's list, each step only while the previous one succeeded.
+    Private Shared Function Processar(p As velvovoGcoConnector2022S.IDataProvider, id As String) As velvovoGcoConnector2022S.VelvovoDocComercial
+        Xunit.Assert.Equal(velvovoKernel2022S.Result.EnumResultType.ok, p.DocumentoEmProcessamento(id).Tipo)
+        Dim doc = p.DocumentoParaImportar(id)
+        If doc.Res.Tipo = velvovoKernel2022S.Result.EnumResultType.ok Then p.DocumentoPreProcessar(doc)
+        If doc.Res.Tipo = velvovoKernel2022S.Result.EnumResultType.ok Then p.DocumentoImportar(doc)
+        If doc.Res.Tipo = velvovoKernel2022S.Result.EnumResultType.ok Then p.DocumentoPosProcessar(doc)
+        If doc.Res.Tipo = velvovoKernel2022S.Result.EnumResultType.ok Then
+            p.DocumentoProcessado(id)
+        Else
+            p.DocumentoCancelarProcessamento(doc)
+        End If
+        Return doc
     End Function
 
     Private Shared Function Cabecalho(picId As String) As System.Data.DataRow
@@ -205,6 +209,37 @@ Public Class Part003Tests
         Dim pic = Cabecalho("WEB005")
         Xunit.Assert.Equal(9999, CInt(pic("IntegrResultCod")))
         Xunit.Assert.Equal("Falha depois da inserção", pic("IntegrResultTexto").ToString())
+    End Sub
+
+    ' DTGenericVendasBusiness, built directly and driven the same way: a reading going out ("S") whose
+    ' first line serves the customer order ECL-1-1-2026 becomes a GR by the equivalence set; a
+    ' reading coming in ("E") has no set, is refused and waits again.
+    <Xunit.Fact>
+    Public Sub LeituraVendasBusinessImportadaPorEquivalencia()
+        For Each l In {New Object() {1, "S", 1, "A001", 10, "ECL", "1", 1, 2026}, New Object() {1, "S", 2, "A002", 2.5, Nothing, Nothing, Nothing, Nothing}, New Object() {2, "E", 1, "A001", 5, Nothing, Nothing, Nothing, Nothing}}
+            Inserir("GenericBusiness_Leituras", "Terminal", l(0), "Datasync", "20260310100000", "TipoMov", l(1), "Tpterc", 2, "Terceiro", "C001", "Estado", 0,
+                    "NumeroLinha", l(2), "Ordenaca", l(2), "Armazem", "A1", "Artigo", l(3), "Quantidade", l(4), "Unidade", "UN", "TpLinha", 1,
+                    "DocOrigTipo", l(5), "DocOrigSerie", l(6), "DocOrigNumero", l(7), "DocOrigAno", l(8), "StockArm", 1000, "CtrlStock", -1, "ArtOuDesc", 0)
+        Next
+        Dim p As velvovoGcoConnector2022S.IDataProvider = New syraTix.DTGenericVendasBusiness
+        p.BDServer = SqlStandIn.Server : p.BDDataBase = mCatalogo : p.BDUser = "sa" : p.BDPassword = "sa"
+        Xunit.Assert.Equal(velvovoKernel2022S.Result.EnumResultType.ok, p.ConnectionsOpen().Tipo)
+        p.DocumentosEquivalencias = {"", "ECL,1,,S;GR,1,S01,S"}
+        Dim docs As New Dictionary(Of Integer, velvovoGcoConnector2022S.VelvovoDocComercial)
+        For Each r As System.Data.DataRow In p.DocumentosParaImportar.Rows
+            docs(CInt(r("Terminal"))) = Processar(p, r("Id").ToString())
+        Next
+        p.ConnectionsClose()
+
+        Xunit.Assert.True(docs(1).Res.Tipo = velvovoKernel2022S.Result.EnumResultType.ok, docs(1).Res.Mensagem)
+        Dim lns = LinhasErp("GR", docs(1).Header.NossoNoDocumento, docs(1).Header.Ano)
+        Xunit.Assert.Equal({"A001 10 A1 ECL", "A002 2.5 A1 "}, lns.Rows.Cast(Of System.Data.DataRow).Select(Function(r) String.Join(" ", r("ARTIGO"), CDbl(r("QUANT")).ToString(Globalization.CultureInfo.InvariantCulture), r("ARMAZEM"), If(r("ORDOC").ToString() = "ECL", "ECL", ""))).ToArray())
+        Xunit.Assert.Equal("PO-778", Ler("SELECT VNUMDOC FROM DOCGCCAB WHERE TPDOC = 'GR' AND NNUMDOC = @n", "@n", docs(1).Header.NossoNoDocumento).Rows(0)(0).ToString())
+        Xunit.Assert.Equal(velvovoKernel2022S.Result.EnumResultType.erro, docs(2).Res.Tipo)
+        Xunit.Assert.Contains("não tem documento de equivalência", docs(2).Res.Mensagem)
+        Dim estado = Function(t As Integer) Ler("SELECT DISTINCT Estado FROM GenericBusiness_Leituras WHERE Terminal = @t", "@t", t).Rows.Cast(Of System.Data.DataRow).Select(Function(r) CInt(r(0))).ToArray()
+        Xunit.Assert.Equal({1}, estado(1))
+        Xunit.Assert.Equal({0}, estado(2))
     End Sub
 
 End Class
