@@ -717,6 +717,7 @@ Public Class DTGenericPicking5
                     drCpLiv("NDOC") = velvovoDoc.Header.NossoNoDocumento
                     drCpLiv("ANO") = velvovoDoc.Header.Ano
                     res = GcHlpDb.DocGcCabCpLivresAdd(drCpLiv)
+                    If res.Tipo <> Result.EnumResultType.Info Then velvovoDoc.Res = res
                 End If
             End If
 
@@ -826,13 +827,14 @@ Public Class DTGenericPicking5
     ''' </summary>
     Public Function DocumentoCancelarProcessamento(velvovoDoc As VelvovoDocComercial) As Result Implements velvovoGcoConnector2022S.IDataProvider.DocumentoCancelarProcessamento
         Dim res As New Result(Result.EnumResultType.Info, "")
+        Dim resDelete As New Result(Result.EnumResultType.Info, "")
         Dim doc As DataRow = Nothing
         Try
             mSysLog.WriteEntry(mExtraParam01 & " DocumentoCancelarProcessamento INI ", Logger.LogEntryType.Information, mWriteDebug)
 
             If velvovoDoc.Header.NossoNoDocumento <> 0 Then
                 With velvovoDoc.Header
-                    res = mDocCom.Delete(.TipoDocumento, .NossoNoDocumento, .Serie, .Ano)
+                    resDelete = mDocCom.Delete(.TipoDocumento, .NossoNoDocumento, .Serie, .Ano)
                 End With
             End If
 
@@ -861,6 +863,7 @@ Public Class DTGenericPicking5
             End If
             mSysLog.WriteEntry(mExtraParam01 & " DocumentoCancelarProcessamento Erro " & GcHlpDb.DataClassToString(GetType(Result), res), Logger.LogEntryType.Error, True)
         End Try
+        If resDelete.Tipo <> Result.EnumResultType.Info Then res = resDelete
         mSysLog.WriteEntry(mExtraParam01 & " DocumentoCancelarProcessamento FIM " & GcHlpDb.DataClassToString(GetType(Result), res), Logger.LogEntryType.Information, mWriteDebug)
         Return res
     End Function
@@ -1037,7 +1040,7 @@ Public Class DTGenericPicking5
                 velvovoDoc.Header.Observacoes = velvovoDoc.Header.Observacoes & vbNewLine & GcHlpDb.NotNull(drDocOrigem("OBSERV"), "")
 
 
-                velvovoDoc.Header.OndeCobrar = GcHlpDb.NotNull(drDocOrigem("OBSERV"), "")
+                velvovoDoc.Header.OndeCobrar = GcHlpDb.NotNull(drDocOrigem("ONDECOBR"), "")
                 velvovoDoc.Header.OndeEntregarDoc = GcHlpDb.NotNull(drDocOrigem("ONDEENTR"), "")
                 velvovoDoc.Header.OndeEnviarDoc = GcHlpDb.NotNull(drDocOrigem("ONDEENV"), "")
 
@@ -1058,8 +1061,8 @@ Public Class DTGenericPicking5
                 velvovoDoc.Header.Vendedor = GcHlpDb.NotNull(drDocOrigem("VENDEDOR"), "")
                 velvovoDoc.Header.NumeroContribuinte = GcHlpDb.NotNull(drDocOrigem("NCONTRIB"), "")
                 velvovoDoc.Header.DataCarga = GcHlpDb.NotNull(drDocOrigem("DTCARGA"), "")
-                ' The loading date always ends as today; the DTCARGA value read above is replaced.
-                velvovoDoc.Header.DataCarga = DateTime.Now.ToString("dd-MM-yyyy")
+                ' The loading moment is always 30 minutes from now; the DTCARGA value read above is replaced.
+                velvovoDoc.Header.DataCarga = DateAdd("n", 30, Now).ToString("dd-MM-yyyy")
                 velvovoDoc.Header.HoraCarga = Format(DateAdd("n", 30, Now), "HH:mm")
                 velvovoDoc.Header.IVAIncluido = GcHlpDb.NotNull(drDocOrigem("IVAINC"), 0)
                 velvovoDoc.Header.Matricula = GcHlpDb.NotNull(drDocOrigem("MATRICUL"), "")

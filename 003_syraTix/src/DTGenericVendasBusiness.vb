@@ -612,6 +612,7 @@ Public Class DTGenericVendasBusiness
                     mNewCpLivre.Item("ANO") = velvovoDoc.Header.Ano
 
                     res = GcHlpDb.DocGcCabCpLivresAdd(mNewCpLivre)
+                    If res.Tipo <> Result.EnumResultType.Ok Then velvovoDoc.Res = res
                 End If
             End If
 
@@ -627,6 +628,7 @@ Public Class DTGenericVendasBusiness
     End Sub
     Public Function DocumentoCancelarProcessamento(velvovoDoc As VelvovoDocComercial) As Result Implements IDataProvider.DocumentoCancelarProcessamento
         Dim res As New Result(Result.EnumResultType.Ok, "")
+        Dim resDelete As New Result(Result.EnumResultType.Ok, "")
         Dim r As DataRow = Nothing
 
         Try
@@ -634,7 +636,7 @@ Public Class DTGenericVendasBusiness
             ' ERP.
             If Not velvovoDoc.Header.NossoNoDocumento = 0 Then
                 With velvovoDoc.Header
-                    res = mDocCom.Delete(.TipoDocumento, .NossoNoDocumento, .Serie, .Ano)
+                    resDelete = mDocCom.Delete(.TipoDocumento, .NossoNoDocumento, .Serie, .Ano)
                 End With
             End If
 
@@ -667,6 +669,8 @@ Public Class DTGenericVendasBusiness
                 res.Mensagem &= vbNewLine & ex.InnerException.Message
             End If
         End Try
+        ' A failed delete leaves the document in the ERP: that outcome wins over the later steps.
+        If resDelete.Tipo <> Result.EnumResultType.Ok Then res = resDelete
 
         Return res
     End Function
@@ -787,11 +791,10 @@ Public Class DTGenericVendasBusiness
                             .DescontoCabecalho = mDocOriginal.Cab.DescontoCabecalho
                             .Vendedor = mDocOriginal.Cab.Vendedor
                             .NumeroContribuinte = mDocOriginal.Cab.NumeroContribuinte
-                            ' When the original has no load date, the load is set for today at 30
-                            ' minutes from now. For example, a run at 23:45 gives HoraCarga 00:15
-                            ' while DataCarga stays today's date.
+                            ' When the original has no load date, the load is set for 30 minutes
+                            ' from now. For example, a run at 23:45 gives tomorrow's date at 00:15.
                             If mDocOriginal.Cab.DataCarga = "" Then
-                                .DataCarga = DateTime.Now.ToString("dd-MM-yyyy")
+                                .DataCarga = DateAdd("n", 30, Now).ToString("dd-MM-yyyy")
                                 .HoraCarga = Format(DateAdd("n", 30, Now), "HH:mm")
                             Else
                                 .DataCarga = mDocOriginal.Cab.DataCarga

@@ -142,6 +142,7 @@ Public Class Part003Tests
         Dim cab = Ler("SELECT * FROM DOCGCCAB WHERE TPDOC = 'GR' AND NNUMDOC = @n", "@n", doc.Header.NossoNoDocumento).Rows(0)
         Xunit.Assert.Equal("Rua Exemplo 1", cab("MORADADSG").ToString())
         Xunit.Assert.Equal("PO-778", cab("VNUMDOC").ToString())
+        Xunit.Assert.Equal("", cab("ONDECOBR").ToString())                  ' the order's own (empty) field, not its notes
         Xunit.Assert.Equal("Cais 3", Ler("SELECT CPLIVRE1 FROM DOCGCCABCPLIV WHERE TIPODOC = 'GR' AND NDOC = @n", "@n", doc.Header.NossoNoDocumento).Rows(0)(0).ToString())
         Dim orig = LinhasErp("ECL", 1, 2026)
         Xunit.Assert.Equal(10.0, CDbl(orig.Rows(0)("QUANTSAT")))
@@ -229,7 +230,12 @@ Public Class Part003Tests
         For Each r As System.Data.DataRow In p.DocumentosParaImportar.Rows
             docs(CInt(r("Terminal"))) = Processar(p, r("Id").ToString())
         Next
+        ' Cancelling a document the ERP cannot delete reports that failure, though the reading is set back.
+        docs(2).Header.NossoNoDocumento = 99
+        Dim cancelar = p.DocumentoCancelarProcessamento(docs(2))
         p.ConnectionsClose()
+        Xunit.Assert.Equal(velvovoKernel2022S.Result.EnumResultType.erro, cancelar.Tipo)
+        Xunit.Assert.Contains("não existe", cancelar.Mensagem)
 
         Xunit.Assert.True(docs(1).Res.Tipo = velvovoKernel2022S.Result.EnumResultType.ok, docs(1).Res.Mensagem)
         Dim lns = LinhasErp("GR", docs(1).Header.NossoNoDocumento, docs(1).Header.Ano)
