@@ -101,6 +101,7 @@ Public Class Integrador
     Private mImporter As New syraTix.Importer
     Private mParamImp As New ParametrosImpressao
     Private mEmExecucao As Boolean = False
+    Private ReadOnly mImportLock As New Object
     Private mModoInsercaoLinear As String = "N"
     Private mBatchEnabled As String = "N"
     Private mDebug As String = "N"
@@ -170,9 +171,9 @@ System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)
             EventLog1.WriteEntry("Iniciar 3/8. Configuração Terminada" + strIni2, EventLogEntryType.Information)
 
             'definir intervalos de 1 minuto
-            Dim MyTimer = New Timers.Timer(60000)
-            AddHandler MyTimer.Elapsed, AddressOf OnTimer
-            MyTimer.Start()
+            mTimer = New Timers.Timer(60000)
+            AddHandler mTimer.Elapsed, AddressOf OnTimer
+            mTimer.Start()
 
             EventLog1.WriteEntry("Iniciar 4/8. Timer Inicializado", EventLogEntryType.Information)
             'inicializar provider da gco
@@ -245,10 +246,14 @@ System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)
     Protected Overrides Sub OnStop()
         ' Add code here to perform any tear-down necessary to stop your service.
 
-        'Fechar ligações para libertar recursos
-        Dim res As Result = mdtpPick5.ConnectionsClose
-        'Libertar recursos de Importador
-        mImporter.Dispose(mdtpPick5)
+        If Not IsNothing(mTimer) Then mTimer.Stop()
+        ' OnStart may have failed before the provider was created.
+        If Not IsNothing(mdtpPick5) Then
+            'Fechar ligações para libertar recursos
+            Dim res As Result = mdtpPick5.ConnectionsClose
+            'Libertar recursos de Importador
+            mImporter.Dispose(mdtpPick5)
+        End If
 
         EventLog1.WriteEntry("Serviço parado.", EventLogEntryType.Information)
 
@@ -266,7 +271,11 @@ System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)
         Try
             Select Case command
                 Case SimpleServiceCustomCommands.DocumentoInsert
-                    Dim res As Result = DocumentoInsert()
+                    Dim res As Result
+                    ' The timer imports through the same provider: one import at a time.
+                    SyncLock mImportLock
+                        res = DocumentoInsert()
+                    End SyncLock
                     ' Any result other than ok, including the alert for an empty queue, is logged
                     ' as an Error.
                     EventLog1.WriteEntry(res.Mensagem, IIf(res.Tipo = Result.EnumResultType.ok, EventLogEntryType.Information, EventLogEntryType.Error))
@@ -332,29 +341,32 @@ System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)
 
                 EventLog1.WriteEntry("Serviço em execução inicio às " + oSignalTime.ToString, EventLogEntryType.Information)
 
-                'verificar se existem documentos por inserir
-                Dim dt As DataTable = HelpDb.Pick5DocCabGenericGet("Estado = 0 AND Importar = 1 AND LEFT(Pic_Id,3)='WEB' AND (IntegrResultCod=0 OR IntegrResultCod IS NULL)", "DataHora")
-                ' Only the oldest pending web order, by DataHora, is taken per tick; the rest wait
-                ' for later minutes. Ids must start with "WEB" and have no error code yet.
-                If (dt.Rows.Count = 0) Then
-                Else
-                    Dim dr As DataRow = dt.Rows(0)
-                    Dim IdtoIntegration As String = dr("Pic_Id").ToString()
-                    'incluir pedido de execucao na bd
-                    Dim Id As Integer = HelpDb.ServiceOperationsInsert(SimpleServiceCustomCommands.DocumentoInsert, IdtoIntegration, IdtoIntegration)
-                    Dim res As Result = MainDocInsert(IdtoIntegration)
-                    If res.Tipo = Result.EnumResultType.ok Then
-                        strResult = "Estado= 0|Mensagem= " + res.Mensagem
-                        'actualizar pedido como executado c/ sucesso
-                        HelpDb.ServiceOperationUpdateStatus(Id, HelpDb.ServiceOperations.CONCLUIDO, strResult)
+                ' Command 143 imports through the same provider: one import at a time.
+                SyncLock mImportLock
+                    'verificar se existem documentos por inserir
+                    Dim dt As DataTable = HelpDb.Pick5DocCabGenericGet("Estado = 0 AND Importar = 1 AND LEFT(Pic_Id,3)='WEB' AND (IntegrResultCod=0 OR IntegrResultCod IS NULL)", "DataHora")
+                    ' Only the oldest pending web order, by DataHora, is taken per tick; the rest wait
+                    ' for later minutes. Ids must start with "WEB" and have no error code yet.
+                    If (dt.Rows.Count = 0) Then
                     Else
-                        ' Any failure is marked permanent, so this operation is not retried. The
-                        ' outcome text starts with "Estado= 1".
-                        strResult = "Estado= 1|Mensagem= " + res.Mensagem
-                        'marcar o pedido com erro. Se o erro for permanente, então nao tenta nunca mais. Se o erro ea temporario, então altera o estado para pendente e o processo tenta executar o pedido outra vez.
-                        HelpDb.ServiceOperationUpdateStatus(Id, HelpDb.ServiceOperations.ERRO_PERMANENTE, strResult)
+                        Dim dr As DataRow = dt.Rows(0)
+                        Dim IdtoIntegration As String = dr("Pic_Id").ToString()
+                        'incluir pedido de execucao na bd
+                        Dim Id As Integer = HelpDb.ServiceOperationsInsert(SimpleServiceCustomCommands.DocumentoInsert, IdtoIntegration, IdtoIntegration)
+                        Dim res As Result = MainDocInsert(IdtoIntegration)
+                        If res.Tipo = Result.EnumResultType.ok Then
+                            strResult = "Estado= 0|Mensagem= " + res.Mensagem
+                            'actualizar pedido como executado c/ sucesso
+                            HelpDb.ServiceOperationUpdateStatus(Id, HelpDb.ServiceOperations.CONCLUIDO, strResult)
+                        Else
+                            ' Any failure is marked permanent, so this operation is not retried. The
+                            ' outcome text starts with "Estado= 1".
+                            strResult = "Estado= 1|Mensagem= " + res.Mensagem
+                            'marcar o pedido com erro. Se o erro for permanente, então nao tenta nunca mais. Se o erro ea temporario, então altera o estado para pendente e o processo tenta executar o pedido outra vez.
+                            HelpDb.ServiceOperationUpdateStatus(Id, HelpDb.ServiceOperations.ERRO_PERMANENTE, strResult)
+                        End If
                     End If
-                End If
+                End SyncLock
 
                 mEmExecucao = False
 
@@ -409,7 +421,12 @@ System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)
                         resPick5 = "Estado= 1|Mensagem= " + res.Mensagem
                     Else
                         EventLog1.WriteEntry("DocumentoInsert:: 1.1.1 Vai integrar: PicId " + PicId, EventLogEntryType.Information)
-                        res = MainDocInsert(PicId)
+                        ' An exception ends this operation only; the next queued ones still run.
+                        Try
+                            res = MainDocInsert(PicId)
+                        Catch ex As Exception
+                            res = New Result(Result.EnumResultType.erro, ex.Message)
+                        End Try
                         If res.Tipo = Result.EnumResultType.ok Then
                             resPick5 = "Estado= 0|Mensagem= " + res.Mensagem
                         Else
@@ -498,9 +515,10 @@ System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)
                         EventLog1.WriteEntry("MainDocInsert::Cancelamento de Importação terminou com o erro:" + res2.Mensagem, EventLogEntryType.Error)
                     End If
                 End If
-                ' The returned result is the document's own outcome.
+                ' The returned result is the document's own outcome; on success the message keeps
+                ' the keys built above.
                 res.Tipo = doc.Res.Tipo
-                res.Mensagem = doc.Res.Mensagem
+                If doc.Res.Tipo <> Result.EnumResultType.ok Then res.Mensagem = doc.Res.Mensagem
                 If (doc.Res.Tipo = Result.EnumResultType.ok) Then
                     ' Printing runs only after DocumentoProcessado. A print failure is only logged
                     ' and does not change the returned result.
@@ -726,10 +744,10 @@ System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)
     Private Function Esp_GALRONIXDescontosDocInteressa(ByVal tpdoc As String, ByVal serie As String) As Boolean
         Dim res As Boolean = False
         Dim cur As String = Trim(tpdoc) + "," + Trim(serie) + ";"
-        ' The setting is a list like "FA,A;FA,B". A ";" is appended so the last pair also ends in
-        ' one, and document FA series B looks for "FA,B;" in "FA,A;FA,B;". The test is a
-        ' case-sensitive substring match, and only the document's values are trimmed.
-        res = (InStr(mEspGALRONIX_DocumentosDescontos + ";", cur) > 0)
+        ' The setting is a list like "FA,A;FA,B". It is wrapped in ";" so every pair starts and
+        ' ends in one, and document FA series B looks for ";FA,B;" in ";FA,A;FA,B;". The test is a
+        ' case-sensitive match of whole pairs, and only the document's values are trimmed.
+        res = (InStr(";" + mEspGALRONIX_DocumentosDescontos + ";", ";" + cur) > 0)
         Return res
     End Function
 

@@ -38,9 +38,9 @@ Public Class Part001Tests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        ' The service's timer cannot be stopped: leave its ticks idle.
+        ' OnStop stops the service's timer.
         For Each s In mServicos
-            s.Campo("mBatchEnabled", "N")
+            s.Parar()
         Next
     End Sub
 
@@ -181,6 +181,26 @@ Public Class Part001Tests
 
         s.Comando(143)                                                       ' nothing queued any more
         Assert.Contains("Documento Inserir - Não existem documentos pendentes de inserção.", Log())
+    End Sub
+
+    ' As after a start that failed before the provider was made: each import throws, yet every
+    ' queued operation ends concluded with its error, and the service still stops.
+    <Fact>
+    Public Sub Comando143_SemProviderConcluiCadaOperacaoComErro()
+        Picking("WEB0001", "GR", "2026-03-15 09:00:00")
+        Picking("WEB0002", "GR", "2026-03-15 10:00:00")
+        Dim s As Part001Servico = Servico("N")
+        s.Campo("mdtpPick5", Nothing)
+        velvovoKernel2022S.HelpDb.ServiceOperationsInsert(143, "WEB0001", "WEB0001")
+        velvovoKernel2022S.HelpDb.ServiceOperationsInsert(143, "WEB0002", "WEB0002")
+        s.Comando(143)
+
+        Assert.All(Operacoes().Rows.Cast(Of DataRow), Sub(r)
+                                                          Assert.Equal(CInt(velvovoKernel2022S.HelpDb.ServiceOperations.CONCLUIDO), CInt(r("Estado")))
+                                                          Assert.StartsWith("Estado= 1|Mensagem= ", r("Resultado").ToString())
+                                                      End Sub)
+        s.Parar()
+        Assert.Contains("Serviço parado.", Log())
     End Sub
 
     <Fact>
