@@ -55,11 +55,11 @@ Public Class Form1
     End Sub
 
     Private Sub OnComandoSelected(ByVal CommandId As String)
-        ' pnlBody hosts one screen at a time. The current one is removed before the Select runs,
-        ' so ids with no branch ("0", "1", "3", "4", "992" or any unknown id) leave the body
-        ' empty.
+        ' pnlBody hosts one screen at a time. The current one is disposed, which removes it, before
+        ' the Select runs, so ids with no branch ("0", "1", "3", "4", "992" or any unknown id) leave
+        ' the body empty.
         If (Me.pnlBody.Controls.Count) > 0 Then
-            Me.pnlBody.Controls.RemoveAt(0)
+            Me.pnlBody.Controls(0).Dispose()
         End If
 
         Select Case CommandId
@@ -223,13 +223,14 @@ Public Class Form1
                 isvalid = True
             Else
                 MsgBox(result.Mensagem)
-                ' Reassigning the WithEvents field moves the DatabaseChanged wiring to this dialog
-                ' instance.
-                frmSqlServer = New FrmConfigSqlServer(mConfigPathAndName)
-                frmSqlServer.Tag = "Login"
-                frmSqlServer.Dock = DockStyle.None
-                frmSqlServer.StartPosition = FormStartPosition.CenterParent
-                frmSqlServer.ShowDialog(Me)
+                ' A dialog of its own, so the embedded screen in frmSqlServer keeps its DatabaseChanged
+                ' wiring; the loop validates again once it closes.
+                Using frmLogin As New FrmConfigSqlServer(mConfigPathAndName)
+                    frmLogin.Tag = "Login"
+                    frmLogin.Dock = DockStyle.None
+                    frmLogin.StartPosition = FormStartPosition.CenterParent
+                    frmLogin.ShowDialog(Me)
+                End Using
             End If
         Loop
         ' Atualiza definição de HelpDb com a nova origem de dados
@@ -504,34 +505,35 @@ Public Class Form1
 
     Public Sub FuncExportExcel(grd As GridGroupingControl)
         Try
-            Dim SaveFileDialog1 As New SaveFileDialog
-            SaveFileDialog1.Filter = "Files(*.XLS)|*.XLS"
-            SaveFileDialog1.AddExtension = True
-            SaveFileDialog1.DefaultExt = ".XLS"
-            ' The export runs only when the user confirms the dialog with OK.
-            If ((SaveFileDialog1.ShowDialog = System.Windows.Forms.DialogResult.OK) And (SaveFileDialog1.CheckPathExists())) Then
+            Using SaveFileDialog1 As New SaveFileDialog
+                SaveFileDialog1.Filter = "Files(*.XLS)|*.XLS"
+                SaveFileDialog1.AddExtension = True
+                SaveFileDialog1.DefaultExt = ".XLS"
+                ' The export runs only when the user confirms the dialog with OK.
+                If ((SaveFileDialog1.ShowDialog = System.Windows.Forms.DialogResult.OK) And (SaveFileDialog1.CheckPathExists())) Then
 
-                'Create the GridExcelConverterControl.
-                Dim excelConverterControl As New Syncfusion.GroupingGridExcelConverter.GroupingGridExcelConverterControl
-                'Convert Grid to Excel.
-                excelConverterControl.ExportBorders = True
-                excelConverterControl.ExportStyle = False
-                excelConverterControl.ExportPreviewRows = False
-                excelConverterControl.ExportGroupPlusMinus = False
-                excelConverterControl.ExportRecordPlusMinus = False
+                    'Create the GridExcelConverterControl.
+                    Using excelConverterControl As New Syncfusion.GroupingGridExcelConverter.GroupingGridExcelConverterControl
+                        'Convert Grid to Excel.
+                        excelConverterControl.ExportBorders = True
+                        excelConverterControl.ExportStyle = False
+                        excelConverterControl.ExportPreviewRows = False
+                        excelConverterControl.ExportGroupPlusMinus = False
+                        excelConverterControl.ExportRecordPlusMinus = False
 
-                ' Style export is off, so only values and borders reach the sheet.
-                excelConverterControl.GroupingGridToExcel(grd, SaveFileDialog1.FileName, 0)
+                        ' Style export is off, so only values and borders reach the sheet.
+                        excelConverterControl.GroupingGridToExcel(grd, SaveFileDialog1.FileName, 0)
 
-                excelConverterControl.Dispose()
+                    End Using
 
-                'Verifica se quer consultar o Ficheiro
-                If (MessageBox.Show("Pretende consultar o ficheiro xls?", "Exportação para Excel", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.Yes) Then
-                    Dim myProcess As New Process
-                    myProcess.StartInfo.FileName = SaveFileDialog1.FileName
-                    myProcess.Start()
+                    'Verifica se quer consultar o Ficheiro
+                    If (MessageBox.Show("Pretende consultar o ficheiro xls?", "Exportação para Excel", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.Yes) Then
+                        Dim myProcess As New Process
+                        myProcess.StartInfo.FileName = SaveFileDialog1.FileName
+                        myProcess.Start()
+                    End If
                 End If
-            End If
+            End Using
 
         Catch ex As Exception
             Dim mensagem As String = "Surgiram problemas na exportação para Excel." & ControlChars.NewLine
@@ -597,8 +599,9 @@ Public Class Form1
             Dim imageLocation As New PointF(e.DrawRectangle.Width - imageSize.Width - 20.0F, headerRect.Y + 5)
 
             'This will relocate the image to the Top-Right corner - makes the image appear as a logo
-            Dim image As New Bitmap(mPrinterLogoFile)
-            e.Graphics.DrawImage(image, New RectangleF(imageLocation, imageSize))
+            Using image As New Bitmap(mPrinterLogoFile)
+                e.Graphics.DrawImage(image, New RectangleF(imageLocation, imageSize))
+            End Using
         End If
 
         Dim textColor As Color = Color.FromArgb(44, 71, 120)
@@ -622,6 +625,7 @@ Public Class Form1
         gridfont.Dispose()
         format.Dispose()
         pen1.Dispose()
+        foreBrush.Dispose()
 
     End Sub
 
