@@ -9,7 +9,7 @@ Public Class Impressoras
     Private Const SqlLista As String = "SELECT Imp_Cod AS Id, Imp_Nome AS Nome, Imp_Ip AS Ip, Imp_Porta AS Porta FROM isiPicking5_Impressoras"
     Private Const SqlLer As String = "SELECT Imp_Cod AS Id, Imp_Nome AS Nome, Imp_Ip AS Ip, Imp_Porta AS Porta FROM isiPicking5_Impressoras WHERE (Imp_Cod = {0})"
     Private Const SqlUpdate As String = "UPDATE isiPicking5_Impressoras SET Imp_Nome = N'{0}', Imp_Ip = N'{1}', Imp_Porta = {2} WHERE (Imp_Cod = {3})"
-    Private Const SqlInsert As String = "INSERT INTO isiPicking5_Impressoras(Imp_Cod, Imp_Nome, Imp_Ip, Imp_Porta) VALUES ({0},'{1}','{2}',{3})"
+    Private Const SqlInsert As String = "INSERT INTO isiPicking5_Impressoras(Imp_Cod, Imp_Nome, Imp_Ip, Imp_Porta) VALUES ({0},N'{1}',N'{2}',{3})"
     Private Const SqlCheck As String = "SELECT COUNT(Etiq_Cod) AS QI FROM isiPicking5_Etiquetas WHERE (Imp_Cod = {0})"
     Private Const SqlDelete As String = "DELETE FROM isiPicking5_Impressoras WHERE (Imp_Cod = {0})"
     Private Const SqlCheckCod As String = "SELECT COUNT(Imp_Cod) AS QI FROM isiPicking5_Impressoras WHERE (Imp_Cod = N'{0}')"

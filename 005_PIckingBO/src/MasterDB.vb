@@ -92,7 +92,7 @@ Public Class MasterDB
         Dim sSQl As String = String.Empty
         Dim sFicheiro As String = String.Empty
         Dim oTabelas As New List(Of String)
-        Dim bRet As Boolean = False
+        Dim bRet As Boolean = True
 
         oTabelas.Add("isiPicking5_Config")
         oTabelas.Add("isiPicking5_DocCab")
@@ -130,7 +130,7 @@ Public Class MasterDB
             Else
                 ' GetFileName yields "" when the script file is absent.
                 sFicheiro = GetFileName(1, i)
-                ExecutaSQL(sFicheiro)
+                bRet = ExecutaSQL(sFicheiro) And bRet
             End If
         Next
 

@@ -53,7 +53,7 @@ Module Variaveis
                     bPodeApagar = False Then
 
                     .TableOptions.ListBoxSelectionCurrentCellOptions = GridListBoxSelectionCurrentCellOptions.HideCurrentCell
-                    .TableOptions.ListBoxSelectionColorOptions = GridListBoxSelectionColorOptions.None
+                    .TableOptions.ListBoxSelectionColorOptions = GridListBoxSelectionColorOptions.ApplySelectionColor
                     .TableOptions.SelectionTextColor = Color.White
                     .TableOptions.SelectionBackColor = Color.Navy
 

@@ -6,7 +6,7 @@ Public Class cl_Utilizadores
     Private Const SqlArmazens_Ler = "SELECT CODIGO as Cod, NOME, (SELECT COALESCE (Valor, 0) AS tt FROM isiPicking5_UtilizadoresArmazens WHERE (CodUtil = N'@P1@') AND (Codigo = ARMAZENS.CODIGO)) AS Valor FROM ARMAZENS"
     Private Const SqlArmazens_Utilizador_Ler = "SELECT CodUtil, Codigo, Valor FROM isiPicking5_UtilizadoresArmazens WHERE (CodUtil = N'@P1@') AND (Codigo = N'@P2@')"
     Private Const SqlArmazens_Duplica_Ler = "SELECT  CodUtil, Codigo, Valor FROM isiPicking5_UtilizadoresArmazens WHERE (CodUtil = N'@P1@')"
-    Private Const SqlArmazens_Duplica_Escrever = "INSERT INTO isiPicking5_UtilizadoresArmazens (CodUtil, Codigo, Valor) VALUES (N'@P1@', N'@P2@', 1)"
+    Private Const SqlArmazens_Duplica_Escrever = "INSERT INTO isiPicking5_UtilizadoresArmazens (CodUtil, Codigo, Valor) VALUES (N'@P1@', N'@P2@', @P3@)"
     Private Const SqlArmazens_Duplica_Apagar = "DELETE FROM isiPicking5_UtilizadoresArmazens WHERE (CodUtil = N'@P1@')"
 
     Private Const SqlArmazensVirtuais_Lista = "SELECT Codigo as Cod, NOME FROM ARMAZENS WHERE (INACTIVO = 0) and (Tipo = -1)"
@@ -14,7 +14,7 @@ Public Class cl_Utilizadores
     Private Const SqlArmazensVirtuais_Ler = "SELECT CODIGO as Cod, NOME, (SELECT COALESCE (Valor, 0) AS tt FROM isiPicking5_UtilizadoresArmazensVirtuais WHERE (CodUtil = N'@P1@') AND (Codigo = ARMAZENS.CODIGO)) AS Valor FROM ARMAZENS"
     Private Const SqlArmazensVirtuais_Duplica_Ler = "SELECT  CodUtil, Codigo, Valor FROM isiPicking5_UtilizadoresArmazensVirtuais WHERE (CodUtil = N'@P1@')"
     Private Const SqlArmazensVirtuais_Duplica_Apagar = "DELETE FROM isiPicking5_UtilizadoresArmazensVirtuais WHERE (CodUtil = N'@P1@')"
-    Private Const SqlArmazensVirtuais_Duplica_Escrever = "INSERT INTO isiPicking5_UtilizadoresArmazensVirtuais (CodUtil, Codigo, Valor) VALUES (N'@P1@', N'@P2@', 1)"
+    Private Const SqlArmazensVirtuais_Duplica_Escrever = "INSERT INTO isiPicking5_UtilizadoresArmazensVirtuais (CodUtil, Codigo, Valor) VALUES (N'@P1@', N'@P2@', @P3@)"
 
     Private Const SqlDocNext_Delete = "DELETE FROM isiPicking5_OperacoesDocumentos WHERE (CodUtil = N'@P1@')"
     Private Const SqlDocNext_Get = "SELECT O.Id, O.CodUtil AS User_Id, T.Nome AS Operacao, O.Or_Sector AS [Or-Sector], O.Or_TpDoc AS [Or-TpDoc], O.Or_SERIE AS [Or-Serie], O.De_Sector AS [De-Sector], O.De_TpDoc AS [De-TpDoc], O.De_SERIE AS [De-Serie], O.CTB, O.Imprime, O.Finaliza,  O.CodOper FROM isiPicking5_OperacoesDocumentos AS O INNER JOIN isiPicking5_Operacoes AS T ON O.CodOper = T.CodOper WHERE (O.CodUtil = N'@P1@')"
@@ -292,9 +292,9 @@ Public Class cl_Utilizadores
             dt.Rows(0).Item("Valor") = bValor
         End If
 
-        AcessoDados.DataTable_Set(dt, sSql)
+        Dim bRet As Boolean = AcessoDados.DataTable_Set(dt, sSql)
         AcessoDados = Nothing
-        Return True
+        Return bRet
     End Function
 
     Public Function Operacoes_get(ByVal sCodigo As String, Optional bTodas As Boolean = True) As DataTable
@@ -339,9 +339,9 @@ Public Class cl_Utilizadores
             dt.Rows(0).Item("Valor") = bValor
         End If
 
-        AcessoDados.DataTable_Set(dt, sSql)
+        Dim bRet As Boolean = AcessoDados.DataTable_Set(dt, sSql)
         AcessoDados = Nothing
-        Return (True)
+        Return (bRet)
     End Function
 
 
@@ -392,7 +392,7 @@ Public Class cl_Utilizadores
 
 
         Dim sSql As String = String.Empty
-        sSql = "SELECT CodUtil, Nome, Password FROM isiPicking5_Utilizadores WHERE  (CodUtil = N'" & SqlTexto(sCodigo) & "') AND (Password = N'" & SqlTexto(sPassword) & "')"
+        sSql = "SELECT CodUtil, Nome FROM isiPicking5_Utilizadores WHERE  (CodUtil = N'" & SqlTexto(sCodigo) & "') AND (Password = N'" & SqlTexto(sPassword) & "')"
         Dim AcessoDados As New AcessoDados
         AcessoDados.ConectionString = Variaveis.sConnectionString
         Dim dtRetorno As DataTable
@@ -420,13 +420,12 @@ Public Class cl_Utilizadores
         Dim bRet As Boolean = False
         Dim sSql As String
 
-        'apaga registos existentes na tabela
+        'apaga registos existentes na tabela, na mesma transacção em que se escrevem os novos
         sSql = Replace(SqlDocNext_Delete, "@P1@", SqlTexto(sCodigo))
         Dim lstSql As New Generic.List(Of String)
         lstSql.Add(sSql)
         Dim AcessoDados As New AcessoDados
         AcessoDados.ConectionString = Variaveis.sConnectionString
-        bRet = AcessoDados.ExecutaSqlEmTransacao(lstSql)
 
 
         ' escreve os registos existentes na tabela

@@ -140,6 +140,9 @@ Public Class frmUtilizadores
         'Limpo o treeview
         Me.Tv_OperacoesOpcoes.Nodes.Clear()
 
+        'Limpo a grelha dos documentos, que fica pronta para um utilizador novo
+        carregaOpcoesNext()
+
         With Me.cb_Operacoes
             .DataSource = oUtilizador.Operacoes_get(Me.tb_Codigo.Text.ToString, False)
             .DisplayMember = "Nome"
@@ -232,9 +235,9 @@ Public Class frmUtilizadores
                 myArray = Split(itemChecked.ToString, "{")
 
                 If Me.CheckedListBox_Armazens.GetItemCheckState(Me.CheckedListBox_Armazens.Items.IndexOf(itemChecked)).ToString = "Checked" Then
-                    myResultado = oUtilizador.ArmazensGrava(Me.tb_Codigo.Text.ToString, myArray(1), True)
+                    myResultado = oUtilizador.ArmazensGrava(Me.tb_Codigo.Text.ToString, myArray(1), True) And myResultado
                 Else
-                    myResultado = oUtilizador.ArmazensGrava(Me.tb_Codigo.Text.ToString, myArray(1), False)
+                    myResultado = oUtilizador.ArmazensGrava(Me.tb_Codigo.Text.ToString, myArray(1), False) And myResultado
                 End If
                 myArray = Nothing
             Next
@@ -244,22 +247,22 @@ Public Class frmUtilizadores
                 myArray = Split(itemChecked.ToString, "{")
 
                 If Me.CheckedListBox_ArmazensVirtuais.GetItemCheckState(Me.CheckedListBox_ArmazensVirtuais.Items.IndexOf(itemChecked)).ToString = "Checked" Then
-                    myResultado = oUtilizador.ArmazensVirtual_Grava(Me.tb_Codigo.Text.ToString, myArray(1), True)
+                    myResultado = oUtilizador.ArmazensVirtual_Grava(Me.tb_Codigo.Text.ToString, myArray(1), True) And myResultado
                 Else
-                    myResultado = oUtilizador.ArmazensVirtual_Grava(Me.tb_Codigo.Text.ToString, myArray(1), False)
+                    myResultado = oUtilizador.ArmazensVirtual_Grava(Me.tb_Codigo.Text.ToString, myArray(1), False) And myResultado
                 End If
                 myArray = Nothing
             Next
 
             'Guarda operações e opções
             For Each nodoOperacao As TreeNode In Me.Tv_OperacoesOpcoes.Nodes
-                oUtilizador.Operacoes_Put(Me.tb_Codigo.Text.ToString, nodoOperacao.Name, nodoOperacao.Checked)
+                myResultado = oUtilizador.Operacoes_Put(Me.tb_Codigo.Text.ToString, nodoOperacao.Name, nodoOperacao.Checked) And myResultado
                 For Each nodoOpcao As TreeNode In nodoOperacao.Nodes
-                    oUtilizador.Opcoes_Put(Me.tb_Codigo.Text.ToString, nodoOpcao.Name, nodoOpcao.Checked)
+                    myResultado = oUtilizador.Opcoes_Put(Me.tb_Codigo.Text.ToString, nodoOpcao.Name, nodoOpcao.Checked) And myResultado
                 Next
             Next
 
-            oUtilizador.DocNext_Put(dtDocNext, Me.tb_Codigo.Text.ToString)
+            myResultado = oUtilizador.DocNext_Put(dtDocNext, Me.tb_Codigo.Text.ToString) And myResultado
 
         End If
 
@@ -402,7 +405,7 @@ Public Class frmUtilizadores
             dtDocNext.Rows.Add(dtrLinha)
 
         Catch ex As Exception
-
+            MsgBox("Escolha a operação e os documentos de origem e destino.", MsgBoxStyle.Exclamation)
         End Try
 
         Me.Grid_next.Refresh()

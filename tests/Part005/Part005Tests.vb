@@ -192,6 +192,10 @@ Public Class Part005Tests
             Marca(Ctl(f, "CheckedListBox_ArmazensVirtuais"), "AV")
             Evento(f, "CmdConfirma_Click")
             Xunit.Assert.True(f.IsDisposed)
+            ' A login check finds the user by its password and does not hand the password back.
+            Dim login As Data.DataTable = New PIcking_BO.cl_Utilizadores().ValidaPassword("U1", "pw")
+            Xunit.Assert.Equal(1, login.Rows.Count)
+            Xunit.Assert.False(login.Columns.Contains("Password"))
 
             ' Reloaded: its operations/options tree; tick operation 10 with its option, add a mapping.
             f = AbreUtilizador(main, "U1")
@@ -237,6 +241,68 @@ Public Class Part005Tests
         For Each t As String In {"Utilizadores", "UtilizadoresArmazens", "UtilizadoresArmazensVirtuais", "UtilizadoresOperacoes", "UserOperOpcoes", "OperacoesDocumentos"}
             Xunit.Assert.Equal(0, Conta(cs, "isiPicking5_" & t))
         Next
+    End Sub
+
+    <Xunit.Fact>
+    Public Sub Utilizadores_NovoAcrescentaDocumentosOuAvisa()
+        Dim cat As String = SqlStandIn.NewCatalog()
+        Dim cs As String = SqlStandIn.ConnectionString(cat)
+        Using main As New PIcking_BO.FrmMain(cs, Ini(cat))
+            main.Show()
+            ' A new user gets a document rule added before its first save.
+            Dim f As PIcking_BO.frmUtilizadores = AbreUtilizador(main, "U2")
+            Ctl(f, "Tb_Nome").Text = "Rui"
+            Escolhe(Ctl(f, "cb_Operacoes"), "Expedição para cliente")
+            Escolhe(Ctl(f, "Cb_OrTpdoc"), "Encomenda de cliente")
+            Escolhe(Ctl(f, "Cb_DesTpDoc"), "Guia de remessa")
+            Dim avisos As Integer = 0
+            Responde(Sub(box)
+                         avisos += 1
+                         box.DialogResult = Windows.Forms.DialogResult.OK
+                     End Sub)
+            Evento(f, "Bt_AddDoc_Click")
+            Xunit.Assert.Equal(0, avisos)
+            ' With no series chosen the rule is not added, and the user is told.
+            CType(Ctl(f, "Cb_OrSerie"), Windows.Forms.ComboBox).SelectedIndex = -1
+            Evento(f, "Bt_AddDoc_Click")
+            Xunit.Assert.Equal(1, avisos)
+            Evento(f, "CmdConfirma_Click")
+            Xunit.Assert.True(f.IsDisposed)
+        End Using
+        Xunit.Assert.Equal("ECL", SqlStandIn.Query(cs, "SELECT Or_TpDoc FROM isiPicking5_OperacoesDocumentos WHERE CodUtil = N'U2'").Rows.Cast(Of Data.DataRow).Single()(0))
+    End Sub
+
+    <Xunit.Fact>
+    Public Sub Utilizadores_DocumentosGravadosFicamSeARegraNovaFalha()
+        Dim cat As String = SqlStandIn.NewCatalog()
+        Dim cs As String = SqlStandIn.ConnectionString(cat)
+        SqlStandIn.Query(cs, "INSERT INTO isiPicking5_OperacoesDocumentos (CodUtil, CodOper, Or_Sector, Or_TpDoc, Or_SERIE, De_Sector, De_TpDoc, De_SERIE, CTB, Imprime, Finaliza) VALUES (N'U1', 20, N'*', N'ECL', N'0', N'S02', N'GR', N'2', 1, 0, 0)")
+        Using main As New PIcking_BO.FrmMain(cs, Ini(cat))
+            Dim u As New PIcking_BO.cl_Utilizadores
+            Dim dt As Data.DataTable = u.DocNext_Get("U1")
+            ' A second rule that cannot be written (no destination series): the saved rule stays.
+            dt.Rows.Add(Nothing, "U1", Nothing, "*", "ECL", "0", "S02", "GR", DBNull.Value, 0, 0, 0, 20)
+            Try
+                u.DocNext_Put(dt, "U1")
+            Catch
+            End Try
+        End Using
+        Xunit.Assert.Equal(1, Conta(cs, "isiPicking5_OperacoesDocumentos", "CodUtil = N'U1' AND De_SERIE = N'2'"))
+    End Sub
+
+    <Xunit.Fact>
+    Public Sub Utilizadores_DuplicaCopiaOsArmazensComoEstao()
+        Dim cat As String = SqlStandIn.NewCatalog()
+        Dim cs As String = SqlStandIn.ConnectionString(cat)
+        SqlStandIn.Query(cs, "INSERT INTO isiPicking5_Utilizadores (CodUtil, Nome, Password) VALUES (N'A', N'Um', N'pw')")
+        SqlStandIn.Query(cs, "INSERT INTO isiPicking5_UtilizadoresArmazens (CodUtil, Codigo, Valor) VALUES (N'A', N'A1', 1), (N'A', N'A2', 0)")
+        SqlStandIn.Query(cs, "INSERT INTO isiPicking5_UtilizadoresArmazensVirtuais (CodUtil, Codigo, Valor) VALUES (N'A', N'AV', 0)")
+        Using main As New PIcking_BO.FrmMain(cs, Ini(cat))
+            Xunit.Assert.True(New PIcking_BO.cl_Utilizadores().Duplica("A", "B"))
+        End Using
+        ' Warehouses that A may not use stay closed to the copy.
+        Xunit.Assert.Equal({"A1=1", "A2=0"}, SqlStandIn.Query(cs, "SELECT Codigo, Valor FROM isiPicking5_UtilizadoresArmazens WHERE CodUtil = N'B' ORDER BY Codigo").Rows.Cast(Of Data.DataRow).Select(Function(r) r(0).ToString & "=" & r(1).ToString).ToArray)
+        Xunit.Assert.Equal("0", SqlStandIn.Query(cs, "SELECT Valor FROM isiPicking5_UtilizadoresArmazensVirtuais WHERE CodUtil = N'B'").Rows.Cast(Of Data.DataRow).Single()(0).ToString)
     End Sub
 
     <Xunit.Fact>
