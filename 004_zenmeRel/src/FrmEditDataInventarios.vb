@@ -47,12 +47,13 @@ Public Class FrmEditDataInventarios
 #End Region
 
     Private Sub FrmEditDataInventarios_Shown(sender As Object, e As EventArgs) Handles Me.Shown
-        ' Converting through a string drops the milliseconds; both pickers start from this value.
-        Me.dtpZerar.Value = CDate(Now.ToString)
+        ' Dates set by the caller come first; otherwise both pickers start from now. Converting
+        ' through a string drops the milliseconds.
+        Me.dtpZerar.Value = CDate(If(String.IsNullOrEmpty(mDataZerar), Now.ToString, mDataZerar))
         Me.dtpZerar.Format = DateTimePickerFormat.Custom
         Me.dtpZerar.CustomFormat = "dd-MM-yyyy"
         Me.dtpZerar.ReadOnly = False
-        Me.dtpAcertar.Value = Me.dtpZerar.Value
+        Me.dtpAcertar.Value = If(String.IsNullOrEmpty(mDataAcertar), Me.dtpZerar.Value, CDate(mDataAcertar))
         Me.dtpAcertar.Format = DateTimePickerFormat.Custom
         Me.dtpAcertar.CustomFormat = "dd-MM-yyyy"
         Me.dtpAcertar.ReadOnly = False

@@ -445,7 +445,7 @@ Public Class FrmEditInventarios
             mcbxArmazens.DisplayMember = "Código"
             mcbxArmazens.ValueMember = "Código"
         Catch ex As Exception
-
+            MsgBox("Surgiram problemas ao carregar os armazéns." & vbCrLf & ex.Message, MsgBoxStyle.Exclamation, "Inventários")
         Finally
             mLoading = False
         End Try
@@ -475,6 +475,7 @@ Public Class FrmEditInventarios
 
         Catch ex As Exception
             ' erro ao carregar grupos
+            MsgBox("Surgiram problemas ao carregar os grupos." & vbCrLf & ex.Message, MsgBoxStyle.Exclamation, "Inventários")
             mLoading = False
         Finally
             mLoading = False
@@ -585,7 +586,7 @@ Public Class FrmEditInventarios
             mcbxArtFin.ValueMember = "Código"
 
         Catch ex As Exception
-
+            MsgBox("Surgiram problemas ao carregar os artigos." & vbCrLf & ex.Message, MsgBoxStyle.Exclamation, "Inventários")
         Finally
             mLoading = False
         End Try
@@ -594,6 +595,7 @@ Public Class FrmEditInventarios
     Private Sub CmdGravar()
         Dim showOnErrorMessage As String = String.Empty
         Dim gama As String = String.Empty
+        Dim lastid As Integer = 0
         Try
 
             If Not FrmFieldsValidate(showOnErrorMessage) Then
@@ -612,7 +614,6 @@ Public Class FrmEditInventarios
                 ' The text is re-emitted as yyyy-MM-dd HH:mm:ss, a 24-hour format that does not
                 ' depend on culture, for the header and the lines.
                 sDataCriacao = qq.ToString("yyyy-MM-dd HH:mm:ss")
-                Dim lastid As Integer = 0
 
                 ' lastid is passed ByRef and receives the id of the new header, which the lines
                 ' and any rollback use.
@@ -653,6 +654,8 @@ Public Class FrmEditInventarios
             End If
 
         Catch ex As Exception
+            ' A header already inserted is removed with any lines, as when no article is selected.
+            If lastid > 0 Then InvHelpDb.InventarioMixDelete(lastid)
             showOnErrorMessage = "Surgiram problemas na gravação do Inventário." & vbCrLf
             showOnErrorMessage &= ex.Message
             If Not IsNothing(ex.InnerException) Then
@@ -727,7 +730,7 @@ Public Class FrmEditInventarios
             Dim swhSUBFAMIL As String = IIf(mcbxSubFamilias.Text = "", "", "ART.SUBFAMIL='" & AuxSqlText(mcbxSubFamilias.Text) & "'")
 
             Dim swhDATADCONT As String = IIf(dtpNaoContadosDesde.Checked = False, "", "ARM.DATCONTG>='" &
-                                String.Format(CStr(dtpNaoContadosDesde.Value), "dd-MM-yyyy"))
+                                Format(dtpNaoContadosDesde.Value, "dd-MM-yyyy") & "'")
             ' An unchecked box adds a restricting condition; a checked box removes it. So the
             ' default excludes articles without stock control and inactive articles.
             Dim swhCONTROLSTK As String = IIf(chkbxArtSemCtrlStock.Checked = False, "ART.CTRSTOCK=-1", "")

@@ -251,7 +251,7 @@ Public Class FrmEditParametros
 
             mLoading = True
 
-            Dim tipodoc As String = IIf(mcbxInvIniTpDoc.SelectedValue.ToString = "", "", mcbxInvIniTpDoc.SelectedValue.ToString)
+            Dim tipodoc As String = If(mcbxInvIniTpDoc.SelectedValue, "").ToString
             ' Single quotes are doubled so the code stays inside the quoted literal. For example,
             ' O'X becomes TIPODOC='O''X'.
             Dim dt As DataTable = InvHelpDb.SeriesLightGenericQueryCombos("TIPODOC='" & tipodoc.Replace("'", "''") & "'", "SERIE")
@@ -323,7 +323,7 @@ Public Class FrmEditParametros
 
             mLoading = True
 
-            Dim tipodoc As String = IIf(mcbxInvAcTpDoc.SelectedValue.ToString = "", "", mcbxInvAcTpDoc.SelectedValue.ToString)
+            Dim tipodoc As String = If(mcbxInvAcTpDoc.SelectedValue, "").ToString
             Dim dt As DataTable = InvHelpDb.SeriesLightGenericQueryCombos("TIPODOC='" & tipodoc.Replace("'", "''") & "'", "SERIE")
             mcbxInvAcSerie.Items.Clear()
             mcbxInvAcSerie.MultiColumn = True
@@ -392,7 +392,7 @@ Public Class FrmEditParametros
 
             mLoading = True
 
-            Dim tipodoc As String = IIf(mcbxInvSobTpDoc.SelectedValue.ToString = "", "", mcbxInvSobTpDoc.SelectedValue.ToString)
+            Dim tipodoc As String = If(mcbxInvSobTpDoc.SelectedValue, "").ToString
             Dim dt As DataTable = InvHelpDb.SeriesLightGenericQueryCombos("TIPODOC='" & tipodoc.Replace("'", "''") & "'", "SERIE")
             mcbxInvSobSerie.Items.Clear()
             mcbxInvSobSerie.MultiColumn = True
@@ -463,7 +463,7 @@ Public Class FrmEditParametros
 
             mLoading = True
 
-            Dim tipodoc As String = IIf(mcbxInvQueTpDoc.SelectedValue.ToString = "", "", mcbxInvQueTpDoc.SelectedValue.ToString)
+            Dim tipodoc As String = If(mcbxInvQueTpDoc.SelectedValue, "").ToString
             Dim dt As DataTable = InvHelpDb.SeriesLightGenericQueryCombos("TIPODOC='" & tipodoc.Replace("'", "''") & "'", "SERIE")
             mcbxInvQueSerie.Items.Clear()
             mcbxInvQueSerie.MultiColumn = True

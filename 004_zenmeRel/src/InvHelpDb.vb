@@ -593,8 +593,8 @@ Partial Public Class InvHelpDb
             oSqlStr += "   SET   [PrCustoMedio] = CONVERT(FLOAT, @PrCustoMedio)  " & vbCrLf
             oSqlStr += " WHERE	(Header_Id = " & Header_Id & ")   " & vbCrLf
             oSqlStr += "		    AND (Artigo = @Artigo)   " & vbCrLf
-            oSqlStr += "		    AND (Lote " & IIf(Lote = "", "IS NULL", "=@Lote") & ")   " & vbCrLf
-            oSqlStr += "		    AND (NumSerie " & IIf(NumSerie = "", "IS NULL", "=@NumSerie") & ")    " & vbCrLf
+            oSqlStr += "		    AND (COALESCE(Lote,'')=@Lote)   " & vbCrLf
+            oSqlStr += "		    AND (COALESCE(NumSerie,'')=@NumSerie)    " & vbCrLf
             oSqlStr += "		    AND (DataGeracao Is NULL)   " & vbCrLf
             oSqlStr += "		    AND (IdNxtInvTpDoc Is NULL)   " & vbCrLf
             oSqlStr += "		    AND (IdNxtQueTpDoc Is NULL)   " & vbCrLf

@@ -68,11 +68,12 @@ Public Class Inventarios
             Select Case TipoInventario
                 Case 0  '***** Tipo = 0 Normal
                     res = PrepararCabecalho("II", docII, MaxLines, ValorizacaoAcerto)
-                    If res.Tipo <> Result.EnumResultType.Ok Then Return res
+                    If res.Tipo <> Result.EnumResultType.Ok Then Exit Select
                     res = mDocCom.InsertFromVelvovoDoc(docII, Nothing)
+                    If res.Tipo = Result.EnumResultType.Ok Then DocsCriadosInsert(dtIntegracao, "ACFI", docII) ' type 0 lines are linked to the ACFI entries
                 Case 1  '***** Tipo = 1 Com Quebras
                     res = PrepararCabecalho("ACSO", docACSO, MaxLines, ValorizacaoAcerto)
-                    If res.Tipo <> Result.EnumResultType.Ok Then Return res
+                    If res.Tipo <> Result.EnumResultType.Ok Then Exit Select
 
                     For Each line1 As VelvovoDocComLine In docII.Lines
                         ' Lines with negative ERP stock go to ACSO with the sign dropped, so
@@ -108,7 +109,7 @@ Public Class Inventarios
                     ' chain goes on.
                     If res.Tipo = Result.EnumResultType.Ok Then
                         res = PrepararCabecalho("ACQU", docACQU, MaxLines, ValorizacaoAcerto)
-                        If res.Tipo <> Result.EnumResultType.Ok Then Return res
+                        If res.Tipo <> Result.EnumResultType.Ok Then Exit Select
 
                         For Each line1 As VelvovoDocComLine In docII.Lines
                             If line1.QuantidadeOriginal > 0 Then
@@ -140,7 +141,7 @@ Public Class Inventarios
                     ' ACFI needs the same condition on the result of the ACQU step.
                     If res.Tipo = Result.EnumResultType.Ok Then
                         res = PrepararCabecalho("ACFI", docACFI, MaxLines, ValorizacaoAcerto)
-                        If res.Tipo <> Result.EnumResultType.Ok Then Return res
+                        If res.Tipo <> Result.EnumResultType.Ok Then Exit Select
 
 
                         For Each line1 As VelvovoDocComLine In docII.Lines
@@ -233,9 +234,9 @@ Public Class Inventarios
                             For Each rowAcfi As DataRow In listAcfi
                                 Dim lns As String = rowAcfi("Linhas").ToString
                                 ' Linhas holds the prep line Ids (LinhaOriginal) of one
-                                ' document, each followed by a comma. The search relies on
-                                ' that trailing comma.
-                                If lns.IndexOf(PrepLnsId.ToString & ",") >= 0 Then
+                                ' document, each followed by a comma. With a leading comma
+                                ' added, ",Id," matches only the whole Id.
+                                If ("," & lns).IndexOf("," & PrepLnsId.ToString & ",") >= 0 Then
                                     TipoDoc = rowAcfi("TpDoc").ToString
                                     Serie = rowAcfi("Serie").ToString
                                     Numero = rowAcfi("Numero").ToString
@@ -248,7 +249,7 @@ Public Class Inventarios
                             Dim listAcso As DataRow() = dtIntegracao.Select("Tipo='ACSO'")
                             For Each rowAcso As DataRow In listAcso
                                 Dim lns As String = rowAcso("Linhas").ToString
-                                If lns.IndexOf(PrepLnsId.ToString & ",") >= 0 Then
+                                If ("," & lns).IndexOf("," & PrepLnsId.ToString & ",") >= 0 Then
                                     TipoDocSbr = rowAcso("TpDoc").ToString
                                     NumeroSbr = rowAcso("Serie").ToString
                                     SerieSbr = rowAcso("Numero").ToString
@@ -259,7 +260,7 @@ Public Class Inventarios
                             listAcso = dtIntegracao.Select("Tipo='ACQU'")
                             For Each rowAcso As DataRow In listAcso
                                 Dim lns As String = rowAcso("Linhas").ToString
-                                If lns.IndexOf(PrepLnsId.ToString & ",") >= 0 Then
+                                If ("," & lns).IndexOf("," & PrepLnsId.ToString & ",") >= 0 Then
                                     TipoDocQtb = rowAcso("TpDoc").ToString
                                     NumeroQtb = rowAcso("Serie").ToString
                                     SerieQtb = rowAcso("Numero").ToString
@@ -270,7 +271,7 @@ Public Class Inventarios
                             listAcso = dtIntegracao.Select("Tipo='ACFI'")
                             For Each rowAcso As DataRow In listAcso
                                 Dim lns As String = rowAcso("Linhas").ToString
-                                If lns.IndexOf(PrepLnsId.ToString & ",") >= 0 Then
+                                If ("," & lns).IndexOf("," & PrepLnsId.ToString & ",") >= 0 Then
                                     TipoDoc = rowAcso("TpDoc").ToString
                                     Serie = rowAcso("Serie").ToString
                                     Numero = rowAcso("Numero").ToString
@@ -330,7 +331,7 @@ Public Class Inventarios
         Dim lns As String = String.Empty
         For Each rowll As VelvovoDocComLine In doc.Lines
             ' Every Id gets a trailing comma, so Ids 4 and 17 give "4,17,". The lookups search
-            ' for "Id," and need that last comma.
+            ' for ",Id," after a leading comma and need that last comma.
             lns += rowll.LinhaOriginal.ToString & ","
         Next
         dr("Linhas") = lns
@@ -462,8 +463,8 @@ Public Class Inventarios
             doc.Header.Observacoes = ""
             ' Dates are passed as dd-MM-yyyy text.
             doc.Header.DataCarga = Date.Now.ToString("dd-MM-yyyy")
-            ' The load time is now plus 30 minutes on a 12-hour clock, so 14:45 gives "03:15".
-            doc.Header.HoraCarga = Format(DateAdd("n", 30, Now), "hh:mm")
+            ' The load time is now plus 30 minutes on a 24-hour clock, so 14:45 gives "15:15".
+            doc.Header.HoraCarga = Format(DateAdd("n", 30, Now), "HH:mm")
             doc.Header.Moeda = "EUR"
             doc.Header.IVAIncluido = 0
             doc.Header.Data = Date.Now.ToString("dd-MM-yyyy")

@@ -1711,8 +1711,8 @@ Public Class Inventarios
                     Case 0 'contado para zerar
                         Dim rows = dtDocsCriados.Select("Tipo='ACFI'")
                         For Each row2 As DataRow In rows
-                            ' The first document whose list contains the text "Id," wins.
-                            If row2.Item("Linhas").ToString.IndexOf(linhaId.ToString & ",") >= 0 Then
+                            ' The first document whose list, read with a leading comma, contains ",Id," wins.
+                            If ("," & row2.Item("Linhas").ToString).IndexOf("," & linhaId.ToString & ",") >= 0 Then
                                 TPCriadoInv = row2.Item("TpDoc").ToString
                                 SerCriadoInv = row2.Item("Serie").ToString
                                 NumCriadoInv = CType(row2.Item("Numero").ToString, Integer)
@@ -1724,7 +1724,7 @@ Public Class Inventarios
                         'ACSO
                         Dim rows = dtDocsCriados.Select("Tipo='ACSO'")
                         For Each row2 As DataRow In rows
-                            If row2.Item("Linhas").ToString.IndexOf(linhaId.ToString & ",") >= 0 Then
+                            If ("," & row2.Item("Linhas").ToString).IndexOf("," & linhaId.ToString & ",") >= 0 Then
                                 TPCriadoAc2 = row2.Item("TpDoc").ToString
                                 SerCriadoAc2 = row2.Item("Serie").ToString
                                 NumCriadoAc2 = CType(row2.Item("Numero").ToString, Integer)
@@ -1735,7 +1735,7 @@ Public Class Inventarios
                         'ACQU
                         rows = dtDocsCriados.Select("Tipo='ACQU'")
                         For Each row2 As DataRow In rows
-                            If row2.Item("Linhas").ToString.IndexOf(linhaId.ToString & ",") >= 0 Then
+                            If ("," & row2.Item("Linhas").ToString).IndexOf("," & linhaId.ToString & ",") >= 0 Then
                                 TPCriadoAc = row2.Item("TpDoc").ToString
                                 SerCriadoAc = row2.Item("Serie").ToString
                                 NumCriadoAc = CType(row2.Item("Numero").ToString, Integer)
@@ -1746,7 +1746,7 @@ Public Class Inventarios
                         'ACFI
                         rows = dtDocsCriados.Select("Tipo='ACFI'")
                         For Each row2 As DataRow In rows
-                            If row2.Item("Linhas").ToString.IndexOf(linhaId.ToString & ",") >= 0 Then
+                            If ("," & row2.Item("Linhas").ToString).IndexOf("," & linhaId.ToString & ",") >= 0 Then
                                 TPCriadoInv = row2.Item("TpDoc").ToString
                                 SerCriadoInv = row2.Item("Serie").ToString
                                 NumCriadoInv = CType(row2.Item("Numero").ToString, Integer)

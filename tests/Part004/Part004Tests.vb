@@ -185,6 +185,40 @@ Public Class Part004Tests
         Xunit.Assert.Equal("A002 A003", String.Join(" ", lns.Rows.Cast(Of DataRow).Select(Function(r) r("Artigo").ToString)))
     End Sub
 
+    ' "Artigos não contados desde" checked: the preparation holds the articles whose counting date is on or after it.
+    <Xunit.Fact>
+    Public Sub PreparacaoComDataDeContagem()
+        Dim cs As String = NovaBase()
+        SqlStandIn.Query(cs, "UPDATE ARTARM SET DATCONTG=@d WHERE ARMAZEM='A1' AND ARTIGO='A002'", "@d", New Date(2026, 3, 10))
+        Using frm As New zenmeRel.FrmViewInventarios(cs)
+            frm.Show()
+            Conduz(Sub() Clica(frm, "BtNovo"), Sub(f)
+                                                   CObj(C(Of System.Windows.Forms.Control)(f, "dtpNaoContadosDesde")).Checked = True
+                                                   CObj(C(Of System.Windows.Forms.Control)(f, "dtpNaoContadosDesde")).Value = New Date(2026, 3, 1)
+                                                   Preenche("Contados desde", "A1")(f)
+                                               End Sub, Sub(f)
+                                                            f.Close()
+                                                            System.Windows.Forms.Application.OpenForms.OfType(Of zenmeRel.FrmEditInventarios)().First().Hide()
+                                                        End Sub)
+        End Using
+        Dim lns As DataTable = SqlStandIn.Query(cs, "SELECT Artigo FROM isiPicking5_InventarioPrepLns")
+        Xunit.Assert.Equal("A002", String.Join(" ", lns.Rows.Cast(Of DataRow).Select(Function(r) r("Artigo").ToString)))
+    End Sub
+
+    ' The list shows afternoon creation and closing times on the 24-hour clock.
+    <Xunit.Fact>
+    Public Sub ListaMostraHorasDaTarde()
+        Dim cs As String = NovaBase()
+        Dim id As Integer
+        zenmeRel.InvHelpDb.InventarioPrepHdrInsert("2026-06-30 15:30:00", "Tarde", "A1", 1, "", id)
+        zenmeRel.InvHelpDb.InventarioPrepHdrUpdate(id, "Tarde", "2026-07-01 16:45:00")
+        Using frm As New zenmeRel.FrmViewInventarios(cs)
+            frm.Show()
+            Dim r = C(Of Syncfusion.Windows.Forms.Grid.Grouping.GridGroupingControl)(frm, "gridGroupingControl1").TableControl.Rows(0)
+            Xunit.Assert.Equal("30/06/2026 15:30:00 01/07/2026 16:45:00", r.Cells("DataCriacao").FormattedValue & " " & r.Cells("DataFecho").FormattedValue)
+        End Using
+    End Sub
+
     <Xunit.Fact>
     Public Sub DuplicadosEdicaoEAnulacao()
         Dim cs As String = NovaBase()
@@ -270,6 +304,22 @@ Public Class Part004Tests
         Xunit.Assert.Equal(1000.0, CDbl(a001("QuantContagemDoc")))
     End Sub
 
+    ' Line 1 is not counted and line 11 is: only line 11 is linked to the document, although "11," holds "1,".
+    <Xunit.Fact>
+    Public Sub LigaCadaLinhaSoAoSeuDocumento()
+        Dim cs As String = NovaBase()
+        Dim id As Integer
+        zenmeRel.InvHelpDb.InventarioPrepHdrInsert(Criacao, "Ligação", "A1", 0, "", id)
+        Xunit.Assert.Equal(0, zenmeRel.InvHelpDb.InventarioPrepLnsCreatePreparacao(id, "ARM.ARMAZEM='A1' AND ARM.ARTIGO='A003'", Criacao).Rows.Count)
+        For i As Integer = 2 To 10
+            SqlStandIn.Query(cs, "INSERT INTO isiPicking5_InventarioPrepLns (Header_Id, Artigo, Armazem) VALUES (0, 'X', 'A1')")
+        Next
+        Conta(cs, id, "A001", 990)
+        Xunit.Assert.Equal(velvovoKernel2022S.Result.EnumResultType.Success, New zenmeRel.Inventarios(cs, "").PreparacaoGerarInventario(id, 0, Hoje, Hoje, Nothing).Tipo)
+        Dim lns As DataTable = zenmeRel.InvHelpDb.InventarioPrepLnsGenericQuery("Header_Id=@Id", "Id", New System.Data.SqlClient.SqlParameter("@Id", id))
+        Xunit.Assert.Equal("1 A003 | 11 A001 II", String.Join(" | ", lns.Rows.Cast(Of DataRow).Select(Function(r) (r("Id").ToString & " " & r("Artigo").ToString & " " & r("IdNxtInvTpDoc").ToString).Trim())))
+    End Sub
+
     <Xunit.Fact>
     Public Sub GeraEmLotesDeMaxLinhas()
         Dim cs As String = NovaBase(maxLinhas:=1)
@@ -338,6 +388,10 @@ Public Class Part004Tests
         Xunit.Assert.Equal(2, lns.Rows.Count)
         Xunit.Assert.Equal(4.5, CDbl(lns.Rows(0)("PrCustoMedio")))
         Xunit.Assert.Equal("VL01", lns.Rows(1)("VossoLote"))
+        ' The line without lot or serial number that the count added takes a new average cost.
+        Dim alterados As Integer
+        zenmeRel.InvHelpDb.InventarioPrepLnsAlteraPrecos(id, "A002", "", "", "5,25", alterados)
+        Xunit.Assert.Equal(1, alterados)
 
         ' Uncounted articles become one new manual count, numbered after the last one.
         Using g As New Syncfusion.Windows.Forms.Grid.Grouping.GridGroupingControl
