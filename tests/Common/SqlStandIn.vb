@@ -47,7 +47,7 @@ Public Module SqlStandIn
         Return b.ConnectionString
     End Function
 
-    ''' <summary>Creates a fresh catalog (CREATE DATABASE on master); withErp loads stubs/Sage100c/empresa.sql, 003_syraTix/src/GenericBusiness_Leituras.sql and 005_PIckingBO/src/Scripts/TB*.sql.</summary>
+    ''' <summary>Creates a fresh catalog (CREATE DATABASE on master); withErp loads stubs/Sage100c/empresa.sql, syraTix/GenericBusiness_Leituras.sql and 005_PIckingBO/src/Scripts/TB*.sql.</summary>
     Public Function NewCatalog(Optional withErp As Boolean = True) As String
         Dim name As String
         SyncLock startLock
@@ -67,7 +67,7 @@ Public Module SqlStandIn
                 Dim files As New List(Of String)
                 If root IsNot Nothing Then
                     files.Add(System.IO.Path.Combine(root, "stubs", "Sage100c", "empresa.sql"))
-                    files.Add(System.IO.Path.Combine(root, "003_syraTix", "src", "GenericBusiness_Leituras.sql"))
+                    files.Add(System.IO.Path.Combine(root, "syraTix", "GenericBusiness_Leituras.sql"))
                     Dim scripts = System.IO.Path.Combine(root, "005_PIckingBO", "src", "Scripts")
                     If System.IO.Directory.Exists(scripts) Then
                         Dim tb = System.IO.Directory.GetFiles(scripts, "TB*.sql")
