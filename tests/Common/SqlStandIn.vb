@@ -47,7 +47,7 @@ Public Module SqlStandIn
         Return b.ConnectionString
     End Function
 
-    ''' <summary>Creates a fresh catalog (CREATE DATABASE on master); withErp loads stubs/Sage100c/empresa.sql, syraTix/GenericBusiness_Leituras.sql and 005_PIckingBO/src/Scripts/TB*.sql.</summary>
+    ''' <summary>Creates a fresh catalog (CREATE DATABASE on master); withErp loads stubs/Sage100c/empresa.sql, syraTix/GenericBusiness_Leituras.sql and PIckingBO/Scripts/TB*.sql.</summary>
     Public Function NewCatalog(Optional withErp As Boolean = True) As String
         Dim name As String
         SyncLock startLock
@@ -68,7 +68,7 @@ Public Module SqlStandIn
                 If root IsNot Nothing Then
                     files.Add(System.IO.Path.Combine(root, "stubs", "Sage100c", "empresa.sql"))
                     files.Add(System.IO.Path.Combine(root, "syraTix", "GenericBusiness_Leituras.sql"))
-                    Dim scripts = System.IO.Path.Combine(root, "005_PIckingBO", "src", "Scripts")
+                    Dim scripts = System.IO.Path.Combine(root, "PIckingBO", "Scripts")
                     If System.IO.Directory.Exists(scripts) Then
                         Dim tb = System.IO.Directory.GetFiles(scripts, "TB*.sql")
                         Array.Sort(tb, StringComparer.OrdinalIgnoreCase)
@@ -136,7 +136,7 @@ Public Module SqlStandIn
         For Each start In {System.IO.Path.GetDirectoryName(GetType(SqlStandIn).Assembly.Location), System.IO.Path.GetDirectoryName(ThisFile())}
             Dim d = start
             While Not String.IsNullOrEmpty(d)
-                If System.IO.Directory.Exists(System.IO.Path.Combine(d, "stubs")) AndAlso System.IO.Directory.Exists(System.IO.Path.Combine(d, "005_PIckingBO")) Then Return d
+                If System.IO.Directory.Exists(System.IO.Path.Combine(d, "stubs")) AndAlso System.IO.Directory.Exists(System.IO.Path.Combine(d, "PIckingBO")) Then Return d
                 d = System.IO.Path.GetDirectoryName(d)
             End While
         Next
