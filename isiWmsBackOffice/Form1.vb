@@ -315,7 +315,7 @@ Public Class Form1
 
         For Each comando In cmds.ListaComandos
             btMn = New ButtonAdv
-            btMn.BackColor = Color.FromArgb(CType(CType(103, Byte), Integer), CType(CType(103, Byte), Integer), CType(CType(103, Byte), Integer))
+            btMn.BackColor = Color.FromArgb(103, 103, 103)
             btMn.BeforeTouchSize = New Size(145, 81)
             btMn.FlatAppearance.BorderSize = 0
             btMn.FlatStyle = FlatStyle.Flat
@@ -395,7 +395,7 @@ Public Class Form1
             End If
         Next
         Dim MySub As ButtonAdv = CType(sender, ButtonAdv)
-        MySub.BackColor = System.Drawing.Color.FromArgb(CType(CType(66, Byte), Integer), CType(CType(131, Byte), Integer), CType(CType(222, Byte), Integer))
+        MySub.BackColor = System.Drawing.Color.FromArgb(66, 131, 222)
         ' Tag must be set, because calling ToString on Nothing throws.
         OnComandoSelected(MySub.Tag.ToString)
     End Sub
