@@ -522,7 +522,7 @@ Public Class Form1
                         excelConverterControl.ExportRecordPlusMinus = False
 
                         ' Style export is off, so only values and borders reach the sheet.
-                        excelConverterControl.GroupingGridToExcel(grd, SaveFileDialog1.FileName, 0)
+                        excelConverterControl.GroupingGridToExcel(grd, SaveFileDialog1.FileName, ConverterOptions.Default)
 
                     End Using
 
