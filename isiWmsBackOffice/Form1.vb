@@ -266,7 +266,7 @@ Public Class Form1
         path = path.Replace("file:\", "").Replace("file:", "")
         mConfigPathAndName = path & "\" & mConfigName
 
-        ' Define syncfusion ConferenceView Language
+        ' Portuguese texts for the Syncfusion controls
         LocalizationProvider.Provider = New Localizer()
 
         mCurrentUserId = Environment.UserName
