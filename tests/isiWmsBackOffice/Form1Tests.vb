@@ -1,8 +1,8 @@
 ''' <summary>
-''' Issue 11: Form1's jobs behind the licence check (which always refuses): Form1 is built, its Load and Shown
+''' Form1's jobs behind the licence check (which always refuses): Form1 is built, its Load and Shown
 ''' handlers are left out (NovoForm1) and its own handlers are called.
 ''' </summary>
-Public Class Part002Form1Tests
+Public Class Form1Tests
 
     ''' <summary>
     ''' Form1 built behind the licence check: its Load (licence, menu) and Shown (connection) handlers are
@@ -26,7 +26,7 @@ Public Class Part002Form1Tests
     Public Sub Connection_ValidIniGoesThroughCreatesTheSystemTablesAndTitlesOnce()
         Dim cat As String = SqlStandIn.NewCatalog(False)
         Dim f As isiWmsBackOffice.Form1 = NovoForm1(NovoIni(cat))
-        Using r As New Part002Respostas()
+        Using r As New RespostasModais()
             Chama(f, "OnDataBaseChanged")
             ' A database change from the embedded 6.1 screen runs the same work again.
             Chama(f, "frmSqlServer_DatabaseChanged")
@@ -44,7 +44,7 @@ Public Class Part002Form1Tests
         Dim cat As String = SqlStandIn.NewCatalog(False)
         Dim ini As String = NovoIni("NaoExiste")
         Dim f As isiWmsBackOffice.Form1 = NovoForm1(ini)
-        Using r As New Part002Respostas() With {.Basedados = cat, .RespostaMensagem = DialogResult.OK}
+        Using r As New RespostasModais() With {.Basedados = cat, .RespostaMensagem = DialogResult.OK}
             Chama(f, "OnDataBaseChanged")
             Assert.Equal(1, r.Mensagens.Count)
             Assert.Contains("Cannot open database ""NaoExiste""", r.Mensagens(0))
@@ -67,7 +67,7 @@ Public Class Part002Form1Tests
         Dim abertos As New List(Of String)
         Dim pnlBody As Panel = Ctl(Of Panel)(f, "pnlBody")
         Dim pnlSub As Panel = Ctl(Of Panel)(f, "pnlSubCommands")
-        Using r As New Part002Respostas()
+        Using r As New RespostasModais()
             Chama(f, "OnDataBaseChanged")
             For Each main As Syncfusion.Windows.Forms.ButtonAdv In Ctl(Of Panel)(f, "pnlCommands").Controls.Cast(Of Control).ToList()
                 Chama(f, "ComandoButtonAdv1_Click", main, EventArgs.Empty)
@@ -96,8 +96,8 @@ Public Class Part002Form1Tests
     Public Sub Export_AnyScreensGridGoesToAnXlsFile()
         Dim cat As String = SqlStandIn.NewCatalog(False)
         Dim f As isiWmsBackOffice.Form1 = NovoForm1(NovoIni(cat))
-        Dim xls As String = IO.Path.Combine(IO.Path.GetTempPath(), "p002_" & Guid.NewGuid().ToString("N") & ".xls")
-        Using r As New Part002Respostas() With {.Ficheiro = xls}
+        Dim xls As String = IO.Path.Combine(IO.Path.GetTempPath(), "backoffice_" & Guid.NewGuid().ToString("N") & ".xls")
+        Using r As New RespostasModais() With {.Ficheiro = xls}
             Chama(f, "OnDataBaseChanged")
             HelpDb.ServiceOperationsInsert(143, "PIC-9", "PIC-9")
             Chama(f, "OnComandoSelected", "7.1")
@@ -121,7 +121,7 @@ Public Class Part002Form1Tests
     Public Sub Print_PreviewHasTheHeaderWithTitleAndLogoAndTheFooter()
         Dim cat As String = SqlStandIn.NewCatalog(False)
         Dim f As isiWmsBackOffice.Form1 = NovoForm1(NovoIni(cat))
-        Dim logo As String = IO.Path.Combine(IO.Path.GetTempPath(), "p002_" & Guid.NewGuid().ToString("N") & ".png")
+        Dim logo As String = IO.Path.Combine(IO.Path.GetTempPath(), "backoffice_" & Guid.NewGuid().ToString("N") & ".png")
         Using bmp As New Bitmap(40, 20), g As Graphics = Graphics.FromImage(bmp)
             g.Clear(Color.Red)
             bmp.Save(logo, Imaging.ImageFormat.Png)
@@ -160,7 +160,7 @@ Public Class Part002Form1Tests
     Public Sub StatusBar_CopyrightAndIconOpenTheWebsite()
         Dim f As isiWmsBackOffice.Form1 = NovoForm1(NovoIni(""))
         ' The website is pointed at a script that notes each start, in place of a browser.
-        Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "p002_" & Guid.NewGuid().ToString("N"))
+        Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "backoffice_" & Guid.NewGuid().ToString("N"))
         IO.Directory.CreateDirectory(dir)
         Dim script As String = IO.Path.Combine(dir, "browser.sh")
         IO.File.WriteAllText(script, "#!/bin/sh" & vbLf & "echo aberto >> " & IO.Path.Combine(dir, "log") & vbLf)

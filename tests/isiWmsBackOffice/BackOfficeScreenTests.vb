@@ -1,5 +1,5 @@
-''' <summary>Issue 10: the configuration, search and diagnostics screens Form1 opens, through their own handlers.</summary>
-Public Class Part002ScreenTests
+''' <summary>The configuration, search and diagnostics screens Form1 opens, through their own handlers.</summary>
+Public Class BackOfficeScreenTests
 
     <Fact>
     Public Sub SqlServer_GravarSavesTheIniAndRaisesDatabaseChanged()

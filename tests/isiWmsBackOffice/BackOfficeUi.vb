@@ -1,5 +1,5 @@
-''' <summary>Helpers of the part 002 tests: controls by name, private handlers and fields by reflection, a scratch INI.</summary>
-Public Module Part002Ui
+''' <summary>Helpers of the back office tests: controls by name, private handlers and fields by reflection, a scratch INI.</summary>
+Public Module BackOfficeUi
 
     Public Function Ctl(Of T As Control)(root As Control, name As String) As T
         Return CType(root.Controls.Find(name, True)(0), T)
@@ -41,7 +41,7 @@ Public Module Part002Ui
 
     ''' <summary>An INI file whose [Ligação] points at catalog on the SQL stand-in (or at nothing when catalog is "").</summary>
     Public Function NovoIni(catalog As String) As String
-        Dim p As String = IO.Path.Combine(IO.Path.GetTempPath(), "p002_" & Guid.NewGuid().ToString("N") & ".INI")
+        Dim p As String = IO.Path.Combine(IO.Path.GetTempPath(), "backoffice_" & Guid.NewGuid().ToString("N") & ".INI")
         IO.File.WriteAllText(p, "[Ligação]" & vbLf & "Servidor=" & SqlStandIn.Server & vbLf & "Basedados=" & catalog & vbLf &
                              "Utilizador=sa" & vbLf & "PassWord=sa" & vbLf, New Text.UTF8Encoding(False))
         Return p
@@ -53,7 +53,7 @@ End Module
 ''' Answers, from a timer on the test thread, the modal windows a handler opens: message boxes (their text is
 ''' kept in Mensagens), the save dialog (file name Ficheiro) and the login dialog (database Basedados).
 ''' </summary>
-Public Class Part002Respostas
+Public Class RespostasModais
     Implements IDisposable
 
     Public ReadOnly Mensagens As New List(Of String)
