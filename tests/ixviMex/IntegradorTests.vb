@@ -1,7 +1,7 @@
 
-' Does the host's part for the Integrador service (part 001): mono-service calls OnStart/OnStop, the
+' Does the host's part for the Integrador service: mono-service calls OnStart/OnStop, the
 ' SCM would call OnCustomCommand, the Timer calls OnTimer. All of them are Protected or Private.
-Public Class Part001Servico
+Public Class IntegradorServico
     Inherits ixviMex.Integrador
     Public Sub Iniciar()
         OnStart(New String() {})
@@ -24,12 +24,12 @@ Public Class Part001Servico
     End Sub
 End Class
 
-Public Class Part001Tests
+Public Class IntegradorTests
     Implements IDisposable
 
-    Private ReadOnly mPasta As String = Path.Combine(Path.GetTempPath(), "p001_" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly mPasta As String = Path.Combine(Path.GetTempPath(), "ixviMex_" & Guid.NewGuid().ToString("N"))
     Private mCatalogo As String
-    Private ReadOnly mServicos As New List(Of Part001Servico)
+    Private ReadOnly mServicos As New List(Of IntegradorServico)
 
     Public Sub New()
         Directory.CreateDirectory(mPasta)
@@ -45,7 +45,7 @@ Public Class Part001Tests
     End Sub
 
     ' Writes ixviMex.INI beside ixviMex.exe and starts the service on a fresh catalog.
-    Private Function Servico(batch As String, Optional extraIni As String = "") As Part001Servico
+    Private Function Servico(batch As String, Optional extraIni As String = "") As IntegradorServico
         If mCatalogo Is Nothing Then mCatalogo = SqlStandIn.NewCatalog()
         Dim exe As String = New Uri(GetType(ixviMex.Integrador).Assembly.CodeBase).LocalPath
         File.WriteAllText(Path.Combine(Path.GetDirectoryName(exe), "ixviMex.INI"),
@@ -56,7 +56,7 @@ Public Class Part001Tests
             "[Impressão de Documentos]" & vbLf & "DefaultPrinter=Armazem01" & vbLf & "DefaultFolder=" & mPasta & vbLf &
             "ModelosFolder=/modelos" & vbLf & "CertificacaoSage=9999" & vbLf & "Modelo1=GR,,,PDF,,1" & vbLf & extraIni,
             New Text.UTF8Encoding(False))
-        Dim s As New Part001Servico()
+        Dim s As New IntegradorServico()
         mServicos.Add(s)
         s.Iniciar()
         Return s
@@ -121,7 +121,7 @@ Public Class Part001Tests
         Picking("PDA0001", "GR", "2026-03-01 08:00:00")                      ' not a web order
         Picking("WEB0002", "GR", "2026-03-15 10:00:00")
         Picking("WEB0001", "GR", "2026-03-15 09:00:00")
-        Dim s As Part001Servico = Servico("S")
+        Dim s As IntegradorServico = Servico("S")
         s.Tick()
 
         Dim op As DataRow = Operacoes().Rows.Cast(Of DataRow).Single()
@@ -141,7 +141,7 @@ Public Class Part001Tests
     <Fact>
     Public Sub Timer_SemEncomendaWebPendenteNaoCriaOperacao()
         Picking("PDA0001", "GR", "2026-03-01 08:00:00")
-        Dim s As Part001Servico = Servico("S")
+        Dim s As IntegradorServico = Servico("S")
         s.Tick()
         Assert.Equal(0, Operacoes().Rows.Count)
         Assert.Contains("Serviço em execução fim", Log())
@@ -154,7 +154,7 @@ Public Class Part001Tests
     <Fact>
     Public Sub Timer_ImportacaoFalhadaCancelaEMarcaErroPermanente()
         Picking("WEB0009", "XX", "2026-03-15 09:00:00")                      ' no document type XX in TPDOC
-        Dim s As Part001Servico = Servico("S")
+        Dim s As IntegradorServico = Servico("S")
         s.Tick()
         Dim op As DataRow = Operacoes().Rows(0)
         Assert.Equal(CInt(velvovoKernel2022S.HelpDb.ServiceOperations.ERRO_PERMANENTE), CInt(op("Estado")))
@@ -167,7 +167,7 @@ Public Class Part001Tests
     <Fact>
     Public Sub Comando143_ProcessaCadaOperacaoEmFila()
         Picking("WEB0001", "GR", "2026-03-15 09:00:00")
-        Dim s As Part001Servico = Servico("N")
+        Dim s As IntegradorServico = Servico("N")
         Dim idOk As Integer = velvovoKernel2022S.HelpDb.ServiceOperationsInsert(143, "WEB0001", "WEB0001")
         Dim idFalta As Integer = velvovoKernel2022S.HelpDb.ServiceOperationsInsert(143, "WEB9999", "WEB9999")
         s.Comando(143)
@@ -189,7 +189,7 @@ Public Class Part001Tests
     Public Sub Comando143_SemProviderConcluiCadaOperacaoComErro()
         Picking("WEB0001", "GR", "2026-03-15 09:00:00")
         Picking("WEB0002", "GR", "2026-03-15 10:00:00")
-        Dim s As Part001Servico = Servico("N")
+        Dim s As IntegradorServico = Servico("N")
         s.Campo("mdtpPick5", Nothing)
         velvovoKernel2022S.HelpDb.ServiceOperationsInsert(143, "WEB0001", "WEB0001")
         velvovoKernel2022S.HelpDb.ServiceOperationsInsert(143, "WEB0002", "WEB0002")
@@ -205,7 +205,7 @@ Public Class Part001Tests
 
     <Fact>
     Public Sub OutrosComandos_AceitesOuInvalidos()
-        Dim s As New Part001Servico()
+        Dim s As New IntegradorServico()
         For Each c As Integer In {140, 141, 142, 144, 145, 146}
             s.Comando(c)
         Next
@@ -222,7 +222,7 @@ Public Class Part001Tests
         Return l
     End Function
 
-    Private Function Descontos(s As Part001Servico, terceiro As String, data As String, ParamArray linhas() As velvovoGcoConnector2022S.VelvovoDocComLine) As velvovoGcoConnector2022S.VelvovoDocComercial
+    Private Function Descontos(s As IntegradorServico, terceiro As String, data As String, ParamArray linhas() As velvovoGcoConnector2022S.VelvovoDocComLine) As velvovoGcoConnector2022S.VelvovoDocComercial
         Dim doc As New velvovoGcoConnector2022S.VelvovoDocComercial()
         doc.Header.TipoDocumento = "GR"
         doc.Header.Serie = "1"
@@ -235,7 +235,7 @@ Public Class Part001Tests
 
     <Fact>
     Public Sub Descontos_CondicoesDoClienteGrupoEFamilia()
-        Dim s As Part001Servico = Servico("N")
+        Dim s As IntegradorServico = Servico("N")
         ' C001, group G1/family F1: its own condition gives letter B; the general B in force on the date.
         Dim doc = Descontos(s, "C001", "15-03-2026", Linha("A001", ""), Linha("A002", ""), Linha("S001", "3"))
         Assert.Equal("12+5", doc.Lines(0).Desconto)
@@ -251,7 +251,7 @@ Public Class Part001Tests
 
     <Fact>
     Public Sub Descontos_LetraDoGrupoDaEmpresaSoDeAaD()
-        Dim s As Part001Servico = Servico("N")
+        Dim s As IntegradorServico = Servico("N")
         SqlStandIn.Query(SqlStandIn.ConnectionString(mCatalogo), "INSERT INTO CLIENTES (CODIGO, NOME, GRUPO_EMPRESA) VALUES ('C003', 'Grupo', 'GRP1')")
         Assert.Equal("12", Descontos(s, "C003", "15-03-2026", Linha("A001", "")).Lines(0).Desconto)    ' GRP1,A
         s.Campo("mEspGALRONIX_CliGrupoDescontos", "GRP0,A;GRP1,d")
@@ -266,7 +266,7 @@ Public Class Part001Tests
 
     <Fact>
     Public Sub Descontos_CompostoEStringsComCaracterInvalido()
-        Dim s As New Part001Servico()
+        Dim s As New IntegradorServico()
         Assert.Equal(14.5, CDbl(s.Privado("CalcularDescontoComposto", "10+5")), 6)
         Assert.Equal(14.5, CDbl(s.Privado("CalcularDescontoComposto", "10++5")), 6)
         Assert.Equal(20.0, CDbl(s.Privado("CalcularDescontoComposto", "20")), 6)
@@ -276,7 +276,7 @@ Public Class Part001Tests
 
     <Fact>
     Public Sub Paragem_FechaProviderERegista()
-        Dim s As Part001Servico = Servico("N")
+        Dim s As IntegradorServico = Servico("N")
         s.Parar()
         Assert.Contains("Serviço parado.", Log())
     End Sub
