@@ -6,22 +6,22 @@ Public Class ParametrosImpressao
     Public Property CertificacaoSage As String
     Public Property Modelos As New List(Of ixviMex.Modelo)
 
-    Public Sub Load(isicmds As garvaRen2022S.IniFile)
+    Public Sub Load(ini As garvaRen2022S.IniFile)
         Dim section As String = "Impressão de Documentos"
         Dim key As String = String.Empty
         Dim value As String = String.Empty
 
-        Me.DefaultPrinter = isicmds.Read("DefaultPrinter", section)
-        Me.DefaultFolder = isicmds.Read("DefaultFolder", section)
-        Me.ModelosFolder = isicmds.Read("ModelosFolder", section)
-        Me.CertificacaoSage = isicmds.Read("CertificacaoSage", section)
+        Me.DefaultPrinter = ini.Read("DefaultPrinter", section)
+        Me.DefaultFolder = ini.Read("DefaultFolder", section)
+        Me.ModelosFolder = ini.Read("ModelosFolder", section)
+        Me.CertificacaoSage = ini.Read("CertificacaoSage", section)
 
         ' Keys Modelo1 to Modelo99 are checked one by one, so gaps in numbering are allowed and
         ' higher numbers are ignored.
         For i As Integer = 1 To 99
             key = "Modelo" + i.ToString()
-            If isicmds.KeyExists(key, section) Then
-                value = isicmds.Read(key, section)
+            If ini.KeyExists(key, section) Then
+                value = ini.Read(key, section)
                 If value.Length > 0 Then
                     Dim param() As String = value.Split(","c)
                     ' Entries without exactly six comma-separated fields are silently skipped, so
