@@ -393,7 +393,7 @@ System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)
         'verificar se existem documentos por inserir
 
         Try
-            Dim dt As DataTable = HelpDb.ServiceOperationGet(SimpleServiceCustomCommands.DocumentoInsert, 0)
+            Dim dt As DataTable = HelpDb.ServiceOperationGet(SimpleServiceCustomCommands.DocumentoInsert, HelpDb.ServiceOperations.PENDENTE)
             If dt.Rows.Count = 0 Then
                 res.Tipo = Result.EnumResultType.alerta
                 res.Mensagem = "Documento Inserir - Não existem documentos pendentes de inserção."
