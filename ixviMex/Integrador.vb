@@ -250,7 +250,7 @@ System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)
         ' OnStart may have failed before the provider was created.
         If Not IsNothing(mdtpPick5) Then
             'Fechar ligações para libertar recursos
-            Dim res As Result = mdtpPick5.ConnectionsClose
+            mdtpPick5.ConnectionsClose()
             'Libertar recursos de Importador
             mImporter.Dispose(mdtpPick5)
         End If
@@ -524,8 +524,7 @@ System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)
                     ' and does not change the returned result.
                     If doc.Header.Imprime = True Then
                         EventLog1.WriteEntry("MainDocInsert:: 2 Imprimir documento INI", EventLogEntryType.Information)
-                        Dim res4 = New Result(Result.EnumResultType.ok, "")
-                        res4 = MainDocPrint(doc.Header.TipoDocumento, doc.Header.Serie, doc.Header.NossoNoDocumento, doc.Header.Ano)
+                        Dim res4 As Result = MainDocPrint(doc.Header.TipoDocumento, doc.Header.Serie, doc.Header.NossoNoDocumento, doc.Header.Ano)
 
                         If res4.Tipo = Result.EnumResultType.ok Then
                             EventLog1.WriteEntry("MainDocInsert:: 2 Imprimir documento FIM OK", EventLogEntryType.Information)
@@ -619,8 +618,7 @@ System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)
                 chave = HelpDb.NotNull(dr2("CHAVE"), 0)
             End If
 
-            Dim iNrViasTotal As Integer = iNrVias
-            For i = 1 To iNrViasTotal
+            For i = 1 To iNrVias
                 chave = chave + 1
                 HelpDb.ImpressaGenericInsert(chave, Utiliz, tpdoc, ano, serie, numdoc, i, Hash)
             Next
@@ -710,7 +708,6 @@ System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)
     ''' Descontos-Documentos.
     ''' </summary>
     Public Sub Esp_GALRONIX_Descontos(ByVal doc As velvovoGcoConnector2022S.VelvovoDocComercial)
-        Dim res As New Result(Result.EnumResultType.ok, "")
         Try
             If Esp_GALRONIXDescontosDocInteressa(doc.Header.TipoDocumento, doc.Header.Serie) Then
                 For Each l As velvovoGcoConnector2022S.VelvovoDocComLine In doc.Lines
