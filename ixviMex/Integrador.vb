@@ -156,19 +156,19 @@ System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)
             mParamImp.Load(objIni)
 
             ' Passwords are written as "****" so the event log never holds them.
-            Dim strIni2 As String = String.Format(vbCrLf + "Ligação ( Servidor={0} Base Dados={1} Utilizador={2} Password={3} )" + _
+            Dim strConfiguracao As String = String.Format(vbCrLf + "Ligação ( Servidor={0} Base Dados={1} Utilizador={2} Password={3} )" + _
    vbCrLf + "API ( Empresa={4} Utilizador={5} Password={6} Percurso Log={7} Percurso App={8} Modulo={9} ModoInsercaoLinear={10} Batch={11} Debug={12})", BDServer, BDDataBase, BDUser, "****", _
                    XGCOEmpresa, XGCOLogin, "****", XGCOPercLog, XGCOPercWin, XGCOModulo, _
                    mModoInsercaoLinear, mBatchEnabled, mDebug)
-            strIni2 += String.Format(vbCrLf + "Impressão Default ( DefaultPrinter={0} DefaultFolder={1} ModelosFolder={2} )", mParamImp.DefaultPrinter, mParamImp.DefaultFolder, mParamImp.ModelosFolder)
+            strConfiguracao += String.Format(vbCrLf + "Impressão Default ( DefaultPrinter={0} DefaultFolder={1} ModelosFolder={2} )", mParamImp.DefaultPrinter, mParamImp.DefaultFolder, mParamImp.ModelosFolder)
             Dim _m As Modelo
             For Each _m In mParamImp.Modelos
-                strIni2 += String.Format(vbCrLf + " {0}  ( TipoDocumento={1} Serie={2} Modelo={3} Destino={4} Folder ou Printer={5})", _
+                strConfiguracao += String.Format(vbCrLf + " {0}  ( TipoDocumento={1} Serie={2} Modelo={3} Destino={4} Folder ou Printer={5})", _
                     _m.Id, _m.TipoDocumento, _m.Serie, _m.NomeModelo, _m.Destino, _m.PrinterOrFolder)
             Next
-            strIni2 += String.Format(vbCrLf + "Especifico GALRONIX ( Descontos-Grupos={0} Descontos-Documentos={1} )", mEspGALRONIX_CliGrupoDescontos, mEspGALRONIX_DocumentosDescontos)
+            strConfiguracao += String.Format(vbCrLf + "Especifico GALRONIX ( Descontos-Grupos={0} Descontos-Documentos={1} )", mEspGALRONIX_CliGrupoDescontos, mEspGALRONIX_DocumentosDescontos)
 
-            EventLog1.WriteEntry("Iniciar 3/8. Configuração Terminada" + strIni2, EventLogEntryType.Information)
+            EventLog1.WriteEntry("Iniciar 3/8. Configuração Terminada" + strConfiguracao, EventLogEntryType.Information)
 
             'definir intervalos de 1 minuto
             mTimer = New Timers.Timer(60000)
