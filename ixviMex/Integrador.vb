@@ -788,12 +788,12 @@ System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)
                 ' to "yyyy.mm.dd", the layout SQL Server style 102 parses. Other layouts give a
                 ' wrong or unparseable date.
                 Dim dataFmt As String = Right(data, 4) + Mid(data, 3, 4) + Left(data, 2)
-                '™ ENTVIGOR
-                '™ LETRA
-                '™ GRUPO
-                '™ FAMILIA
-                '™ REFER
-                '™ PERC
+                ' ENTVIGOR
+                ' LETRA
+                ' GRUPO
+                ' FAMILIA
+                ' REFER
+                ' PERC
                 Dim filtro As String = "(ENTVIGOR <= CONVERT(DATETIME, '" + Replace(dataFmt, "'", "''") + " 00:00:00', 102)) AND GRUPO='" + Replace(sGrupo, "'", "''") + "' AND FAMILIA='" + Replace(sFamilia, "'", "''") + "' "
                 Dim ordem As String = "ENTVIGOR DESC"
                 ' Sorting by ENTVIGOR descending makes the first row the newest condition already
@@ -813,12 +813,12 @@ System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)
         End Try
     End Sub
     Private Sub Esp_GALRONIXClienteGetLetraOuDesconto(ByVal terceiro As String, ByVal sGrupo As String, ByVal sFamilia As String, ByRef sLetra As String, ByRef res As String)
-        '™ LETRA
-        '™ GRUPO
-        '™ FAMILIA
-        '™ REFER
-        '™ PERC
-        '™ CLIENTE
+        ' LETRA
+        ' GRUPO
+        ' FAMILIA
+        ' REFER
+        ' PERC
+        ' CLIENTE
         Try
             sLetra = ""
             res = ""
