@@ -899,7 +899,7 @@ System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)
         On Error Resume Next
         'desconto em cascata
         Dim i As Integer
-        Dim iTamanho As Short, cont As Short, iNroDesc As Short
+        Dim iTamanho As Short, cont As Short
         Dim iBase As Decimal, dByDescAux As Decimal, dDescontoAux As Decimal
         Dim caDescontos() As String
         If sDesconto > "" Then
@@ -920,7 +920,6 @@ System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)
             Next i
 
             If dDescontoAux <> -1 Then
-                iNroDesc = 1
                 iBase = 100
                 dDescontoAux = 0
                 caDescontos = Split(sDesconto, "+")
@@ -934,7 +933,6 @@ System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)
                     dDescontoAux = dDescontoAux / 100
                     dByDescAux = iBase * dDescontoAux
                     iBase = iBase - dByDescAux
-                    iNroDesc = iNroDesc + 1
                 Next cont
                 dDescontoAux = 100 - iBase
             End If
@@ -944,7 +942,7 @@ System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)
         If dDescontoAux < 0 Then
             dDescontoAux = 0
         End If
-        CalcularDescontoComposto = CDbl(dDescontoAux)
+        CalcularDescontoComposto = dDescontoAux
 
     End Function
 #End Region
