@@ -1,6 +1,6 @@
-' Part 005 (PIcking_BO): the terminals' back office screens and classes on the SQL Server stand-in.
+' PIcking_BO: the terminals' back office screens and classes on the SQL Server stand-in.
 ' Screens are built through FrmMain (as Form1's command "6.4" does) and driven through their handlers.
-Public Class Part005Tests
+Public Class PIckingBOTests
 
     Private Const Flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
 
@@ -125,7 +125,7 @@ Public Class Part005Tests
         Dim cs As String = SqlStandIn.ConnectionString(cat)
         ' Scripts are looked up in the current directory: here a copy without TB0005 (printers),
         ' and isiPicking5_Config already there with a row, which must be left as it is.
-        Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "p005_" & Guid.NewGuid().ToString("N"))
+        Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "PIckingBO_" & Guid.NewGuid().ToString("N"))
         IO.Directory.CreateDirectory(dir)
         For Each s As String In IO.Directory.GetFiles(AppDomain.CurrentDomain.BaseDirectory, "TB*.sql")
             If IO.Path.GetFileName(s) <> "TB0005.sql" Then IO.File.Copy(s, IO.Path.Combine(dir, IO.Path.GetFileName(s)))
