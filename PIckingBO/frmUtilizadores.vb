@@ -15,12 +15,12 @@ Public Class frmUtilizadores
     Dim bPodeCarregarComboTpdoc As Boolean = False
 
     Private Sub bt_Lista_Click(sender As Object, e As EventArgs) Handles bt_Lista.Click
-        Dim SQL As String
+        Dim sCodigo As String
         Dim Lista As New cl_Listas
 
-        SQL = Lista.Utilizadores
-        If SQL > "" Then
-            Me.tb_Codigo.Text = SQL.ToString
+        sCodigo = Lista.Utilizadores
+        If sCodigo > "" Then
+            Me.tb_Codigo.Text = sCodigo
             Me.tb_Codigo.Select()
             SendKeys.Send("{TAB}")
         Else
