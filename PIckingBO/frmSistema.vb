@@ -102,7 +102,7 @@ Public Class frmSistema
         Dim sMSBasedados As String = String.Empty
         Dim sMSUser As String = String.Empty
         Dim sMSPassword As String = String.Empty
-        Dim Encrpt As String = String.Empty
+        Dim sEncriptado As String = String.Empty
 
         ' sConfigFile must be set before the form loads, because Load reaches this through
         ' limpaForm.
@@ -115,15 +115,15 @@ Public Class frmSistema
 
 
         If cb_Encriptado.Checked Then
-            Encrpt = "1"
+            sEncriptado = "1"
         Else
-            Encrpt = "0"
+            sEncriptado = "0"
         End If
 
         ' Payload is eight "|"-separated fields: address, port, password, encrypted flag, then
         ' server, database, user and password from the config file. Address and port are
         ' uppercased, passwords are not. Example: "HOST|9000|pw|1|SRV|DB|usr|pwd".
-        sAux = UCase(Tb_Endereco.Text) + "|" + UCase(Tb_Porta.Text) + "|" + Tb_Password.Text + "|" + Encrpt + "|"
+        sAux = UCase(Tb_Endereco.Text) + "|" + UCase(Tb_Porta.Text) + "|" + Tb_Password.Text + "|" + sEncriptado + "|"
         sAux = sAux + sMSSql + "|" + sMSBasedados + "|" + sMSUser + "|" + sMSPassword
         Qrcode.Symbology = Syncfusion.Windows.Forms.Barcode.BarcodeSymbolType.QRBarcode
         Qrcode.Text = sAux
