@@ -24,13 +24,13 @@ Public Class cl_Utilizadores
     Private Const SqlDocNext_TpDoc = "SELECT CODIGO as Cod, DESCR as Nome FROM TPDOC WHERE (AREAG <= 4) AND (ENTIDADE in (@P1@))"
     Private Const SqlDocNext_TpDoc_Todos = "SELECT CODIGO as Cod, DESCR as Nome FROM TPDOC WHERE (AREAG <= 4) "
 
-    Private Const SqlSocNext_Duplica_Apagar = "DELETE FROM isiPicking5_OperacoesDocumentos WHERE (CodUtil = N'@P1@')"
-    Private Const SqlSocNext_Duplica_Ler = "SELECT CodUtil, CodOper, Or_Sector, Or_TpDoc, Or_SERIE, De_Sector, De_TpDoc, De_SERIE, CTB, Imprime, Finaliza FROM isiPicking5_OperacoesDocumentos WHERE (CodUtil = N'@P1@')"
-    Private Const SqlSocNext_Duplica_Escrever = "INSERT INTO isiPicking5_OperacoesDocumentos (CodUtil, CodOper, Or_Sector, Or_TpDoc, Or_SERIE, De_Sector, De_TpDoc, De_SERIE, CTB, Imprime, Finaliza) VALUES (N'@P1@', @P2@, N'@P3@', N'@P4@', N'@P5@', N'@P6@', N'@P7@', N'@P8@', @P9@, @P10@, @P11@)"
+    Private Const SqlDocNext_Duplica_Apagar = "DELETE FROM isiPicking5_OperacoesDocumentos WHERE (CodUtil = N'@P1@')"
+    Private Const SqlDocNext_Duplica_Ler = "SELECT CodUtil, CodOper, Or_Sector, Or_TpDoc, Or_SERIE, De_Sector, De_TpDoc, De_SERIE, CTB, Imprime, Finaliza FROM isiPicking5_OperacoesDocumentos WHERE (CodUtil = N'@P1@')"
+    Private Const SqlDocNext_Duplica_Escrever = "INSERT INTO isiPicking5_OperacoesDocumentos (CodUtil, CodOper, Or_Sector, Or_TpDoc, Or_SERIE, De_Sector, De_TpDoc, De_SERIE, CTB, Imprime, Finaliza) VALUES (N'@P1@', @P2@, N'@P3@', N'@P4@', N'@P5@', N'@P6@', N'@P7@', N'@P8@', @P9@, @P10@, @P11@)"
 
     Private Const SqlOpcoesGet = "SELECT  CAST(CodOper AS nvarchar(3)) + '/' + CAST(Id AS nvarchar(3)) AS opcKey, Titulo, COALESCE((SELECT Valor FROM isiPicking5_UserOperOpcoes WHERE (CodUtil = N'@P1@') AND (CodOper = isiPicking5_OperacoesOpcoes.CodOper) AND (Id = isiPicking5_OperacoesOpcoes.Id)), 0) AS Valor FROM isiPicking5_OperacoesOpcoes WHERE (CodOper = @P2@) AND (Titulo > N'')"
     Private Const SqlOpcoesPut = "SELECT  CodUtil, CodOper, Id, Valor FROM isiPicking5_UserOperOpcoes WHERE (CodUtil = N'@P1@') AND (CodOper = @P2@) AND (Id = @P3@)"
-    Private Const SqlOpoes_Duplica_Apagar = "DELETE FROM isiPicking5_UserOperOpcoes WHERE (CodUtil = N'@P1@')"
+    Private Const SqlOpcoes_Duplica_Apagar = "DELETE FROM isiPicking5_UserOperOpcoes WHERE (CodUtil = N'@P1@')"
     Private Const SqlOpcoes_Duplica_Ler = "SELECT CodUtil, CodOper, Id, Valor, ValorTexto FROM isiPicking5_UserOperOpcoes WHERE (CodUtil = N'@P1@')"
     Private Const SqlOpcoes_Duplica_Escrever = "INSERT INTO isiPicking5_UserOperOpcoes (CodUtil, CodOper, Id, Valor, ValorTexto) VALUES (N'@P1@', @P2@, @P3@, @P4@, N'@P5@')"
     Private Const SqlOpcoesUtilizador = "SELECT Valor FROM isiPicking5_UserOperOpcoes WHERE (CodUtil = N'@P1@') AND (CodOper = @P2@) AND (Id = @P3@)"
@@ -577,7 +577,7 @@ Public Class cl_Utilizadores
 
 
         'apaga as opcoes do utilizador destino
-        sSql = Replace(SqlOpoes_Duplica_Apagar, "@P1@", SqlTexto(sCodigoDestino))
+        sSql = Replace(SqlOpcoes_Duplica_Apagar, "@P1@", SqlTexto(sCodigoDestino))
         Res = AcessoDados.ExecutaSql(sSql)
 
         'copia as opcoes
@@ -593,14 +593,14 @@ Public Class cl_Utilizadores
         Next
 
         'apaga os tipos de documento do utilizador destino
-        sSql = Replace(SqlSocNext_Duplica_Apagar, "@P1@", SqlTexto(sCodigoDestino))
+        sSql = Replace(SqlDocNext_Duplica_Apagar, "@P1@", SqlTexto(sCodigoDestino))
         Res = AcessoDados.ExecutaSql(sSql)
 
         'copia os tipos de documento
-        sSqlLer = Replace(SqlSocNext_Duplica_Ler, "@P1@", SqlTexto(sCodigoOriginal))
+        sSqlLer = Replace(SqlDocNext_Duplica_Ler, "@P1@", SqlTexto(sCodigoOriginal))
         dtR = AcessoDados.DataTable_Get(sSqlLer)
         For Each dr In dtR.Rows
-            sSql = Replace(SqlSocNext_Duplica_Escrever, "@P1@", SqlTexto(sCodigoDestino))
+            sSql = Replace(SqlDocNext_Duplica_Escrever, "@P1@", SqlTexto(sCodigoDestino))
             sSql = Replace(sSql, "@P2@", TransformaEmInteiro(dr.Item("CodOper")))
             sSql = Replace(sSql, "@P3@", SqlTexto(dr.Item("Or_Sector")))
             sSql = Replace(sSql, "@P4@", SqlTexto(dr.Item("Or_TpDoc")))
