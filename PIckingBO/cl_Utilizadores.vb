@@ -272,18 +272,18 @@ Public Class cl_Utilizadores
     As Boolean
         Dim sSql As String = SqlOpcoesPut
         Dim dt As DataTable
-        Dim DT_Campos() As String = Split(sKey, "/")
+        Dim sCampos() As String = Split(sKey, "/")
         sSql = Replace(sSql, "@P1@", SqlTexto(sCodigo))
-        sSql = Replace(sSql, "@P2@", TransformaEmInteiro(DT_Campos(0)))
-        sSql = Replace(sSql, "@P3@", TransformaEmInteiro(DT_Campos(1)))
+        sSql = Replace(sSql, "@P2@", TransformaEmInteiro(sCampos(0)))
+        sSql = Replace(sSql, "@P3@", TransformaEmInteiro(sCampos(1)))
         Dim AcessoDados As New AcessoDados
         AcessoDados.ConectionString = Variaveis.sConnectionString
         dt = AcessoDados.DataTable_Get(sSql)
 
         If dt.Rows.Count = 0 Then
             Dim dr As DataRow = dt.NewRow
-            dr.Item("CodOper") = DT_Campos(0)
-            dr.Item("Id") = DT_Campos(1)
+            dr.Item("CodOper") = sCampos(0)
+            dr.Item("Id") = sCampos(1)
             dr.Item("CodUtil") = sCodigo
             dr.Item("Valor") = bValor
             dt.Rows.Add(dr)
