@@ -362,7 +362,7 @@ Public Class cl_Utilizadores
     Public Function OperacoesGrava(ByVal sCodigo As String,
                                    ByVal sCodigoOperacao As String) _
    As Boolean
-        Dim bRet As String = String.Empty
+        Dim bRet As Boolean = False
         Dim sSql As String = String.Empty
 
         sSql = "INSERT INTO isiPicking5_UtilizadoresOperacoes (CodOper, CodUtil) VALUES (" & Val(sCodigoOperacao) & ", N'" + SqlTexto(sCodigo) + "')"
