@@ -10,7 +10,7 @@ Module Variaveis
     Public Const iNumeroAplicacao = 16
 
     Public myboxAlertBackColor As Color =  Color.FromArgb(0, 115, 198)
-    Public myboxAlertForekColor As Color = Color.White
+    Public myboxAlertForeColor As Color = Color.White
     Public sConnectionString As String = String.Empty
 
     '--------------------------------------------------------------
