@@ -211,18 +211,18 @@ Public Class MasterDB
 
     End Function
     ''' <summary>
-    ''' iTipo picks the file prefix, and iI is padded to four digits. For example, iTipo 1 and iI 7
-    ''' give CurDir\TB0007.sql. CurDir is the working directory, which need not be the program
-    ''' folder. Returns "" for an unknown iTipo or a missing file.
+    ''' iTipo picks the file prefix, and iNumero is padded to four digits. For example, iTipo 1 and
+    ''' iNumero 7 give CurDir\TB0007.sql. CurDir is the working directory, which need not be the
+    ''' program folder. Returns "" for an unknown iTipo or a missing file.
     ''' </summary>
-    Private Function GetFileName(iTipo As Integer, iI As Integer) As String
+    Private Function GetFileName(iTipo As Integer, iNumero As Integer) As String
         Dim sRet As String = String.Empty
 
         Select Case iTipo
-            Case 1 : sRet = CurDir() & "\" & "TB" & Format(iI, "0000") & ".sql"
-            Case 2 : sRet = CurDir() & "\" & "VT" & Format(iI, "0000") & ".sql"
-            Case 3 : sRet = CurDir() & "\" & "ST" & Format(iI, "0000") & ".sql"
-            Case 4 : sRet = CurDir() & "\" & "CT" & Format(iI, "0000") & ".sql"
+            Case 1 : sRet = CurDir() & "\" & "TB" & Format(iNumero, "0000") & ".sql"
+            Case 2 : sRet = CurDir() & "\" & "VT" & Format(iNumero, "0000") & ".sql"
+            Case 3 : sRet = CurDir() & "\" & "ST" & Format(iNumero, "0000") & ".sql"
+            Case 4 : sRet = CurDir() & "\" & "CT" & Format(iNumero, "0000") & ".sql"
             Case Else : sRet = ""
         End Select
 
