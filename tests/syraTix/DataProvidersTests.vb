@@ -1,7 +1,7 @@
-' Part 003: the picking provider DTGenericPicking5, reached through syraTix.Importer and driven the
-' way Integrador.MainDocInsert drives it, against the SQL Server stand-in with the ERP tables
-' (empresa.sql), the picking tables (TB*.sql) and the Sage 100c stand-in.
-Public Class Part003Tests
+' The data providers of syraTix: the picking provider DTGenericPicking5, reached through
+' syraTix.Importer and driven the way Integrador.MainDocInsert drives it, against the SQL Server
+' stand-in with the ERP tables (empresa.sql), the picking tables (TB*.sql) and the Sage 100c stand-in.
+Public Class DataProvidersTests
 
     Private ReadOnly mCatalogo As String
 
@@ -45,7 +45,7 @@ Public Class Part003Tests
                 "UnEmbalagem", "CX", "UnTransporte", "PAL", "FactorEmb", 6, "FactorTrp", 240, "StockArm", stockArm, "CtrlStock", -1, "ArtOuDesc", 0)
     End Sub
 
-    ' Integrador.MainDocInsert's sequence for one picking (I:180-203, I:452-495).
+    ' Integrador.MainDocInsert's sequence for one picking.
     Private Function Integrar(picId As String) As velvovoGcoConnector2022S.VelvovoDocComercial
         Dim importer As New syraTix.Importer
         Dim p As velvovoGcoConnector2022S.IDataProvider = importer.Create(syraTix.Importer.CustumerProviders.velvovoPick5)
