@@ -1,5 +1,5 @@
 ''' <summary>
-''' HelpDb members of the document import (part 003, also reached as GcHlpDb): the picking tables
+''' HelpDb members of the document import (syraTix, where it is named GcHlpDb): the picking tables
 ''' isiPicking5_DocCab/DocLin/DocLotesSerie and the ERP tables (TPDOC, DOCGCCAB, DOCGCLIN,
 ''' DOCGCCABCPLIV, CLIENTES, FORNEC, SECTORES, MOEDAS, REQCAB, PARAMEMP). Where and order arguments
 ''' are T-SQL text given by the caller; every other value goes in as a parameter.

@@ -1,4 +1,4 @@
-''' <summary>HelpDb members of the Integrador service (part 001): the service's own operations table,
+''' <summary>HelpDb members of the Integrador service (ixviMex): the service's own operations table,
 ''' the ERP document types, the ERP print queue and the tables behind the customer discounts.</summary>
 Partial Public Class HelpDb
 

@@ -1,5 +1,5 @@
-''' <summary>Shared database helper of the suite: the connection settings and the queries every part uses.
-''' Its members are split across the HelpDb.*.vb files by the part that calls them.</summary>
+''' <summary>Shared database helper of the suite: the connection settings and the queries every project uses.
+''' Its members are split across the HelpDb.*.vb files by the project that calls them.</summary>
 Partial Public Class HelpDb
 
     Public Shared mDbServer As String = ""
