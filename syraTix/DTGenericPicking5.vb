@@ -489,15 +489,15 @@ Public Class DTGenericPicking5
                             velvovoDoc.Header.SaidaDeStock = True
                         Case 3 ' Transferencia
                             velvovoDoc.Header.SaidaDeStock = False
-                            Dim tpad As Integer
-                            Dim tpadco As Integer
+                            Dim entidade As Integer
+                            Dim tpOper As Integer
 
-                            tpad = GcHlpDb.NotNull(drTpDoc("ENTIDADE"), 0)
-                            tpadco = GcHlpDb.NotNull(drTpDoc("TPOPER"), 0)
+                            entidade = GcHlpDb.NotNull(drTpDoc("ENTIDADE"), 0)
+                            tpOper = GcHlpDb.NotNull(drTpDoc("TPOPER"), 0)
                             ' Only a transfer type whose ENTIDADE and TPOPER are both 4 forces
                             ' movement "T". Otherwise the TpMov read from the picking header
                             ' stays.
-                            If tpadco = 4 And tpad = 4 Then
+                            If tpOper = 4 And entidade = 4 Then
                                 velvovoDoc.Header.TipoMovimento = "T"
                             End If
 
