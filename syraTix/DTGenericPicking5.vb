@@ -526,7 +526,7 @@ Public Class DTGenericPicking5
                         End If
                     Next
                     If buildMsg <> String.Empty Then
-                        buildMsg = "Não existe quantidade suficiente no armazém para os artigos:" & vbNewLine & buildMsg
+                        buildMsg = errNoStkNoArmazem & vbNewLine & buildMsg
                         res.Tipo = Result.EnumResultType.Error
                         res.Mensagem = buildMsg
                     End If
