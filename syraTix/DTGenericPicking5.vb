@@ -695,9 +695,6 @@ Public Class DTGenericPicking5
     ''' </summary>
     Public Sub DocumentoPosProcessar(velvovoDoc As VelvovoDocComercial) Implements velvovoGcoConnector2022S.IDataProvider.DocumentoPosProcessar
         Dim res As New Result(Result.EnumResultType.Info, "")
-        Dim dtCab As DataTable = Nothing
-        Dim dtLin As DataTable = Nothing
-        Dim drCab As DataRow = Nothing
         Try
             mSysLog.WriteEntry(mExtraParam01 & " DocumentoPosProcessar INI ", Logger.LogEntryType.Information, mWriteDebug)
 
@@ -940,8 +937,6 @@ Public Class DTGenericPicking5
     ''' </summary>
     Private Function DocComercialBuildHeader(velvovoDoc As VelvovoDocComercial, dtCab As DataTable) As Result
         Dim res As New Result(Result.EnumResultType.Info, "")
-        Dim dtDocGcCab As DataTable = Nothing
-        Dim drDocCab As DataRow = Nothing
         Dim drPick As DataRow = Nothing
         Dim dtData As DateTime = Now
         Dim strData As String = String.Empty
@@ -1158,12 +1153,10 @@ Public Class DTGenericPicking5
     Private Function DocComercialBuildLines(velvovoDoc As VelvovoDocComercial, dtLins As DataTable, dtLot As DataTable) As Result
         Dim res As New Result(Result.EnumResultType.Info, "")
         Dim resEtp As Result = Nothing
-        Dim currLanctoVelvovo As velvovoGcoConnector2022S.VelvovoDocComLine = Nothing
         Dim itemSplit As velvovoGcoConnector2022S.VelvovoDocComLine = Nothing
         Dim cmLin As velvovoGcoConnector2022S.VelvovoDocComLine = Nothing
         Dim currLinha As Integer = 0
         Dim currLnAdded As Integer = 0
-        Dim currKey As VelvovoDocComKey = Nothing
         Dim cpKey As New VelvovoDocComKey("-1", -1, -1, -1)
 
 
@@ -1257,7 +1250,6 @@ Public Class DTGenericPicking5
                         ' New picking ids continue above the highest IdLinhaPicagem, so lot rows
                         ' added for split lines never share a Linha_Id with an existing line.
                         localLn += 1
-                        cmLin = New VelvovoDocComLine()
                         cmLin = itemSplit.Clone()
                         cmLin.TipoDeLinha = -1
                         cmLin.IdLinhaPicagem = localLn
