@@ -95,7 +95,7 @@ Public Class DTGenericPicking5
         Set(value As String)
             mExtraParam03 = value
             ' Only "S" turns debug entries on; any other value, including Nothing, turns them off.
-            mWriteDebug = IIf(mExtraParam03 = "S", True, False)
+            mWriteDebug = (mExtraParam03 = "S")
         End Set
     End Property
 
@@ -957,9 +957,9 @@ Public Class DTGenericPicking5
             velvovoDoc.Header.TipoDocumento = GcHlpDb.NotNull(drPick("De_TpDoc"), "")
             velvovoDoc.Header.Serie = GcHlpDb.NotNull(drPick("De_Serie"), "")
             velvovoDoc.Header.Sector = GcHlpDb.NotNull(drPick("De_Sector"), "")
-            velvovoDoc.Header.Finaliza = IIf(GcHlpDb.NotNull(drPick("Finaliza"), 0) <> 0, True, False)
-            velvovoDoc.Header.GeraMovContabilistico = IIf(GcHlpDb.NotNull(drPick("GeraCtb"), 0) <> 0, True, False)
-            velvovoDoc.Header.Imprime = IIf(GcHlpDb.NotNull(drPick("Imprimir"), 0) <> 0, True, False)
+            velvovoDoc.Header.Finaliza = GcHlpDb.NotNull(drPick("Finaliza"), 0) <> 0
+            velvovoDoc.Header.GeraMovContabilistico = GcHlpDb.NotNull(drPick("GeraCtb"), 0) <> 0
+            velvovoDoc.Header.Imprime = GcHlpDb.NotNull(drPick("Imprimir"), 0) <> 0
             velvovoDoc.Header.Observacoes = GcHlpDb.NotNull(drPick("Observacoes"), "")
             velvovoDoc.Header.DataCarga = dtData.ToString("dd-MM-yyyy")
             ' The loading time is now plus 30 minutes, so 14:50 gives "15:20".
@@ -1790,7 +1790,7 @@ Public Class DTGenericPicking5
         If Desconto < 0 Then
             Desconto = 0
         End If
-        CalcularDescontoComposto = CDbl(Desconto)
+        CalcularDescontoComposto = Desconto
 
     End Function
 
