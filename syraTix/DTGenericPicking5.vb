@@ -1422,7 +1422,7 @@ Public Class DTGenericPicking5
                         lnComentAdded += 1
                     End If
 
-                    Dim dtData As String = String.Empty
+                    Dim strData As String = String.Empty
                     ' Requisitions are read from their own table, with the date cut to its first
                     ' 10 characters. Other origins use the DATA of the commercial header as
                     ' stored. A missing origin still gets a title, with an empty date.
@@ -1439,9 +1439,9 @@ Public Class DTGenericPicking5
 
                         If dtDocItem.Rows.Count > 0 Then
                             drDocItem = dtDocItem.Rows(0)
-                            dtData = GcHlpDb.NotNull(drDocItem("DATA"), "")
-                            If dtData.Length > 0 Then
-                                dtData = Left(dtData, 10)
+                            strData = GcHlpDb.NotNull(drDocItem("DATA"), "")
+                            If strData.Length > 0 Then
+                                strData = Left(strData, 10)
                             End If
                         End If
                     Else
@@ -1452,7 +1452,7 @@ Public Class DTGenericPicking5
                         ' mudar de doc 
                         If dtDocOrigem.Rows.Count > 0 Then
                             Dim drDocOrigem As DataRow = dtDocOrigem.Rows(0)
-                            dtData = GcHlpDb.NotNull(drDocOrigem("DATA"), "")
+                            strData = GcHlpDb.NotNull(drDocOrigem("DATA"), "")
 
                         End If
 
@@ -1462,7 +1462,7 @@ Public Class DTGenericPicking5
                     cmLin = New VelvovoDocComLine
                     cmLin.LinhaDeContagem = lnContagem
                     cmLin.Artigo = ""
-                    cmLin.Descricao = String.Format("{0}-{1}-{2}-{3} de {4}", currKey.TipoDocumento, currKey.Serie, currKey.Numero, currKey.Ano, dtData)
+                    cmLin.Descricao = String.Format("{0}-{1}-{2}-{3} de {4}", currKey.TipoDocumento, currKey.Serie, currKey.Numero, currKey.Ano, strData)
                     cmLin.UseDefaultDescricao = False
                     cmLin.TipoDeLinha = 4
                     velvovoDoc.Lines.Add(cmLin)
