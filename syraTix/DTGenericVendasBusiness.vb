@@ -330,27 +330,27 @@ Public Class DTGenericVendasBusiness
             Return Nothing
         End Get
         Set(value As String())
-            Dim mDocsParam As String()
-            Dim mDocParts As String()
+            Dim docsParam As String()
+            Dim docParts As String()
             Dim i As Integer = 0
             Dim eqvKey As VelvovoDocComKeyPar = Nothing
             ' Each assignment replaces the whole set. An exception on a malformed set leaves the
             ' sets parsed before it in the list.
             mDocsEquival.Clear()
-            mDocsParam = value
+            docsParam = value
             ' Counting starts at 1, so the first array element is never read as an equivalence
             ' set. Every other non-empty element has the form "origin;destination". Each side has
             ' four comma-separated fields: type, series, sector, then the movement direction for
             ' the origin or the finalise flag for the destination. Example: "A,1,X,S;B,,Y,S" maps
             ' type A, series 1, sector X, direction S to type B, series 0, sector Y, finalising.
-            For i = 1 To mDocsParam.Length - 1
-                If mDocsParam(i) <> "" Then
-                    mDocParts = mDocsParam(i).Split(";")
-                    If mDocParts.Length <> 2 Then
+            For i = 1 To docsParam.Length - 1
+                If docsParam(i) <> "" Then
+                    docParts = docsParam(i).Split(";")
+                    If docParts.Length <> 2 Then
                         Throw New Exception("Conjunto " & i.ToString & " de equivalência de documentos está mal definido.")
                     Else
-                        Dim DocOrigemParts As String() = mDocParts(0).Split(",")
-                        Dim DocDestinoParts As String() = mDocParts(1).Split(",")
+                        Dim DocOrigemParts As String() = docParts(0).Split(",")
+                        Dim DocDestinoParts As String() = docParts(1).Split(",")
                         If DocOrigemParts.Length <> 4 Then
                             Throw New Exception("Documento origem do Conjunto " & i.ToString & " de equivalência de documentos está mal definido.")
                         Else
@@ -586,8 +586,8 @@ Public Class DTGenericVendasBusiness
     Public Sub DocumentoPosProcessar(velvovoDoc As VelvovoDocComercial) Implements IDataProvider.DocumentoPosProcessar
         Dim res As New Result(Result.EnumResultType.Ok, "")
 
-        Dim mDocCabCpLiv As DataTable = Nothing
-        Dim mNewCpLivre As DataRow = Nothing
+        Dim dtCpLiv As DataTable = Nothing
+        Dim drCpLiv As DataRow = Nothing
 
         Try
 
@@ -597,21 +597,21 @@ Public Class DTGenericVendasBusiness
             If Not IsNothing(mDocOriginalCpLiv) Then
                 ' Copiar os CP-Livres do cabeçalho da original para o destino
                 If mDocOriginalCpLiv.Rows.Count > 0 Then
-                    mDocCabCpLiv = GcHlpDb.DocGcCabCpLivresGet(velvovoDoc.Header.TipoDocumento, velvovoDoc.Header.NossoNoDocumento, velvovoDoc.Header.Serie, velvovoDoc.Header.Ano)
+                    dtCpLiv = GcHlpDb.DocGcCabCpLivresGet(velvovoDoc.Header.TipoDocumento, velvovoDoc.Header.NossoNoDocumento, velvovoDoc.Header.Serie, velvovoDoc.Header.Ano)
                     ' The new document's table supplies only the schema for NewRow. Columns are
                     ' copied by name from the original's first row, so every destination column
                     ' must exist in the original table. The key columns are then overwritten so
                     ' the row belongs to the new document.
-                    mNewCpLivre = mDocCabCpLiv.NewRow
-                    For Each c As DataColumn In mDocCabCpLiv.Columns
-                        mNewCpLivre(c.ColumnName) = mDocOriginalCpLiv.Rows(0).Item(c.ColumnName)
+                    drCpLiv = dtCpLiv.NewRow
+                    For Each c As DataColumn In dtCpLiv.Columns
+                        drCpLiv(c.ColumnName) = mDocOriginalCpLiv.Rows(0).Item(c.ColumnName)
                     Next
-                    mNewCpLivre.Item("TIPODOC") = velvovoDoc.Header.TipoDocumento
-                    mNewCpLivre.Item("SERIE") = velvovoDoc.Header.Serie
-                    mNewCpLivre.Item("NDOC") = velvovoDoc.Header.NossoNoDocumento
-                    mNewCpLivre.Item("ANO") = velvovoDoc.Header.Ano
+                    drCpLiv.Item("TIPODOC") = velvovoDoc.Header.TipoDocumento
+                    drCpLiv.Item("SERIE") = velvovoDoc.Header.Serie
+                    drCpLiv.Item("NDOC") = velvovoDoc.Header.NossoNoDocumento
+                    drCpLiv.Item("ANO") = velvovoDoc.Header.Ano
 
-                    res = GcHlpDb.DocGcCabCpLivresAdd(mNewCpLivre)
+                    res = GcHlpDb.DocGcCabCpLivresAdd(drCpLiv)
                     If res.Tipo <> Result.EnumResultType.Ok Then velvovoDoc.Res = res
                 End If
             End If
@@ -1018,13 +1018,13 @@ Public Class DTGenericVendasBusiness
 
 
     Private Function ApiFinalizar() As Result
-        Dim mResult As New Result(Result.EnumResultType.Ok, "")
+        Dim res As New Result(Result.EnumResultType.Ok, "")
 
         ' Needs mApiXGCO from ConnectionsOpen. The returned result is always Ok, whatever Terminar
         ' does.
         mApiXGCO.Terminar()
 
-        Return mResult
+        Return res
     End Function
 
 
