@@ -525,17 +525,17 @@ Public Class DTGenericVendasBusiness
                 If doc.DocsOriginais.Count > 0 Then
                     ' Only the first original document is loaded; CustFile_GetLines records at
                     ' most one.
-                    mDocOriginal = mDocCom.Load(doc.DocsOriginais(0).TipoDocumento, CLng(doc.DocsOriginais(0).Numero), doc.DocsOriginais(0).Serie, doc.DocsOriginais(0).Ano, res)
+                    mDocOriginal = mDocCom.Load(doc.DocsOriginais(0).TipoDocumento, doc.DocsOriginais(0).Numero, doc.DocsOriginais(0).Serie, doc.DocsOriginais(0).Ano, res)
                     If res.Tipo = Result.EnumResultType.Ok Then
                         ' Original lines are read only when the load succeeded; the free header
                         ' fields below are read either way.
-                        mDocOriginalLines = GcHlpDb.DocGcLinGenericGet(doc.DocsOriginais(0).TipoDocumento, CLng(doc.DocsOriginais(0).Numero), doc.DocsOriginais(0).Serie, doc.DocsOriginais(0).Ano)
+                        mDocOriginalLines = GcHlpDb.DocGcLinGenericGet(doc.DocsOriginais(0).TipoDocumento, doc.DocsOriginais(0).Numero, doc.DocsOriginais(0).Serie, doc.DocsOriginais(0).Ano)
                     Else
                         doc.Res.Tipo = Result.EnumResultType.Error
                         doc.Res.Mensagem = res.Mensagem
                     End If
 
-                    mDocOriginalCpLiv = GcHlpDb.DocGcCabCpLivresGet(doc.DocsOriginais(0).TipoDocumento, CLng(doc.DocsOriginais(0).Numero), doc.DocsOriginais(0).Serie, doc.DocsOriginais(0).Ano)
+                    mDocOriginalCpLiv = GcHlpDb.DocGcCabCpLivresGet(doc.DocsOriginais(0).TipoDocumento, doc.DocsOriginais(0).Numero, doc.DocsOriginais(0).Serie, doc.DocsOriginais(0).Ano)
                 Else
 
                 End If
