@@ -1,7 +1,7 @@
 ' Fixtures for the tests of the inventory screens 5.2-5.6 (zenmeRel): a stand-in catalog with one open
 ' preparation of warehouse A1 (A001, A002, A003 not counted yet), one terminal count "C1" (A001 990,
 ' A002 38) and the screens embedded the way Form1 embeds them. The test class inherits these helpers.
-Public Class Part004ScreensDados
+Public Class ContagensScreensDados
 
     Public Class Base
         Public Catalogo As String

@@ -2,8 +2,8 @@
 ' the stand-in database. Paths that open a modal box (errors, the dates dialog of 5.4, the notes dialog) are not
 ' taken; 5.4's generation is reached through InventarioGerar, which its button calls after the dates dialog.
 <Xunit.Collection("InvHelpDb")>
-Public Class Part004ScreensTests
-    Inherits Part004ScreensDados
+Public Class ContagensScreensTests
+    Inherits ContagensScreensDados
 
     <Xunit.Fact>
     Public Sub Contagens_IntegrarSomaAsContagensNaPreparacaoEMarcaAsImportadas()

@@ -1,7 +1,7 @@
-' Part 004 (zenmeRel): inventory preparation screens and the generation of ERP stock documents,
+' zenmeRel: inventory preparation screens and the generation of ERP stock documents,
 ' on the SQL Server stand-in with the ERP sample rows (stubs/Sage100c/empresa.sql).
 <Xunit.Collection("InvHelpDb")>
-Public Class Part004Tests
+Public Class InventariosTests
     Implements IDisposable
 
     ' The program is written for Portuguese settings (dates typed dd-MM-yyyy are read back with CDate).
