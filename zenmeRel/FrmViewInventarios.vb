@@ -125,7 +125,7 @@ Public Class FrmViewInventarios
         End If
     End Sub
 #End Region
-    Private Sub BtSaveAs_Click(sender As Object, e As EventArgs) Handles BtEdit.Click
+    Private Sub BtEdit_Click(sender As Object, e As EventArgs) Handles BtEdit.Click
         Dim entityId As Integer = -1
         Try
             mfrm = New FrmEditInventarios
@@ -183,7 +183,7 @@ Public Class FrmViewInventarios
         End Try
     End Sub
 
-    Private Sub BtSearch_Click(sender As Object, e As EventArgs) Handles BtExportar.Click
+    Private Sub BtExportar_Click(sender As Object, e As EventArgs) Handles BtExportar.Click
         RaiseEvent ExportGridToExcel(Me.gridGroupingControl1)
     End Sub
 
