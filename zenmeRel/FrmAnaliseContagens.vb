@@ -59,7 +59,7 @@ Public Class FrmAnaliseContagens
             gridGroupingControl1.TableDescriptor.VisibleColumns.Remove("UNBASE")
 
             gridGroupingControl1.TableDescriptor.Columns("Pic_Id").HeaderText = "Contagem"
-            CType(gridGroupingControl1.TableDescriptor.Columns("DataHora").Appearance.AnyRecordFieldCell, Syncfusion.Windows.Forms.Grid.GridStyleInfo).Format = "dd/MM/yyyy HH:mm:ss"
+            gridGroupingControl1.TableDescriptor.Columns("DataHora").Appearance.AnyRecordFieldCell.Format = "dd/MM/yyyy HH:mm:ss"
             gridGroupingControl1.TableDescriptor.Columns("DataHora").HeaderText = "Data Hora"
             gridGroupingControl1.TableDescriptor.Columns("DataHora").Width = 130
             gridGroupingControl1.TableDescriptor.Columns("Preparacao_Id").HeaderText = "Preparação"

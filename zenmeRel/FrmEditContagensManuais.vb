@@ -73,9 +73,9 @@ Public Class FrmEditContagensManuais
             gridGroupingControl1.TableDescriptor.VisibleColumns.Remove("IdContagem")
             gridGroupingControl1.TableDescriptor.VisibleColumns.Remove("Descricao")
 
-            CType(gridGroupingControl1.TableDescriptor.Columns("DataHora").Appearance.AnyRecordFieldCell, Syncfusion.Windows.Forms.Grid.GridStyleInfo).Format = "dd/MM/yyyy HH:mm:ss"
+            gridGroupingControl1.TableDescriptor.Columns("DataHora").Appearance.AnyRecordFieldCell.Format = "dd/MM/yyyy HH:mm:ss"
             gridGroupingControl1.TableDescriptor.Columns("DataHora").HeaderText = "Data Hora"
-            CType(gridGroupingControl1.TableDescriptor.Columns("DataHoraLinha").Appearance.AnyRecordFieldCell, Syncfusion.Windows.Forms.Grid.GridStyleInfo).Format = "dd/MM/yyyy HH:mm:ss"
+            gridGroupingControl1.TableDescriptor.Columns("DataHoraLinha").Appearance.AnyRecordFieldCell.Format = "dd/MM/yyyy HH:mm:ss"
             gridGroupingControl1.TableDescriptor.Columns("DataHoraLinha").HeaderText = "Data Hora Linha"
             gridGroupingControl1.TableDescriptor.Columns("Existencia").HeaderText = "Existência"
             gridGroupingControl1.TableDescriptor.Columns("EmExpedicao").HeaderText = "Em Expedição"

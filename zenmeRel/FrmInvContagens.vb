@@ -105,7 +105,7 @@ Public Class FrmInvContagens
             gridGroupingControl1.TableDescriptor.VisibleColumns.Remove("Preparacao_Id")
 
             gridGroupingControl1.TableDescriptor.Columns("Pic_Id").HeaderText = "Contagem"
-            CType(gridGroupingControl1.TableDescriptor.Columns("DataHora").Appearance.AnyRecordFieldCell, Syncfusion.Windows.Forms.Grid.GridStyleInfo).Format = "dd/MM/yyyy HH:mm:ss"
+            gridGroupingControl1.TableDescriptor.Columns("DataHora").Appearance.AnyRecordFieldCell.Format = "dd/MM/yyyy HH:mm:ss"
             gridGroupingControl1.TableDescriptor.Columns("DataHora").HeaderText = "Data Hora"
             gridGroupingControl1.TableDescriptor.Columns("DataHora").Width = 130
             gridGroupingControl1.TableDescriptor.Columns("Nome").Width = 250

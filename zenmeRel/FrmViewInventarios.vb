@@ -56,34 +56,34 @@ Public Class FrmViewInventarios
             gridGroupingControl1.TableDescriptor.VisibleColumns.Remove("Id")
             gridGroupingControl1.TableDescriptor.VisibleColumns.Remove("Gama")
 
-            CType(gridGroupingControl1.TableDescriptor.Columns("DataCriacao").Appearance.AnyRecordFieldCell, GridStyleInfo).Format = "dd/MM/yyyy HH:mm:ss"
+            gridGroupingControl1.TableDescriptor.Columns("DataCriacao").Appearance.AnyRecordFieldCell.Format = "dd/MM/yyyy HH:mm:ss"
             gridGroupingControl1.TableDescriptor.Columns("DataCriacao").HeaderText = "Data Criação"
-            CType(gridGroupingControl1.TableDescriptor.Columns("DataCriacao").Appearance.AnyRecordFieldCell, GridStyleInfo).ShowButtons = False
+            gridGroupingControl1.TableDescriptor.Columns("DataCriacao").Appearance.AnyRecordFieldCell.ShowButtons = False
             gridGroupingControl1.TableDescriptor.Columns("DataCriacao").Width = 130
 
-            CType(gridGroupingControl1.TableDescriptor.Columns("DataFecho").Appearance.AnyRecordFieldCell, GridStyleInfo).Format = "dd/MM/yyyy HH:mm:ss"
+            gridGroupingControl1.TableDescriptor.Columns("DataFecho").Appearance.AnyRecordFieldCell.Format = "dd/MM/yyyy HH:mm:ss"
             gridGroupingControl1.TableDescriptor.Columns("DataFecho").HeaderText = "Data Fecho"
-            CType(gridGroupingControl1.TableDescriptor.Columns("DataFecho").Appearance.AnyRecordFieldCell, GridStyleInfo).ShowButtons = False
+            gridGroupingControl1.TableDescriptor.Columns("DataFecho").Appearance.AnyRecordFieldCell.ShowButtons = False
             gridGroupingControl1.TableDescriptor.Columns("DataFecho").Width = 130
 
             gridGroupingControl1.TableDescriptor.Columns("Descricao").HeaderText = "Descrição"
-            CType(gridGroupingControl1.TableDescriptor.Columns("Descricao").Appearance.AnyRecordFieldCell, GridStyleInfo).WrapText = False
+            gridGroupingControl1.TableDescriptor.Columns("Descricao").Appearance.AnyRecordFieldCell.WrapText = False
             gridGroupingControl1.TableDescriptor.Columns("Descricao").Width = 300
 
             gridGroupingControl1.TableDescriptor.Columns("Tipo").HeaderText = "Tipo"
-            CType(gridGroupingControl1.TableDescriptor.Columns("Tipo").Appearance.AnyRecordFieldCell, GridStyleInfo).WrapText = False
+            gridGroupingControl1.TableDescriptor.Columns("Tipo").Appearance.AnyRecordFieldCell.WrapText = False
             gridGroupingControl1.TableDescriptor.Columns("Tipo").Width = 130
 
-            CType(gridGroupingControl1.TableDescriptor.Columns("Tipo").Appearance.AnyRecordFieldCell, GridStyleInfo).HorizontalAlignment = GridHorizontalAlignment.Left
+            gridGroupingControl1.TableDescriptor.Columns("Tipo").Appearance.AnyRecordFieldCell.HorizontalAlignment = GridHorizontalAlignment.Left
             ' Tipo holds CommandId values, which are shown as the matching CommandText from
             ' dtTipos. The grid is browse-only and has no dropdown button, so the combo only
             ' displays.
             gridGroupingControl1.TableDescriptor.Columns("Tipo").Appearance.AnyRecordFieldCell.CellType = GridCellTypeName.ComboBox
-            CType(gridGroupingControl1.TableDescriptor.Columns("Tipo").Appearance.AnyRecordFieldCell, GridStyleInfo).DataSource = dtTipos
+            gridGroupingControl1.TableDescriptor.Columns("Tipo").Appearance.AnyRecordFieldCell.DataSource = dtTipos
 
-            CType(gridGroupingControl1.TableDescriptor.Columns("Tipo").Appearance.AnyRecordFieldCell, GridStyleInfo).DisplayMember = "CommandText"
-            CType(gridGroupingControl1.TableDescriptor.Columns("Tipo").Appearance.AnyRecordFieldCell, GridStyleInfo).ValueMember = "CommandId"
-            CType(gridGroupingControl1.TableDescriptor.Columns("Tipo").Appearance.AnyRecordFieldCell, GridStyleInfo).ShowButtons = False
+            gridGroupingControl1.TableDescriptor.Columns("Tipo").Appearance.AnyRecordFieldCell.DisplayMember = "CommandText"
+            gridGroupingControl1.TableDescriptor.Columns("Tipo").Appearance.AnyRecordFieldCell.ValueMember = "CommandId"
+            gridGroupingControl1.TableDescriptor.Columns("Tipo").Appearance.AnyRecordFieldCell.ShowButtons = False
 
             gridGroupingControl1.TableOptions.ListBoxSelectionMode = SelectionMode.One
 
@@ -93,7 +93,7 @@ Public Class FrmViewInventarios
             gridGroupingControl1.GridOfficeScrollBars = OfficeScrollBars.Metro
             gridGroupingControl1.WantTabKey = False
 
-            AddHandler CType(gridGroupingControl1.TableModel, GridTableModel).QueryColWidth, AddressOf TableModel_QueryColWidth
+            AddHandler gridGroupingControl1.TableModel.QueryColWidth, AddressOf TableModel_QueryColWidth
 
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Inventários Actualização", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -120,7 +120,7 @@ Public Class FrmViewInventarios
     ''' </summary>
     Private Sub TableModel_QueryColWidth(ByVal sender As Object, ByVal e As GridRowColSizeEventArgs)
         If e.Index = gridGroupingControl1.TableDescriptor.VisibleColumns.Count Then
-            e.Size = gridGroupingControl1.ClientSize.Width - CType(gridGroupingControl1.TableModel, GridTableModel).ColWidths.GetTotal(0, gridGroupingControl1.TableDescriptor.VisibleColumns.Count - 1) - 18
+            e.Size = gridGroupingControl1.ClientSize.Width - gridGroupingControl1.TableModel.ColWidths.GetTotal(0, gridGroupingControl1.TableDescriptor.VisibleColumns.Count - 1) - 18
             e.Handled = True
         End If
     End Sub

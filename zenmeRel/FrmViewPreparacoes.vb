@@ -69,11 +69,11 @@ Public Class FrmViewPreparacoes
             gridGroupingControl1.TableDescriptor.VisibleColumns.Remove("Header_Id")
 
             gridGroupingControl1.TableDescriptor.Columns("ArmExistencia").HeaderText = "Existência"
-            CType(gridGroupingControl1.TableDescriptor.Columns("ArmDataExist").Appearance.AnyRecordFieldCell, Syncfusion.Windows.Forms.Grid.GridStyleInfo).Format = "dd/MM/yyyy HH:mm:ss"
+            gridGroupingControl1.TableDescriptor.Columns("ArmDataExist").Appearance.AnyRecordFieldCell.Format = "dd/MM/yyyy HH:mm:ss"
             gridGroupingControl1.TableDescriptor.Columns("ArmDataExist").HeaderText = "Data Existência"
-            CType(gridGroupingControl1.TableDescriptor.Columns("DataContagem").Appearance.AnyRecordFieldCell, Syncfusion.Windows.Forms.Grid.GridStyleInfo).Format = "dd/MM/yyyy HH:mm:ss"
+            gridGroupingControl1.TableDescriptor.Columns("DataContagem").Appearance.AnyRecordFieldCell.Format = "dd/MM/yyyy HH:mm:ss"
             gridGroupingControl1.TableDescriptor.Columns("DataContagem").HeaderText = "Data Contagem"
-            CType(gridGroupingControl1.TableDescriptor.Columns("DataGeracao").Appearance.AnyRecordFieldCell, Syncfusion.Windows.Forms.Grid.GridStyleInfo).Format = "dd/MM/yyyy HH:mm:ss"
+            gridGroupingControl1.TableDescriptor.Columns("DataGeracao").Appearance.AnyRecordFieldCell.Format = "dd/MM/yyyy HH:mm:ss"
             gridGroupingControl1.TableDescriptor.Columns("DataGeracao").HeaderText = "Data Geração"
             gridGroupingControl1.TableDescriptor.Columns("Diferenca").HeaderText = "Diferença"
 
