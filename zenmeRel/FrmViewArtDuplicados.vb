@@ -61,7 +61,7 @@ Public Class FrmViewArtDuplicados
             gridGroupingControl1.TableOptions.ListBoxSelectionMode = SelectionMode.One
             gridGroupingControl1.Table.DefaultCaptionRowHeight = 25
             gridGroupingControl1.TopLevelGroupOptions.ShowCaption = False
-            gridGroupingControl1.GridVisualStyles = CType(12, GridVisualStyles)
+            gridGroupingControl1.GridVisualStyles = GridVisualStyles.Office2016Colorful
             gridGroupingControl1.GridOfficeScrollBars = OfficeScrollBars.Office2010
             gridGroupingControl1.WantTabKey = False
 
