@@ -510,7 +510,7 @@ Public Class FrmEditParametros
 
             mLoading = True
 
-            Dim dt As DataTable = InvHelpDb.TiposValoricacaoAcertoGet()
+            Dim dt As DataTable = InvHelpDb.TiposValorizacaoAcertoGet()
             mcbxInvAcValorizacao.Items.Clear()
             ' This overrides the designer's single-column, no-header setting for this combo.
             mcbxInvAcValorizacao.MultiColumn = True

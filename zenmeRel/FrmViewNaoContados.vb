@@ -56,7 +56,7 @@ Public Class FrmViewNaoContados
     Private Sub FrmPreparacoesLoad()
         Try
             mLoading = True
-            cbxPreparacao.DataSource = InvHelpDb.InventarioPrepHdrToCambosGet("DataFecho IS NULL", "Id")
+            cbxPreparacao.DataSource = InvHelpDb.InventarioPrepHdrToCombosGet("DataFecho IS NULL", "Id")
             cbxPreparacao.DisplayMember = "Descrição"
             cbxPreparacao.ValueMember = "Id"
         Catch ex As Exception

@@ -41,7 +41,7 @@ Public Class FrmViewPreparacoes
     Private Sub FrmPreparacoesLoad()
         Try
             mLoading = True
-            cbxPreparacao.DataSource = InvHelpDb.InventarioPrepHdrToCambosGet("", "Id")
+            cbxPreparacao.DataSource = InvHelpDb.InventarioPrepHdrToCombosGet("", "Id")
             cbxPreparacao.DisplayMember = "Descrição"
             cbxPreparacao.ValueMember = "Id"
         Catch ex As Exception

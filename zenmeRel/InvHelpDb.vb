@@ -155,7 +155,7 @@ Partial Public Class InvHelpDb
 
         Return oDs
     End Function
-    Public Shared Function InventarioPrepHdrToCambosGet(Where As String, ByVal Order As String) As DataTable
+    Public Shared Function InventarioPrepHdrToCombosGet(Where As String, ByVal Order As String) As DataTable
         Dim oDs As New DataTable
         Dim oSqlStr As String
 
@@ -1123,7 +1123,7 @@ Partial Public Class InvHelpDb
 
         Return oReturn
     End Function
-    Public Shared Function TiposValoricacaoAcertoGet() As DataTable
+    Public Shared Function TiposValorizacaoAcertoGet() As DataTable
         Dim oReturn As New DataTable
 
         oReturn = New DataTable
