@@ -610,10 +610,10 @@ Public Class FrmEditInventarios
                 FrmFieldsToGama(gama)
 
                 Dim sDataCriacao As String = String.Format(txtDataCriacao.Text, "yyyy-MM-dd hh:mm:ss")
-                Dim qq As Date = CDate(txtDataCriacao.Text)
+                Dim dataCriacao As Date = CDate(txtDataCriacao.Text)
                 ' The text is re-emitted as yyyy-MM-dd HH:mm:ss, a 24-hour format that does not
                 ' depend on culture, for the header and the lines.
-                sDataCriacao = qq.ToString("yyyy-MM-dd HH:mm:ss")
+                sDataCriacao = dataCriacao.ToString("yyyy-MM-dd HH:mm:ss")
 
                 ' lastid is passed ByRef and receives the id of the new header, which the lines
                 ' and any rollback use.
@@ -738,16 +738,16 @@ Public Class FrmEditInventarios
 
             ' Each range is inclusive at both ends, and either end may be blank. For example start
             ' "A" with an empty end gives ARM.[LOCAL] >='A'.
-            Dim swh As String = String.Empty
+            Dim swhLOCAL As String = String.Empty
             If txtLocalizacaoIni.Text.Length = 0 And txtLocalizacaoFin.Text.Length = 0 Then
-                swh = ""
+                swhLOCAL = ""
             Else
                 If txtLocalizacaoIni.Text.Length > 0 And txtLocalizacaoFin.Text.Length > 0 Then
-                    swh = String.Format("{0}.[{1}] >='{2}' AND {0}.[{1}] <='{3}'", "ARM", "LOCAL", AuxSqlText(txtLocalizacaoIni.Text), AuxSqlText(txtLocalizacaoFin.Text))
+                    swhLOCAL = String.Format("{0}.[{1}] >='{2}' AND {0}.[{1}] <='{3}'", "ARM", "LOCAL", AuxSqlText(txtLocalizacaoIni.Text), AuxSqlText(txtLocalizacaoFin.Text))
                 ElseIf txtLocalizacaoIni.Text.Length > 0 And txtLocalizacaoFin.Text.Length = 0 Then
-                    swh = String.Format("{0}.[{1}] >='{2}'", "ARM", "LOCAL", AuxSqlText(txtLocalizacaoIni.Text))
+                    swhLOCAL = String.Format("{0}.[{1}] >='{2}'", "ARM", "LOCAL", AuxSqlText(txtLocalizacaoIni.Text))
                 ElseIf txtLocalizacaoIni.Text.Length = 0 And txtLocalizacaoFin.Text.Length > 0 Then
-                    swh = String.Format("{0}.[{1}] <='{2}'", "ARM", "LOCAL", AuxSqlText(txtLocalizacaoFin.Text))
+                    swhLOCAL = String.Format("{0}.[{1}] <='{2}'", "ARM", "LOCAL", AuxSqlText(txtLocalizacaoFin.Text))
                 End If
             End If
 
@@ -800,7 +800,7 @@ Public Class FrmEditInventarios
 
             sWhere &= IIf(swhCONTROLSTK.Length = 0, "", " AND " & swhCONTROLSTK)
             sWhere &= IIf(swhINACTIVO.Length = 0, "", " AND " & swhINACTIVO)
-            sWhere &= IIf(swh.Length = 0, "", " AND " & swh)
+            sWhere &= IIf(swhLOCAL.Length = 0, "", " AND " & swhLOCAL)
             sWhere &= IIf(swhArtInterval.Length = 0, "", " AND " & swhArtInterval)
             sWhere &= IIf(swhQNTMIN.Length = 0, "", " AND " & swhQNTMIN)
 
