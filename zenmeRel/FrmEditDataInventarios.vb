@@ -61,7 +61,6 @@ Public Class FrmEditDataInventarios
 
     Private Sub FrmEditDataInventarios_KeyUp(sender As Object, e As KeyEventArgs) Handles Me.KeyUp
         Dim objactivecontrol As System.Windows.Forms.Control = sender.activecontrol
-        Dim mNameControl = String.Empty
 
         objactivecontrol = Me.ActiveControl
         ' Enter acts as Tab (KeyPreview lets the form see it), except on controls whose name

@@ -1791,8 +1791,6 @@ Public Class Inventarios
 
         If IsNothing(mApiXGCO) Then
             mApiXGCO = New BaseXGCOApi
-            Dim tmp As String = PercursoDll
-            tmp = IIf(tmp.EndsWith("/"), tmp, tmp & "/")
             mApiXGCO.VersaoGestaoEmpresarial = BaseXGCOApi.VersoesGestaoEmpresarial.Gcp_500
         End If
 
