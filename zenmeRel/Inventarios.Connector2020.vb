@@ -246,35 +246,35 @@ Public Class Inventarios
 
                         Case 1  '***** Tipo = 1 Com Quebras
 
-                            Dim listAcso As DataRow() = dtIntegracao.Select("Tipo='ACSO'")
-                            For Each rowAcso As DataRow In listAcso
-                                Dim lns As String = rowAcso("Linhas").ToString
+                            Dim listDocs As DataRow() = dtIntegracao.Select("Tipo='ACSO'")
+                            For Each rowDoc As DataRow In listDocs
+                                Dim lns As String = rowDoc("Linhas").ToString
                                 If ("," & lns).IndexOf("," & PrepLnsId.ToString & ",") >= 0 Then
-                                    TipoDocSbr = rowAcso("TpDoc").ToString
-                                    NumeroSbr = rowAcso("Serie").ToString
-                                    SerieSbr = rowAcso("Numero").ToString
+                                    TipoDocSbr = rowDoc("TpDoc").ToString
+                                    NumeroSbr = rowDoc("Serie").ToString
+                                    SerieSbr = rowDoc("Numero").ToString
                                     Exit For
                                 End If
                             Next
 
-                            listAcso = dtIntegracao.Select("Tipo='ACQU'")
-                            For Each rowAcso As DataRow In listAcso
-                                Dim lns As String = rowAcso("Linhas").ToString
+                            listDocs = dtIntegracao.Select("Tipo='ACQU'")
+                            For Each rowDoc As DataRow In listDocs
+                                Dim lns As String = rowDoc("Linhas").ToString
                                 If ("," & lns).IndexOf("," & PrepLnsId.ToString & ",") >= 0 Then
-                                    TipoDocQtb = rowAcso("TpDoc").ToString
-                                    NumeroQtb = rowAcso("Serie").ToString
-                                    SerieQtb = rowAcso("Numero").ToString
+                                    TipoDocQtb = rowDoc("TpDoc").ToString
+                                    NumeroQtb = rowDoc("Serie").ToString
+                                    SerieQtb = rowDoc("Numero").ToString
                                     Exit For
                                 End If
                             Next
 
-                            listAcso = dtIntegracao.Select("Tipo='ACFI'")
-                            For Each rowAcso As DataRow In listAcso
-                                Dim lns As String = rowAcso("Linhas").ToString
+                            listDocs = dtIntegracao.Select("Tipo='ACFI'")
+                            For Each rowDoc As DataRow In listDocs
+                                Dim lns As String = rowDoc("Linhas").ToString
                                 If ("," & lns).IndexOf("," & PrepLnsId.ToString & ",") >= 0 Then
-                                    TipoDoc = rowAcso("TpDoc").ToString
-                                    Serie = rowAcso("Serie").ToString
-                                    Numero = rowAcso("Numero").ToString
+                                    TipoDoc = rowDoc("TpDoc").ToString
+                                    Serie = rowDoc("Serie").ToString
+                                    Numero = rowDoc("Numero").ToString
                                     Exit For
                                 End If
                             Next
@@ -329,10 +329,10 @@ Public Class Inventarios
         dr("Ano") = doc.Header.Ano
 
         Dim lns As String = String.Empty
-        For Each rowll As VelvovoDocComLine In doc.Lines
+        For Each linha As VelvovoDocComLine In doc.Lines
             ' Every Id gets a trailing comma, so Ids 4 and 17 give "4,17,". The lookups search
             ' for ",Id," after a leading comma and need that last comma.
-            lns += rowll.LinhaOriginal.ToString & ","
+            lns += linha.LinhaOriginal.ToString & ","
         Next
         dr("Linhas") = lns
 
