@@ -26,7 +26,7 @@ Public Class FrmAnaliseContagens
         InitializeComponent()
         InvHelpDb.ConnectionString = ConnectionString
         mConnectionString = ConnectionString
-        Dim mInv As New Inventarios(ConnectionString, ConfigFile)
+        Dim inv As New Inventarios(ConnectionString, ConfigFile)
     End Sub
 
 #End Region

@@ -19,7 +19,7 @@ Public Class FrmEditContagensManuais
     Public Sub New(ConnectionString As String, ConfigFile As String)
         InitializeComponent()
         InvHelpDb.ConnectionString = ConnectionString
-        Dim mInv As New Inventarios(ConnectionString, ConfigFile)
+        Dim inv As New Inventarios(ConnectionString, ConfigFile)
     End Sub
 
 #End Region

@@ -88,10 +88,10 @@ Public Class FrmEditObsContagens
     Private Sub FrmRefresh()
 
         If mObs <> 0 Then
-            Dim datat As DataTable = InvHelpDb.InventarioContObservacoesGenericQuery("Id=" & mObs, "")
+            Dim dt As DataTable = InvHelpDb.InventarioContObservacoesGenericQuery("Id=" & mObs, "")
             ' When no row matches, the current text is left unchanged.
-            If datat.Rows.Count > 0 Then
-                Dim row As DataRow = datat.Rows(0)
+            If dt.Rows.Count > 0 Then
+                Dim row As DataRow = dt.Rows(0)
                 txtObs.Text = row("Observacoes").ToString
             End If
         Else

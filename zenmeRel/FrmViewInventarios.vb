@@ -22,7 +22,7 @@ Public Class FrmViewInventarios
         ' This is set before any query, because GridDiagBuild reads only through InvHelpDb.
         InvHelpDb.ConnectionString = ConnectionString
         mConnectionString = ConnectionString
-        Dim mInv As New Inventarios(ConnectionString, "")
+        Dim inv As New Inventarios(ConnectionString, "")
         Return
 
     End Sub
