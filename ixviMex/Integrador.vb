@@ -177,7 +177,7 @@ System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)
 
             EventLog1.WriteEntry("Iniciar 4/8. Timer Inicializado", EventLogEntryType.Information)
             'inicializar provider da gco
-            mdtpPick5 = mImporter.Create(syraTix.Importer.CustumerProviders.velvovoPick5)
+            mdtpPick5 = mImporter.Create(syraTix.Importer.CustomerProviders.velvovoPick5)
             With mdtpPick5
                 .XGCOPassword = XGCOPassword
                 .XGCOLogin = XGCOLogin

@@ -4,13 +4,13 @@
 ''' </summary>
 Public Class Importer
 
-    Public Enum CustumerProviders
+    Public Enum CustomerProviders
         velvovoPick5
     End Enum
 
-    Public Function Create(provider As CustumerProviders) As velvovoGcoConnector2022S.IDataProvider
+    Public Function Create(provider As CustomerProviders) As velvovoGcoConnector2022S.IDataProvider
         Select Case provider
-            Case CustumerProviders.velvovoPick5
+            Case CustomerProviders.velvovoPick5
                 Return New DTGenericPicking5()
         End Select
         Return Nothing

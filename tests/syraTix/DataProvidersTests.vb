@@ -48,7 +48,7 @@ Public Class DataProvidersTests
     ' Integrador.MainDocInsert's sequence for one picking.
     Private Function Integrar(picId As String) As velvovoGcoConnector2022S.VelvovoDocComercial
         Dim importer As New syraTix.Importer
-        Dim p As velvovoGcoConnector2022S.IDataProvider = importer.Create(syraTix.Importer.CustumerProviders.velvovoPick5)
+        Dim p As velvovoGcoConnector2022S.IDataProvider = importer.Create(syraTix.Importer.CustomerProviders.velvovoPick5)
         p.BDServer = SqlStandIn.Server : p.BDDataBase = mCatalogo : p.BDUser = "sa" : p.BDPassword = "sa"
         p.XGCOEmpresa = "EMP1" : p.XGCOLogin = "sage" : p.XGCOPassword = "" : p.XGCOPercWin = "" : p.XGCOPercLog = ""
         p.ExtraParam05 = "M22" : p.ExtraParam03 = "N"
@@ -188,7 +188,7 @@ Public Class DataProvidersTests
         Linha("WEB005", 1, "A001", 10, 10, 1000)
         Linha("WEB005", 2, "A002", 4, 4, 40)
         Dim importer As New syraTix.Importer
-        Dim p As velvovoGcoConnector2022S.IDataProvider = importer.Create(syraTix.Importer.CustumerProviders.velvovoPick5)
+        Dim p As velvovoGcoConnector2022S.IDataProvider = importer.Create(syraTix.Importer.CustomerProviders.velvovoPick5)
         p.BDServer = SqlStandIn.Server : p.BDDataBase = mCatalogo : p.BDUser = "sa" : p.BDPassword = "sa" : p.ExtraParam05 = "M22"
         p.ConnectionsOpen()
         p.ExtraParam01 = "WEB005" : p.ExtraParam02 = "N"
